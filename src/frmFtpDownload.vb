@@ -1,0 +1,34 @@
+Imports System.Net
+Imports System.IO
+
+Public Class frmFtpDownload
+    Private Sub butDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butDownload.Click
+        Dim strSite As String
+        Dim strFolder As String
+        Dim strFtpFile As String
+        Dim strFtpUrl As String
+
+        strSite = txtFtpSite.Text
+        strFolder = txtFtpFolder.Text
+        strFtpFile = txtFtpFile.Text
+        ' Parts are joined with single slashes, so folder "faoftp/faocommon" and file
+        ' "contract.gz" give .../faoftp/faocommon/contract.gz.
+        strFtpUrl = "ftp://" & strSite & "/" & strFolder & "/" & strFtpFile
+
+        Dim wc As New WebClient
+        wc.Credentials = New NetworkCredential("FTP_USER", "FTP_PASSWORD")
+        ' Saves under the bare file name in the working directory; a failed transfer throws, so
+        ' extraction never runs.
+        wc.DownloadFile(strFtpUrl, strFtpFile)
+
+        If File.Exists(strFtpFile) Then
+            Dim objShell As New Shell32.ShellClass
+            Dim objFolder As Shell32.Folder = objShell.NameSpace("I:\vs2008 projects\WatchFolder\WatchFolder\bin\Debug\contract.gz")
+            Dim objFolderTo As Shell32.Folder = objShell.NameSpace("I:\vs2008 projects\WatchFolder\WatchFolder\bin\Debug\unzip")
+            ' Retrieve Items collection
+            Dim colItems As Shell32.FolderItems = objFolder.Items()
+            ' Copy all items
+            objFolderTo.CopyHere(colItems, 20)
+        End If
+    End Sub
+End Class

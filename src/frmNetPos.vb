@@ -1,0 +1,12 @@
+Imports System.Drawing.Printing
+Imports System.Data.SqlClient
+Imports System.Math
+Imports ObjectListView
+
+
+''' <summary>
+''' Partial class; the designer file holds InitializeComponent and Dispose.
+''' </summary>
+Public Class frmNetPos
+
+End Class

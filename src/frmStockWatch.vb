@@ -1,0 +1,100 @@
+Public Class frmStockWatch
+
+    Dim numexpiry As Integer = 0
+    Dim numstrike As Integer = 0
+
+    Dim prevExg As String = ""
+    Dim prevSym As String = ""
+    Dim prevExp As String = ""
+    Dim prevStr As String = ""
+
+    Private Sub comboExchange_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboExchange.LostFocus
+        Try
+            If comboExchange.Text = prevExg Then Exit Sub
+            comboSymbol.Items.Clear()
+            ' CopyToDataTable throws when no row matches; the empty Catch then leaves the symbol
+            ' list cleared and prevExg unchanged.
+            For Each rw As DataRow In tableContracts.Select("Segment = 1 and Expiry <= 0").CopyToDataTable.DefaultView.ToTable(True, "Symbol").Rows
+                comboSymbol.Items.Add(rw(0))
+            Next
+            ' Preselecting the first item gives the next box a value before it is visited.
+            If comboSymbol.Items.Count > 0 Then comboSymbol.SelectedIndex = 0
+            prevExg = comboExchange.Text
+        Catch ex As Exception
+        End Try
+    End Sub
+
+
+    Private Sub comboSymbol_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboSymbol.LostFocus
+        Try
+            ' The next lists are rebuilt only when exchange or symbol text differs from the last
+            ' rebuild, so leaving the box unchanged keeps the user's later picks.
+            If comboExchange.Text = prevExg And comboSymbol.Text = prevSym Then Exit Sub
+            comboExpiry.Items.Clear()
+            For Each rw As DataRow In tableContracts.Select("Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'").CopyToDataTable.DefaultView.ToTable(True, "Expiry").Rows
+                comboExpiry.Items.Add(rw(0))
+            Next
+            If comboExpiry.Items.Count > 0 Then comboExpiry.SelectedIndex = 0
+            prevSym = comboSymbol.Text
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub comboExpiry_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboExpiry.LostFocus
+        Dim expi As Integer = 0
+
+        If IsDate(comboExpiry.Text) Then
+            ' DateDiff returns seconds from the typed date to 01JAN1980, so 02JAN1980 gives
+            ' -86400.
+            expi = CInt(DateDiff("s", comboExpiry.Text, "01JAN1980"))
+        ElseIf IsNumeric(comboExpiry.Text) Then
+            expi = CInt(comboExpiry.Text)
+        End If
+        If comboExchange.Text = prevExg And comboSymbol.Text = prevSym And comboExpiry.Text = prevExp Then Return
+        comboStrike.Items.Clear()
+
+        ' The count check runs first because CopyToDataTable throws on an empty match and this
+        ' handler has no Catch.
+        If tableContracts.Select("Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "' and Expiry = " & expi).Length > 0 Then
+            For Each rw As DataRow In tableContracts.Select _
+              ("Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "' and Expiry = " & expi).CopyToDataTable.DefaultView.ToTable(True, "Strike").Rows
+                comboStrike.Items.Add(rw(0))
+            Next
+        End If
+        If comboStrike.Items.Count > 0 Then comboStrike.SelectedIndex = 0
+        prevExp = comboExpiry.Text
+    End Sub
+
+    Private Sub comboStrike_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboStrike.LostFocus
+        If comboExchange.Text = prevExg And comboSymbol.Text = prevSym And comboStrike.Text = prevStr Then Exit Sub
+        Dim strik As Integer = 0
+
+        If IsNumeric(comboStrike.Text) Then
+            strik = CInt(comboStrike.Text)
+        End If
+
+        Dim str As String = "Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'"
+        If Not comboExpiry.Text = "" Then str &= " and Expiry = " & comboExpiry.Text
+
+        str &= " and Strike = " & strik
+        comboOpt.Items.Clear()
+        For Each rw As DataRow In tableContracts.Select(str).CopyToDataTable.DefaultView.ToTable(True, "OptType").Rows
+            comboOpt.Items.Add(rw(0))
+        Next
+
+        If comboOpt.Items.Count > 0 Then comboOpt.SelectedIndex = 0
+        prevStr = comboStrike.Text
+
+        Dim sec As security
+        Dim sstr As Object
+        ' The key is "1," plus symbol, expiry, strike and option text joined by commas; with no
+        ' match the label keeps its previous price.
+        sstr = secHash("1," & comboSymbol.Text & "," & comboExpiry.Text & "," & comboStrike.Text & "," & comboOpt.Text)
+        If sstr IsNot Nothing Then
+            sec = CType(sstr, security)
+            lblLTP.Text = CStr(sec.Price)
+        End If
+
+    End Sub
+
+End Class
