@@ -19,7 +19,7 @@ Public Class frmExpiry
         ' CopyToDataTable throws on an empty result, so when nothing matches the grid keeps its
         ' old rows.
         If tableExpiry.Select(SQLstr).Count > 0 Then
-            DataGridView1.DataSource = tableExpiry.Select(SQLstr, "Symbol").CopyToDataTable(Of DataRow)()
+            DataGridView1.DataSource = tableExpiry.Select(SQLstr, "Symbol").CopyToDataTable()
         End If
     End Sub
 

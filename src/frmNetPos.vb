@@ -1,7 +1,6 @@
 Imports System.Drawing.Printing
 Imports System.Data.SqlClient
 Imports System.Math
-Imports ObjectListView
 
 
 ''' <summary>

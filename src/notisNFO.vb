@@ -621,7 +621,7 @@ Public Class notisNFO
                 timeStr = DateAdd("s", timeDiff, "01JAN1980")
             Else
                 timeStr = arr(locTradetimeLTT).Trim
-                timeDiff = DateDiff("s", "01JAN1980", timeStr, 1, 1)
+                timeDiff = DateDiff("s", "01JAN1980", timeStr, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             End If
             ' Keeps the largest time seen, so rows out of order do not move LTT back.
             If timeDiff > timeRead Then timeRead = timeDiff
@@ -1069,7 +1069,7 @@ Public Class notisNFO
             timeStr = DateAdd("s", timeDiff, "01JAN1980")
         Else
             timeStr = arr(locTradetimeLTT).Trim
-            timeDiff = DateDiff("s", "01JAN1980", timeStr, 1, 1)
+            timeDiff = DateDiff("s", "01JAN1980", timeStr, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         End If
         If timeDiff > timeRead Then timeRead = timeDiff
 
@@ -1109,7 +1109,7 @@ Public Class notisNFO
         End If
         ' The comparison is in whole days, so a contract expiring today still loads. Anything
         ' earlier is skipped.
-        Dim expirydate As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), expiry, 1, 1)
+        Dim expirydate As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), expiry, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         If expirydate < 0 Then
             Console.WriteLine("NOTIS file " & segment & " Expired contract " & expiry)
             Return True
@@ -1122,11 +1122,11 @@ Public Class notisNFO
 
         ' The base contract key is "segment,symbol,expiry", with expiry as seconds after 01JAN1980
         ' at 14:30:00, the same form as the Expiry column searched below.
-        contractidforref = segment & "," & symbol & "," & DateDiff("s", "01JAN1980", expiry & " 14:30:00", 1, 1)
+        contractidforref = segment & "," & symbol & "," & DateDiff("s", "01JAN1980", expiry & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         drsec = secHash(contractidforref)
         If drsec Is Nothing Then
             Dim drs() As DataRow
-            drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", "01JAN1980", expiry & " 14:30:00", 1, 1), "")
+            drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", "01JAN1980", expiry & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "")
             If drs.Count <= 0 Then
                 Console.WriteLine("NOTIS file " & contractidforref & " contract not found")
                 Return True
@@ -1692,7 +1692,7 @@ Public Class notisNFO
                             ' Rows with an unreadable expiry are passed over silently.
                             If (IsDate(expirydate)) Then
 
-                                Dim expirydate2 As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), expirydate, 1, 1)
+                                Dim expirydate2 As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), expirydate, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                                 If expirydate2 < 0 Then
                                     Console.WriteLine("NOTIS file " & segment & " Expired contract " & expirydate)
                                     Continue Do
@@ -1706,11 +1706,11 @@ Public Class notisNFO
                                 ' Same contract key as the NOTIS NFO reader: expiry as seconds
                                 ' after 01JAN1980 at 14:30:00, with the table search as the
                                 ' fallback.
-                                contractidforref = segment & "," & symbol & "," & DateDiff("s", "01JAN1980", expirydate & " 14:30:00", 1, 1)
+                                contractidforref = segment & "," & symbol & "," & DateDiff("s", "01JAN1980", expirydate & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                                 drcontract = secHash(contractidforref)
                                 If drcontract Is Nothing Then
                                     Dim drs() As DataRow
-                                    drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", "01JAN1980", expirydate & " 14:30:00", 1, 1), "")
+                                    drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", "01JAN1980", expirydate & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "")
                                     If drs.Count <= 0 Then
                                         Console.WriteLine("NOTIS file " & contractidforref & " contract not found")
                                         Continue Do
@@ -1875,7 +1875,7 @@ Public Class notisNFO
                         End If
 
                         If IsDate(exp) Then
-                            Dim expirydate As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), exp, 1, 1)
+                            Dim expirydate As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), exp, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             If expirydate < 0 Then
                                 Console.WriteLine("NOTIS file " & segment & " Expired contract " & exp)
                                 Continue Do
@@ -1887,7 +1887,7 @@ Public Class notisNFO
 
                             Dim drc() As DataRow
                             'LOADTHE CONTRACT
-                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", "01JAN1980", exp & " 14:30:00", 1, 1)
+                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", "01JAN1980", exp & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             drc = tableContracts.Select(securitysearch)
                             If drc.Count > 0 Then
 
@@ -2019,7 +2019,7 @@ Public Class notisNFO
                         End If
 
                         If IsDate(exp) Then
-                            Dim expirydate As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), exp, 1, 1)
+                            Dim expirydate As Long = DateDiff("d", Format(Now(), "ddMMMyyyy"), exp, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             If expirydate < 0 Then
                                 Console.WriteLine("NOTIS file " & segment & " Expired contract " & exp)
                                 Continue Do
@@ -2031,7 +2031,7 @@ Public Class notisNFO
 
                             Dim drc() As DataRow
                             'LOADTHE CONTRACT
-                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", "01JAN1980", exp & " 14:30:00", 1, 1)
+                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", "01JAN1980", exp & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             drc = tableContracts.Select(securitysearch)
                             If drc.Count > 0 Then
 
