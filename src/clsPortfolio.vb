@@ -444,6 +444,14 @@ Public Class clsPortfolio
     End Sub
     'simulate up/down movement in price upto x% and calculates the mtm value of positions
     Sub CalcScenario()
+        CalcScenario(dealer, Symbol, Segment, dSimScene)
+    End Sub
+    ''' <summary>
+    ''' Fills dSimScene from the dealer's net positions, for one symbol and segment or, with "" or
+    ''' "(ALL)", for all; clsDealer.CalcScenerio calls it for the whole dealer.
+    ''' </summary>
+    Shared Sub CalcScenario(ByVal dealer As String, ByVal Symbol As String, ByVal Segment As String, ByVal dSimScene() As Double)
+        Dim seg As eSegment = Val(Segment)
         ' Every scenario result is cleared, so a scenario skipped below reports 0.
         dSimScene(1) = 0
         dSimScene(2) = 0

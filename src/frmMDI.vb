@@ -1,8 +1,32 @@
 ''' <summary>
 ''' The main window: every screen opens as an MDI child of it, and its status strip shows the
-''' loaders' progress and the live readers' counts.
+''' loaders' progress, the live readers' counts and the price feed's state.
 ''' </summary>
 Public Class frmMDI
+    ''' <summary>
+    ''' The start-up: the program's folder, segments, tables, mutexes, log, the "(HO)" dealer and
+    ''' the price feed.
+    ''' </summary>
+    Private Sub frmMDI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        globApplicationPath = Application.StartupPath
+        allowedseg.AddRange({eSegment.eNCM, eSegment.eNFO, eSegment.eNCD, eSegment.eBCM, eSegment.eBFO, eSegment.eBCD})
+        CreateTables()
+        For i As Integer = 0 To mtx.Length - 1
+            mtx(i) = New Threading.Mutex
+        Next
+        oLog = New clsLog(globApplicationPath & "\Log" & Format(Now, "yyyyMMdd") & ".txt")
+        Dim headOffice As New clsDealer(defaultMapid)
+        feeder = New FeedHandler(Me, My.Settings.FeedServer, feedTCpPort, bcatPort)
+        AddHandler feeder.Change, AddressOf feeder_Change
+    End Sub
+    ''' <summary>
+    ''' The feed raises Change on its own threads; the status strip is updated on this one.
+    ''' </summary>
+    Private Sub feeder_Change(ByVal sender As Object, ByVal e As EventArgs)
+        If Not IsHandleCreated Then Exit Sub
+        BeginInvoke(New MethodInvoker(Sub() StatusLabelFeed.Text = "Feed " & feeder.Msg & " NCM:" & feeder.countNCM & " NFO:" & feeder.countNFO & _
+                                                                   " NCD:" & feeder.countNCD & " BSE:" & feeder.countBSE))
+    End Sub
     ''' <summary>
     ''' Opens a screen's default instance as a child of this window and brings it forward.
     ''' </summary>

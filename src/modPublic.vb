@@ -57,4 +57,184 @@ Public Module modPublic
     ''' default layouts.
     ''' </summary>
     Public NorteNixUserIDMac As String = ""
+    Public oLog As clsLog
+    Public LoadFilterNCM As New clsLoadFilter
+    Public LoadFilterNFO As New clsLoadFilter
+    ''' <summary>
+    ''' Dealer groups by name.
+    ''' </summary>
+    Public hashGroup As New Hashtable
+
+    ''' <summary>
+    ''' Gives every table the columns its readers use.
+    ''' </summary>
+    Public Sub CreateTables()
+        AddColumns(tableContracts, "Segment", GetType(Long), "Token", GetType(Long), "Symbol", GetType(String), "Expiry", GetType(Long), "SExpiry", GetType(String), _
+                   "Strike", GetType(Double), "OptType", GetType(String), "LotSize", GetType(Long))
+        AddColumns(tableFutures, "Segment", GetType(Long), "Symbol", GetType(String), "M1", GetType(Long), "M2", GetType(Long), "M3", GetType(Long))
+        AddColumns(tableExpiry, "Segment", GetType(Long), "Symbol", GetType(String), "Expiry", GetType(Long), "SExpiry", GetType(String))
+        For t As Integer = ePosTable.ePrev To ePosTable.eNet
+            tableNetPos(t) = New DataTable("NetPos" & t)
+            AddColumns(tableNetPos(t), "Dealer", GetType(String), "Segment", GetType(Long), "Token", GetType(Long), "Symbol", GetType(String), _
+                       "Expiry", GetType(Long), "SExpiry", GetType(String), "Strike", GetType(Double), "Opt", GetType(String), _
+                       "BuyQty", GetType(Double), "BuyVal", GetType(Double), "SellQty", GetType(Double), "SellVal", GetType(Double), _
+                       "NetQty", GetType(Long), "NetVal", GetType(Double), "LTP", GetType(Double), "Close", GetType(Double), "%Change", GetType(Double), _
+                       "MTM", GetType(Double), "TodayMTM", GetType(Double), "MTMVal", GetType(Double), "Delta", GetType(Double), "DValue", GetType(Double), _
+                       "Gamma", GetType(Double), "Theta", GetType(Double), "Vega", GetType(Double), "Rho", GetType(Double))
+            With tableNetPos(t)
+                .PrimaryKey = {.Columns("Dealer"), .Columns("Segment"), .Columns("Token")}
+            End With
+        Next
+        AddColumns(tableRMS, "Dealer", GetType(String), "Symbol", GetType(String), "MTMCheck", GetType(Boolean), "MTM", GetType(Double), _
+                   "ExposureCheck", GetType(Boolean), "Exposure", GetType(Double), "MarginCheck", GetType(Boolean), "Margin", GetType(Double))
+        For Each limit As String In {"Equity", "Future", "Strike", "DN", "Gamma", "Theta", "Vega", "Rho"}
+            AddColumns(tableRMS, limit & "Check", GetType(Boolean), limit & "Long", GetType(Double), limit & "Short", GetType(Double))
+        Next
+        AddColumns(tableRMS, "SymbolCheck", GetType(Boolean), "SymbolAllow", GetType(String), "SymbolBlock", GetType(String))
+        AddColumns(tableSpreadCharges, "Segment", GetType(Long), "Symbol", GetType(String), "SerNo", GetType(String), "Expiry1", GetType(String), _
+                   "Expiry2", GetType(String), "SpreadCharge", GetType(Double))
+        AddColumns(tableMarginReport, "Dealer", GetType(String), "Segment", GetType(Long), "Symbol", GetType(String), "Stock", GetType(Double), _
+                   "SpanPrim", GetType(Double), "Exposure", GetType(Double), "ExpMargin", GetType(Double), "SpanMargin", GetType(Double), _
+                   "TotalMargin", GetType(Double), "PrevMargin", GetType(Double), "PeakMargin", GetType(Double), "BasicInterest", GetType(Double), _
+                   "ExtraInterest", GetType(Double), "TotalInterest", GetType(Double))
+        AddColumns(tableExposureMargin, "Exchange", GetType(String), "Symbol", GetType(String), "Rate", GetType(Double))
+        AddColumns(tableTrades, "TradeNo", GetType(Long), "TransLine", GetType(Long), "Time", GetType(String), "Segment", GetType(Long), _
+                   "Dealer", GetType(String), "Symbol", GetType(String), "Expiry", GetType(String), "Strike", GetType(String), "Opt", GetType(String), _
+                   "Client", GetType(String), "Qty", GetType(Long), "Price", GetType(Double))
+    End Sub
+    ''' <summary>
+    ''' Adds name, type pairs as columns; numbers and flags default to 0 and False.
+    ''' </summary>
+    Private Sub AddColumns(ByVal t As DataTable, ByVal ParamArray nameType() As Object)
+        For i As Integer = 0 To nameType.Length - 1 Step 2
+            Dim c As DataColumn = t.Columns.Add(nameType(i), nameType(i + 1))
+            If c.DataType IsNot GetType(String) Then c.DefaultValue = Convert.ChangeType(0, c.DataType)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Enables or disables every dealer; see clsDealer.Enable.
+    ''' </summary>
+    Public Sub AllDealers(ByVal enable As Boolean)
+        Dim dealers As List(Of clsDealer)
+        SyncLock dealerHash.SyncRoot
+            dealers = dealerHash.Values.Cast(Of clsDealer).ToList
+        End SyncLock
+        For Each d As clsDealer In dealers
+            d.Enable = enable
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Inserts or updates the position's row, keyed by dealer, segment and token, in the table of
+    ''' its type. TodayMTM is the MTM less the previous day's part at the close.
+    ''' </summary>
+    Public Sub UpdateNetPosTable(ByVal type As ePosTable, ByVal dealer As String, ByVal pos As position)
+        Dim s As security = pos.Security
+        Dim todayMTM As Double = pos.MTMGain
+        If type = ePosTable.ePrev Then
+            todayMTM = 0
+        ElseIf type = ePosTable.eNet Then
+            Dim d As clsDealer = dealerHash(dealer)
+            Dim prev As clsPortfolio = Nothing
+            If d IsNot Nothing Then prev = d.Portfolio(ePosTable.ePrev, s.Segment, s.Symbol)
+            If prev IsNot Nothing AndAlso prev.positionsHash.ContainsKey(s.Segment & "," & s.Token) Then
+                todayMTM -= CType(prev.positionsHash(s.Segment & "," & s.Token), position).MTMGain
+            End If
+        End If
+        Dim und As security = s
+        If s.Strike > 0 AndAlso s.greeks.Underlying IsNot Nothing Then und = s.greeks.Underlying
+        Dim ltp As Double = s.Price / s.PriceMultiplierBcast
+        Dim cls As Double = s.Close / s.PriceMultiplierBcast
+        Dim change As Double = 0
+        If cls > 0 Then change = Math.Round((ltp - cls) * 100 / cls, 2)
+        Dim values() As Object = {dealer, s.Segment, s.Token, s.Symbol, s.Expiry, s.ScreenExpiry, s.ScreenStrike, s.OptType, _
+                                  pos.BuyQty, pos.BuyValue, pos.SellQty, pos.SellValue, CLng(pos.NetQty), pos.NetValue, ltp, cls, change, _
+                                  pos.MTMGain, todayMTM, pos.MTMValue, pos.Delta, pos.Delta * s.LotMultiplier * und.Price / und.PriceMultiplierBcast, _
+                                  pos.Gamma, pos.Theta, pos.Vega, pos.Rho}
+        mtx(type).WaitOne()
+        Try
+            Dim r As DataRow = tableNetPos(type).Rows.Find(New Object() {dealer, s.Segment, s.Token})
+            If r Is Nothing Then
+                tableNetPos(type).Rows.Add(values)
+            Else
+                r.ItemArray = values
+            End If
+        Finally
+            mtx(type).ReleaseMutex()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Records one trade of a live file for the trade trail.
+    ''' </summary>
+    Public Sub addTrade(ByVal tradeNo As Long, ByVal transLine As Long, ByVal time As String, ByVal seg As eSegment, ByVal relation As String, _
+                        ByVal symbol As String, ByVal expiry As String, ByVal strike As String, ByVal optType As String, ByVal client As String, _
+                        ByVal qty As Long, ByVal price As Double)
+        SyncLock tableTrades
+            tableTrades.Rows.Add(tradeNo, transLine, time, seg, relation, symbol, expiry, strike, optType, client, qty, price)
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' True for a currency underlying, one listed among the NSE or BSE currency contracts.
+    ''' </summary>
+    Public Function isCDSymbol(ByVal symbol As String) As Boolean
+        Return tableContracts.Select("(Segment = " & CInt(eSegment.eNCD) & " OR Segment = " & CInt(eSegment.eBCD) & ") AND Symbol = '" & symbol.Replace("'", "''") & "'").Length > 0
+    End Function
+    ''' <summary>
+    ''' The symbol's preferred cash series (EQ, then BE, then the first by name), or "" when the
+    ''' segment lists none.
+    ''' </summary>
+    Public Function getBestSeries(ByVal seg As eSegment, ByVal symbol As String, ByVal series As String) As String
+        Dim r As DataRow = BestSeriesRow(seg, symbol)
+        If r Is Nothing Then Return ""
+        Return r("OptType")
+    End Function
+    Public Function getBestSeriesToken(ByVal seg As eSegment, ByVal symbol As String) As Long
+        Dim r As DataRow = BestSeriesRow(seg, symbol)
+        If r Is Nothing Then Return 0
+        Return r("Token")
+    End Function
+    Private Function BestSeriesRow(ByVal seg As eSegment, ByVal symbol As String) As DataRow
+        Dim rows() As DataRow = tableContracts.Select("Segment = " & CInt(seg) & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry <= 0", "OptType")
+        If rows.Length = 0 Then Return Nothing
+        For Each series As String In {"EQ", "BE"}
+            For Each r As DataRow In rows
+                If r("OptType") = series Then Return r
+            Next
+        Next
+        Return rows(0)
+    End Function
+    ''' <summary>
+    ''' Checks a net portfolio against each checked limit of its rule. A breach is reported once,
+    ''' until the figure is back within its limit, as a line of Alerts.txt.
+    ''' </summary>
+    Public Sub checkRMSGlobal(ByVal p As clsPortfolio)
+        Dim r As clsRMSSettings = p.RMS
+        CheckLimit(p, 0, "MTM", r.MTM.Check And p.MTM < r.MTM.Shortvalue, p.MTM, r.MTM.Shortvalue)
+        CheckLimit(p, 1, "Exposure", r.Exposure.Check And p.Exposure > r.Exposure.LongValue, p.Exposure, r.Exposure.LongValue)
+        CheckLimit(p, 2, "Margin", r.Margin.Check And p.Margin > r.Margin.LongValue, p.Margin, r.Margin.LongValue)
+        Dim i As Integer = 3
+        For Each limit In {New With {.Type = "Stock", .Used = p.Stock, .Value = r.Stock}, New With {.Type = "Future", .Used = p.Future, .Value = r.Future}, _
+                           New With {.Type = "Strike", .Used = p.Strike, .Value = r.Strike}, New With {.Type = "DN", .Used = p.DN, .Value = r.DN}, _
+                           New With {.Type = "Gamma", .Used = p.Gamma, .Value = r.Gamma}}
+            CheckLimit(p, i, limit.Type & " Long", limit.Value.Check And limit.Used > limit.Value.LongValue, limit.Used, limit.Value.LongValue)
+            CheckLimit(p, i + 1, limit.Type & " Short", limit.Value.Check And limit.Used < limit.Value.Shortvalue, limit.Used, limit.Value.Shortvalue)
+            i += 2
+        Next
+    End Sub
+    Private Sub CheckLimit(ByVal p As clsPortfolio, ByVal index As Integer, ByVal type As String, ByVal breached As Boolean, ByVal used As Double, ByVal limit As Double)
+        If Not breached Then
+            p.Triggered(index) = False
+            Exit Sub
+        End If
+        If p.Triggered(index) Then Exit Sub
+        p.Triggered(index) = True
+        Dim time As String = Format(Now, "HH:mm:ss")
+        SyncLock rmsHash
+            IO.File.AppendAllText(globApplicationPath & "\Alerts.txt", time & "," & p.RMS.id & "," & p.RMS.symbol & "," & p.id & "," & p.Symbol & "," & type & "," & _
+                                  Math.Round(used, 4) & "," & Math.Round(limit, 4) & vbCrLf)
+        End SyncLock
+    End Sub
 End Module

@@ -1,7 +1,7 @@
 <Collection("Program")>
 Public Class StartTests
     <Fact>
-    Public Sub MainWindowShowsMenusAndStatusStrip()
+    Public Sub StartShowsMainWindowAndBuildsWhatTheJobsNeed()
         Dim main As frmMDI = ProgramHost.Start()
         OnUI(Sub()
                  Assert.True(main.IsMdiContainer)
@@ -14,5 +14,15 @@ Public Class StartTests
                  Assert.True(Forms.frmScreenToExchange.Visible)
                  Forms.frmScreenToExchange.Close()
              End Sub)
+        Assert.Equal(Application.StartupPath, globApplicationPath)
+        Assert.Equal(6, allowedseg.Count)
+        Assert.NotNull(feeder)
+        Assert.NotNull(oLog)
+        Assert.True(mtx.All(Function(m) m IsNot Nothing))
+        Assert.Equal("(HO)", CType(dealerHash("(HO)"), clsDealer).id)
+        For t As Integer = ePosTable.ePrev To ePosTable.eNet
+            Assert.True(tableNetPos(t).Columns.Contains("NetVal") And tableNetPos(t).Columns.Contains("TodayMTM"))
+        Next
+        Assert.True(tableContracts.Columns.Contains("OptType") And tableMarginReport.Columns.Contains("TotalMargin") And tableRMS.Columns.Contains("SymbolBlock"))
     End Sub
 End Class
