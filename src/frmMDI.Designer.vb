@@ -31,6 +31,7 @@ Partial Class frmMDI
         Me.menuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScreenToExchange = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuWindow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuBOD = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip = New System.Windows.Forms.StatusStrip()
         Me.StatusLabelGneral = New System.Windows.Forms.ToolStripStatusLabel()
         Me.StatusLableNCM = New System.Windows.Forms.ToolStripStatusLabel()
@@ -54,7 +55,7 @@ Partial Class frmMDI
         '
         'menuFile
         '
-        Me.menuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuExit})
+        Me.menuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuBOD, Me.menuExit})
         Me.menuFile.Name = "menuFile"
         Me.menuFile.Text = "&File"
         '
@@ -88,6 +89,11 @@ Partial Class frmMDI
         '
         Me.menuWindow.Name = "menuWindow"
         Me.menuWindow.Text = "&Window"
+        '
+        'menuBOD
+        '
+        Me.menuBOD.Name = "menuBOD"
+        Me.menuBOD.Text = "&Begin of Day"
         '
         'StatusStrip
         '
@@ -164,6 +170,7 @@ Partial Class frmMDI
     Friend WithEvents menuSettings As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuTools As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuScreenToExchange As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuBOD As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuWindow As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabelGneral As System.Windows.Forms.ToolStripStatusLabel

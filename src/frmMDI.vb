@@ -38,6 +38,9 @@ Public Class frmMDI
     Private Sub menuScreenToExchange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuScreenToExchange.Click
         ShowChild(frmScreenToExchange)
     End Sub
+    Private Sub menuBOD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuBOD.Click
+        ShowChild(frmBOD)
+    End Sub
     Private Sub menuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExit.Click
         Me.Close()
     End Sub

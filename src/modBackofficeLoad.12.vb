@@ -188,12 +188,12 @@ Partial Module modBackofficeLoad
         Next
         frmMDI.StatusLabelGneral.Text = iRow & " / " & nrows
 
-        ' The workbook is closed unsaved and the COM object released so the hidden Excel instance
-        ' can exit.
+        ' The workbook is closed unsaved and, where Excel is a COM object, that object is released
+        ' so the hidden Excel instance can exit.
         exlsApp.ActiveWorkbook.Close(False)
         exlsApp.Workbooks.Close()
         exlsApp.Quit()
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(exlsApp)
+        If System.Runtime.InteropServices.Marshal.IsComObject(exlsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(exlsApp)
         exlsApp = Nothing
         tEnd = Date.Now
         tElapse = tEnd.Subtract(tStart)

@@ -152,7 +152,7 @@ Partial Module modBackofficeLoad
                 seriesValueA = Trim(UCase(seriesValueA))
 
                 If seriesValueA = "CAPITAL" Or seriesValueA Like "*DERIVATIVE*" Then
-                    LoadBackOfficeCSV_ZALLETIA_890(seg, filename, affectedDealers)
+                    LoadBackOfficeCSV_HARDIK_890(seg, filename, affectedDealers)
                 Else
                     baseColno21 = 2
                     Dim RBColNo21 As Integer = 4

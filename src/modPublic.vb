@@ -70,7 +70,7 @@ Public Module modPublic
     ''' </summary>
     Public Sub CreateTables()
         AddColumns(tableContracts, "Segment", GetType(Long), "Token", GetType(Long), "Symbol", GetType(String), "Expiry", GetType(Long), "SExpiry", GetType(String), _
-                   "Strike", GetType(Double), "OptType", GetType(String), "LotSize", GetType(Long))
+                   "Strike", GetType(Double), "OptType", GetType(String), "LotSize", GetType(Long), "Instrument", GetType(String))
         AddColumns(tableFutures, "Segment", GetType(Long), "Symbol", GetType(String), "M1", GetType(Long), "M2", GetType(Long), "M3", GetType(Long))
         AddColumns(tableExpiry, "Segment", GetType(Long), "Symbol", GetType(String), "Expiry", GetType(Long), "SExpiry", GetType(String))
         For t As Integer = ePosTable.ePrev To ePosTable.eNet
@@ -237,4 +237,40 @@ Public Module modPublic
                                   Math.Round(used, 4) & "," & Math.Round(limit, 4) & vbCrLf)
         End SyncLock
     End Sub
+
+    ''' <summary>
+    ''' Posts one back-office row to its dealer, found through dealerMapHash and created when new,
+    ''' as a position of the given table (the loaders pass 1, the previous day's). The contract is
+    ''' the token's, else the one the symbol, expiry, strike and option type (or series) name.
+    ''' Quantities and amounts count by their size: the amounts are values, not rates. Returns 1
+    ''' when posted; otherwise errMsg says why.
+    ''' </summary>
+    Public Function positionAdd(ByVal tableType As Integer, ByVal dealer As String, ByVal seg As eSegment, ByVal token As Long, ByVal symbol As String, _
+                                ByVal expiry As Long, ByVal strike As Double, ByVal optType As String, ByVal buyQty As Double, ByVal buyValue As Double, _
+                                ByVal sellQty As Double, ByVal sellValue As Double, ByVal rate As Double, ByRef errMsg As String) As Integer
+        Dim o As Object = Nothing
+        If token > 0 Then o = secHash(CInt(seg) & "," & token)
+        If o Is Nothing Then
+            If expiry <= 0 And optType = "" Then optType = getBestSeries(seg, symbol, "")
+            o = secHash(ContractKey(seg, symbol, expiry, strike, optType))
+            If o Is Nothing And strike > 0 Then o = secHash(ContractKey(seg, symbol, expiry, strike, Left(UCase(optType), 1) & "E"))
+        End If
+        If o Is Nothing Then
+            errMsg = "Contract not found for " & dealer & " : " & seg.ToString & " " & symbol & " " & IIf(expiry > 0, DateAdd("s", expiry, EPOCH_DATE), "") & " " & _
+                     IIf(strike > 0, strike, "") & " " & optType
+            Return 0
+        End If
+        Dim sec As security = o
+        Dim id As String = dealer
+        If dealerMapHash(dealer) IsNot Nothing Then id = dealerMapHash(dealer)
+        Dim d As clsDealer = dealerHash(id)
+        If d Is Nothing Then d = New clsDealer(id)
+        d.Enable = False
+        CType(dealerHash(d.MapDealer), clsDealer).Enable = False
+        buyQty = Math.Abs(buyQty)
+        sellQty = Math.Abs(sellQty)
+        If buyQty > 0 Then d.AddPositionByAvgPrice(tableType, sec, CLng(buyQty), Math.Abs(buyValue) / buyQty)
+        If sellQty > 0 Then d.AddPositionByAvgPrice(tableType, sec, -CLng(sellQty), Math.Abs(sellValue) / sellQty)
+        Return 1
+    End Function
 End Module

@@ -1,0 +1,64 @@
+<Collection("Program")>
+Public Class BODTests
+    Private Function Sec(ByVal key As String) As security
+        Return CType(secHash(key), security)
+    End Function
+    Private Function NetQty(ByVal dealer As String, ByVal key As String) As Object
+        Dim s As security = Sec(key)
+        Dim r As DataRow = tableNetPos(ePosTable.ePrev).Rows.Find(New Object() {dealer, s.Segment, s.Token})
+        If r Is Nothing Then Return Nothing
+        Return r("NetQty")
+    End Function
+
+    <Fact>
+    Public Sub BODLoadsContractsClosesRatesAndPositions()
+        RunBOD()
+        Dim main As frmMDI = ProgramHost.Start()
+        ' contracts under every key form the readers use
+        Assert.Same(Sec("2,35002"), Sec("2,NIFTY,1517063400,2000000,CE"))
+        Assert.Same(Sec("2,35001"), Sec("2,NIFTY,1517063400"))
+        Assert.Same(Sec("1,2885"), Sec("1,RELIANCE,EQ"))
+        Assert.Equal(50L, Sec("2,35001").LotSize)
+        Assert.Equal(1, tableContracts.Select("Segment = 3 AND Symbol = 'USDINR'").Length)
+        Assert.Equal(35001L, tableFutures.Select("Segment = 2 AND Symbol = 'NIFTY'")(0)("M1"))
+        ' closes from the bhavcopies
+        Assert.Equal(250050L, Sec("1,RELIANCE,EQ").Close)
+        Assert.Equal(2010550L, Sec("2,35001").Close)
+        Assert.Equal(832125000L, Sec("3,1001").Close)
+        ' exposure rates: the AEL file's, else the defaults
+        Assert.Equal(2.0, tableExposureMargin.Select("Exchange = 'NSE' AND Symbol = 'NIFTY'")(0)("Rate"))
+        Assert.Equal(defaultExposureStock, tableExposureMargin.Select("Exchange = 'NSE' AND Symbol = 'USDINR'")(0)("Rate"))
+        ' previous-day positions from the HARDIK CSV (NCM), the .xlsx (NFO) and the NORTENIX CSV (NCD)
+        Assert.Equal(100L, NetQty("D1", "1,2885"))
+        Assert.Equal(-20L, NetQty("D2", "1,11536"))
+        Assert.Equal(50L, NetQty("D5", "2,35002"))
+        Assert.Equal(-25L, NetQty("D5", "2,35001"))
+        Assert.Equal(2L, NetQty("D4", "3,1001"))
+        Assert.Equal(-240000.0, tableNetPos(ePosTable.ePrev).Rows.Find(New Object() {"D1", 1, 2885})("NetVal"))
+        Assert.Equal(100L, tableNetPos(ePosTable.eNet).Rows.Find(New Object() {"(HO)", 1, 2885})("NetQty"))
+        Assert.True(CType(dealerHash("D1"), clsDealer).Enable)
+        ' the paths are remembered and the window title names the segments
+        Dim paths As String = IO.File.ReadAllText(IO.Path.Combine(globApplicationPath, "BodPaths.txt"))
+        Assert.Contains("2," & CInt(eBODtype.eBackOffice) & "," & DataFile("FO.xlsx"), paths)
+        Assert.EndsWith(" : NCM , NFO , NCD", OnUI(Function() main.Text))
+        Assert.True(doneBODSeg(eSegment.eNFO))
+    End Sub
+
+    <Fact>
+    Public Sub BackOfficeDispatcherPicksTheLayoutAndReportsWhatItCannotPost()
+        RunBOD()
+        Dim file As String = IO.Path.Combine(globApplicationPath, "backoffice.csv")
+        ' the ADROIT cash layout ("EQ" in the third cell); a row whose contract is unknown is reported
+        IO.File.WriteAllLines(file, {"D6,RELIANCE,EQ,7,2500", "D6,NOSUCH,EQ,3,10"})
+        Messages.Clear()
+        OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
+        Assert.Equal(7L, NetQty("D6", "1,2885"))
+        Assert.Contains(Messages, Function(m) m.StartsWith("Cant Add/Update Position") And m.Contains("NOSUCH"))
+        ' a first line that no layout matches posts nothing
+        IO.File.WriteAllLines(file, {"D7,RELIANCE,XX,7,2500"})
+        Messages.Clear()
+        OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
+        Assert.Contains(Messages, Function(m) m.Contains("Column Not Matching"))
+        Assert.Null(dealerHash("D7"))
+    End Sub
+End Class
