@@ -257,11 +257,20 @@ Public Class frmIntraday
                 Else
                     nfo4.Start()
                 End If
+                If nfoInhouse Is Nothing Then
+                    If System.IO.File.Exists(Me.txtContractNFOInhouse.Text) Then
+                        nfoInhouse = New notisNFO(eSegment.eNFO, Me.txtContractNFOInhouse.Text, eLiveFileSource.eINHOUSE_JM)
+                        frmMDI.StatusLableNFO.Visible = True
+                    End If
+                Else
+                    nfoInhouse.Start()
+                End If
             Else
                 If nfo IsNot Nothing Then nfo.Pause()
                 If nfo2 IsNot Nothing Then nfo2.Pause()
                 If nfo3 IsNot Nothing Then nfo3.Pause()
                 If nfo4 IsNot Nothing Then nfo4.Pause()
+                If nfoInhouse IsNot Nothing Then nfoInhouse.Pause()
             End If
             Me.txtContractNFO.BackColor = Me.buttonStartStop.BackColor
             Me.txtContractNFOInhouse.BackColor = Me.buttonStartStop.BackColor
@@ -291,6 +300,13 @@ Public Class frmIntraday
             Me.txtContractBCM.BackColor = Me.buttonStartStop.BackColor
         End If
         If Me.chkBFO.CheckState = CheckState.Checked Then
+            If doneIntraday Then
+                If bfo Is Nothing Then If System.IO.File.Exists(Me.txtContractBFO.Text) Then bfo = New notisNFO(eSegment.eBFO, Me.txtContractBFO.Text, eLiveFileSource.eNOTIS)
+                If bfo IsNot Nothing Then bfo.Start()
+            Else
+                If bfo IsNot Nothing Then bfo.Pause()
+            End If
+            Me.txtContractBFO.BackColor = Me.buttonStartStop.BackColor
         End If
         If Me.chkBCD.CheckState = CheckState.Checked Then
             If doneIntraday Then

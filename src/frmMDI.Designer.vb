@@ -31,6 +31,7 @@ Partial Class frmMDI
         Me.menuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScreenToExchange = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuWindow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuIntraday = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuBOD = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip = New System.Windows.Forms.StatusStrip()
         Me.StatusLabelGneral = New System.Windows.Forms.ToolStripStatusLabel()
@@ -55,7 +56,7 @@ Partial Class frmMDI
         '
         'menuFile
         '
-        Me.menuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuBOD, Me.menuExit})
+        Me.menuFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuBOD, Me.menuIntraday, Me.menuExit})
         Me.menuFile.Name = "menuFile"
         Me.menuFile.Text = "&File"
         '
@@ -94,6 +95,11 @@ Partial Class frmMDI
         '
         Me.menuBOD.Name = "menuBOD"
         Me.menuBOD.Text = "&Begin of Day"
+        '
+        'menuIntraday
+        '
+        Me.menuIntraday.Name = "menuIntraday"
+        Me.menuIntraday.Text = "&Intraday Files"
         '
         'StatusStrip
         '
@@ -171,6 +177,7 @@ Partial Class frmMDI
     Friend WithEvents menuTools As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuScreenToExchange As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuBOD As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuIntraday As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuWindow As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabelGneral As System.Windows.Forms.ToolStripStatusLabel

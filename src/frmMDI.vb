@@ -28,6 +28,19 @@ Public Class frmMDI
                                                                    " NCD:" & feeder.countNCD & " BSE:" & feeder.countBSE))
     End Sub
     ''' <summary>
+    ''' Auto Load of frmIntraday: reloads the span files in use and recalculates the margins of
+    ''' their segments; a tick that finds a calculation running is skipped.
+    ''' </summary>
+    Private Sub timerSpan_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timerSpan.Tick
+        If blnSpanBuzy Then Exit Sub
+        For Each seg As eSegment In {eSegment.eNFO, eSegment.eNCD, eSegment.eBFO, eSegment.eBCD}
+            If doneBODSeg(seg) AndAlso IO.File.Exists(spanfilefullpath(seg)) Then
+                readspan(seg, spanfilefullpath(seg))
+                CalculateMarginfor(seg)
+            End If
+        Next
+    End Sub
+    ''' <summary>
     ''' Opens a screen's default instance as a child of this window and brings it forward.
     ''' </summary>
     Private Sub ShowChild(ByVal f As Form)
@@ -40,6 +53,9 @@ Public Class frmMDI
     End Sub
     Private Sub menuBOD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuBOD.Click
         ShowChild(frmBOD)
+    End Sub
+    Private Sub menuIntraday_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuIntraday.Click
+        ShowChild(frmIntraday)
     End Sub
     Private Sub menuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExit.Click
         Me.Close()

@@ -18,6 +18,8 @@ Module modFeeder
     Public ncd As notisNFO
     Public bcm As notisNFO
     Public bcd As notisNFO
+    Public bfo As notisNFO
+    Public nfoInhouse As notisNFO
 
     Public tableContracts As New DataTable("Contracts")
     Public tableFutures As New DataTable("Futures")

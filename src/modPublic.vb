@@ -273,4 +273,14 @@ Public Module modPublic
         If sellQty > 0 Then d.AddPositionByAvgPrice(tableType, sec, -CLng(sellQty), Math.Abs(sellValue) / sellQty)
         Return 1
     End Function
+    ''' <summary>
+    ''' Runs a step on the main window's thread, where the screens and the main window's default
+    ''' instance live; the live readers, the feed and the portfolios' checks run on threads of
+    ''' their own.
+    ''' </summary>
+    Public Sub OnUIThread(ByVal a As Action)
+        Dim main As Form = Application.OpenForms.OfType(Of frmMDI).FirstOrDefault
+        If main Is Nothing OrElse Not main.IsHandleCreated Then Exit Sub
+        If main.InvokeRequired Then main.BeginInvoke(a) Else a()
+    End Sub
 End Module

@@ -135,12 +135,13 @@ Public Class notisNFO
 
     ''' <summary>
     ''' The watcher filter already limits events to this file name; the name check is a second
-    ''' guard. The watcher raises Changed on a thread-pool thread, not the UI thread.
+    ''' guard. The watcher raises Changed on a thread-pool thread, so the load is handed to the UI
+    ''' thread, where the main window's status strip lives and passes run one at a time.
     ''' </summary>
     Private Sub NOTISfileupdated(ByVal source As Object, ByVal e As System.IO.FileSystemEventArgs)
         Select Case (e.Name)
             Case filename
-                TradeLoad(e.FullPath)
+                OnUIThread(Sub() TradeLoad(e.FullPath))
         End Select
     End Sub
 
@@ -183,11 +184,9 @@ Public Class notisNFO
             tnow = Now
             Dim tspan As TimeSpan = tnow.Subtract(tstart)
             Console.WriteLine("NOTIS Seg=" & segment & " loading took :" & tspan.Hours & ":" & tspan.Minutes & ":" & tspan.Seconds & ":" & tspan.Milliseconds & ":[" & tspan.Ticks & "]")
-            ' Every loader calls AllDealers(False) before posting. The True call is made only when
-            ' at least one dealer took a position this pass.
-            If traded.Count > 0 Then
-                AllDealers(True)
-            End If
+            ' Every loader calls AllDealers(False) before posting, so every pass ends by enabling
+            ' the dealers again, which recalculates them.
+            AllDealers(True)
             tnow = Now
             tspan = tnow.Subtract(tstart)
             Console.WriteLine("NOTIS Seg=" & segment & " mtmcalc took :" & tspan.Hours & ":" & tspan.Minutes & ":" & tspan.Seconds & ":" & tspan.Milliseconds & ":[" & tspan.Ticks & "]")
@@ -1672,9 +1671,8 @@ Public Class notisNFO
                             price = CDbl(arr(19).Trim)
                             tradetime = arr(9).Trim
                             RelationString = arr(29).Trim
-                            client = CLng(arr(22).Trim)
                             dealer = arr(22).Trim
-                            If (client <> "OWN") Then
+                            If (dealer <> "OWN") Then
                             Else
                                 dealer = ""
                             End If

@@ -20,6 +20,9 @@ Public Class BODTests
         Assert.Same(Sec("1,2885"), Sec("1,RELIANCE,EQ"))
         Assert.Equal(50L, Sec("2,35001").LotSize)
         Assert.Equal(1, tableContracts.Select("Segment = 3 AND Symbol = 'USDINR'").Length)
+        Assert.Same(Sec("5,800001"), Sec("5,SENSEX,1517063400"))
+        Assert.Same(Sec("5,800001"), Sec(CInt(eSegment.eBSE_FUT) & ",1"))
+        Assert.Same(Sec("4,500325"), Sec("4,RELIANCE,A"))
         Assert.Equal(35001L, tableFutures.Select("Segment = 2 AND Symbol = 'NIFTY'")(0)("M1"))
         ' closes from the bhavcopies
         Assert.Equal(250050L, Sec("1,RELIANCE,EQ").Close)
@@ -40,7 +43,7 @@ Public Class BODTests
         ' the paths are remembered and the window title names the segments
         Dim paths As String = IO.File.ReadAllText(IO.Path.Combine(globApplicationPath, "BodPaths.txt"))
         Assert.Contains("2," & CInt(eBODtype.eBackOffice) & "," & DataFile("FO.xlsx"), paths)
-        Assert.EndsWith(" : NCM , NFO , NCD", OnUI(Function() main.Text))
+        Assert.EndsWith(" : NCM , NFO , NCD , BCM , BFO , BCD", OnUI(Function() main.Text))
         Assert.True(doneBODSeg(eSegment.eNFO))
     End Sub
 

@@ -79,9 +79,9 @@ Public Module ProgramHost
     End Function
 
     ''' <summary>
-    ''' The day's BOD, run once from the main window's menu with the files in data/: NCM, NFO and
-    ''' NCD contracts, bhavcopies, the AEL file, and back-office files in two CSV layouts and an
-    ''' .xlsx.
+    ''' The day's BOD, run once from the main window's menu with the files in data/: contracts of
+    ''' all six segments, NCM, NFO and NCD bhavcopies, the AEL file, and back-office files in two
+    ''' CSV layouts and an .xlsx.
     ''' </summary>
     Public Sub RunBOD()
         Dim main As frmMDI = Start()
@@ -95,9 +95,9 @@ Public Module ProgramHost
                          .chkNCM.Checked = True
                          .chkNFO.Checked = True
                          .chkNCD.Checked = True
-                         .chkBCM.Checked = False
-                         .chkBFO.Checked = False
-                         .chkBCD.Checked = False
+                         .txtContractBCM.Text = DataFile("SCRIP.TXT")
+                         .txtContractBFO.Text = DataFile("EQD_CO.csv")
+                         .txtContractBCD.Text = DataFile("BFX_CO.csv")
                          .txtContractNCM.Text = DataFile("security.txt")
                          .txtContractNFO.Text = DataFile("contract.txt")
                          .txtContractNCD.Text = DataFile("cd_contract.txt")
@@ -114,4 +114,87 @@ Public Module ProgramHost
                  End Sub)
         End SyncLock
     End Sub
+
+    Private intradayStarted As Boolean
+    Public FeedServer As Process
+    ''' <summary>
+    ''' One live trade file per reader family, in a folder of its own, each starting with one trade.
+    ''' </summary>
+    Public TradeFile As New Dictionary(Of String, String)
+
+    ''' <summary>
+    ''' A line of n fields, "0" but for the given index, value pairs.
+    ''' </summary>
+    Public Function Line(ByVal n As Integer, ByVal sep As String, ByVal ParamArray indexValue() As Object) As String
+        Dim f(n - 1) As String
+        For i As Integer = 0 To n - 1
+            f(i) = "0"
+        Next
+        For i As Integer = 0 To indexValue.Length - 1 Step 2
+            f(indexValue(i)) = CStr(indexValue(i + 1))
+        Next
+        Return String.Join(sep, f)
+    End Function
+    Public Function NCMLine(ByVal tradeNo As Long, ByVal relation As String, ByVal side As Integer, ByVal qty As Long, ByVal price As Double) As String
+        Return Line(27, ",", 0, tradeNo, 2, "RELIANCE", 3, "EQ", 8, relation, 10, side, 11, qty, 12, price, 13, 2, 14, "", 19, "27-Dec-2027 09:15:00", 21, 1)
+    End Function
+    Public Function NFOLine(ByVal tradeNo As Long, ByVal relation As String, ByVal symbol As String, ByVal side As Integer, ByVal qty As Long, ByVal price As Double) As String
+        Return Line(27, ",", 0, tradeNo, 3, symbol, 4, "27-Jan-2028", 5, 0, 6, "XX", 11, relation, 13, side, 14, qty, 15, price, 16, 2, 17, "", _
+                    21, "27-Dec-2027 09:16:00", 23, 1)
+    End Function
+
+    ''' <summary>
+    ''' Starts the feed stand-in, then frmIntraday's Start from the menu with a trade file for the
+    ''' NOTIS CM, FO and CD readers, the in-house FO reader and the BSE CM, FO and CD readers.
+    ''' </summary>
+    Public Sub StartIntraday()
+        RunBOD()
+        Dim main As frmMDI = Start()
+        SyncLock GetType(ProgramHost)
+            If intradayStarted Then Exit Sub
+            intradayStarted = True
+            FeedServer = Process.Start(New ProcessStartInfo("mono", IO.Path.Combine(Application.StartupPath, "FeedServer.exe")) With {
+                .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+            FeedServer.StandardOutput.ReadLine()
+            Dim folder As String = IO.Path.Combine(globApplicationPath, "trades")
+            If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+            IO.Directory.CreateDirectory(folder)
+            Dim lines As New Dictionary(Of String, String) From {
+                {"NCM", NCMLine(1001, "TNCM", 1, 10, 2510.5)},
+                {"NFO", NFOLine(2001, "TNFO", "NIFTY", 1, 50, 20150)},
+                {"NCD", NFOLine(3001, "TNCD", "USDINR", 2, 2, 83.25)},
+                {"INH", Line(34, ",", 5, 1, 6, 4001, 9, "09:17:00", 10, "NSEFO", 12, "NIFTY", 13, "27-Jan-2028", 15, 2, 17, 100, 19, 20160, 20, 0, 22, "OWN", 26, "XX", 29, "TINH")},
+                {"BCM", Line(23, "|", 2, 500325, 3, "RELIANCE", 4, 251000, 5, 4, 8, "09:18:00", 9, "27-Dec-2027", 11, 1, 13, "B", 14, 5001, 15, "D", 17, "A", 21, "TBCM")},
+                {"BFO", Line(45, ",", 0, 6001, 7, "SENSEX", 8, "27-Jan-2028", 9, 0, 10, "", 14, 71000, 15, 3, 17, "TBFO", 33, 1)},
+                {"BCD", Line(45, ",", 0, 7001, 5, "USDINR", 6, "27-Jan-2028", 7, 0, 8, "", 12, 83.3, 14, 2, 19, "TBCD", 32, 0, 33, 7)}}
+            For Each kv In lines
+                TradeFile(kv.Key) = IO.Path.Combine(folder, kv.Key & ".txt")
+                IO.File.WriteAllText(TradeFile(kv.Key), kv.Value & vbCrLf)
+            Next
+            OnUI(Sub()
+                     main.menuIntraday.PerformClick()
+                     With Forms.frmIntraday
+                         .txtContractNCM.Text = TradeFile("NCM")
+                         .txtContractNFO.Text = TradeFile("NFO")
+                         .txtContractNFOInhouse.Text = TradeFile("INH")
+                         .txtContractNCD.Text = TradeFile("NCD")
+                         .txtContractBCM.Text = TradeFile("BCM")
+                         .txtContractBFO.Text = TradeFile("BFO")
+                         .txtContractBCD.Text = TradeFile("BCD")
+                         .buttonStartStop.PerformClick()
+                     End With
+                 End Sub)
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Waits up to ten seconds for a condition the program reaches on its own threads.
+    ''' </summary>
+    Public Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
+        Dim until As Date = Now.AddSeconds(10)
+        While Not condition() And Now < until
+            Thread.Sleep(100)
+        End While
+        Return condition()
+    End Function
 End Module

@@ -8,7 +8,9 @@ Public Class StartTests
                  Dim menus = main.MainMenuStrip.Items.Cast(Of ToolStripMenuItem).Select(Function(m) m.Text.Replace("&", "")).ToList
                  Assert.Equal({"File", "View", "Settings", "Tools", "Window"}, menus)
                  Assert.Same(main.StatusStrip, main.StatusLabelGneral.Owner)
-                 Assert.False(main.StatusLableNCM.Visible Or main.StatusLableNFO.Visible Or main.StatusLableNCD.Visible Or main.StatusLableBCM.Visible)
+                 ' the live readers' labels show once a reader starts
+                 Assert.Equal(ncm IsNot Nothing, main.StatusLableNCM.Visible)
+                 Assert.Equal(nfo IsNot Nothing Or nfoInhouse IsNot Nothing, main.StatusLableNFO.Visible)
                  main.menuScreenToExchange.PerformClick()
                  Assert.Same(main, Forms.frmScreenToExchange.MdiParent)
                  Assert.True(Forms.frmScreenToExchange.Visible)
