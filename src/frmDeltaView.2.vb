@@ -19,6 +19,13 @@ Partial Public Class frmDeltaView
     End Sub
 
     ''' <summary>
+    ''' The auto-refresh timer's tick.
+    ''' </summary>
+    Private Sub Timer_Tick(ByVal sender As Object, ByVal e As EventArgs)
+        AutoRefresh()
+    End Sub
+
+    ''' <summary>
     ''' Restarts the data feed for the dealer selected in comboDealer only, despite the method's
     ''' name.
     ''' </summary>

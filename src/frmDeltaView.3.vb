@@ -127,19 +127,7 @@ Partial Public Class frmDeltaView
         ' CopyToDataTable throws on an empty row array, hence this count check.
         If arrdrsm.Count > 0 Then
             Dim tableNetSummary As DataTable = arrdrsm.CopyToDataTable()
-            Dim listgrp = _
-                From nrow In tableNetSummary _
-                Group nrow By grpby = New With {Key .dealer = nrow.Field(Of String)("Dealer")} Into grp = Group _
-                Select grpby, SumNetQty = grp.Sum(Function(r) CType(r("NetQty"), Long)), _
-                SumNetValue = grp.Sum(Function(r) CType(r("NetValue"), Double)), _
-                SumMtm = grp.Sum(Function(r) CType(r("MTM"), Double)), _
-                SumToday = grp.Sum(Function(r) CType(r("TodayMTM"), Double)), _
-                SumMtmValue = grp.Sum(Function(r) CType(r("MTMValue"), Double)), _
-                SumDelta = grp.Sum(Function(r) CType(r("DeltaN"), Double)), _
-                SumDValue = grp.Sum(Function(r) CType(r("DValue"), Double)), _
-                SumGamma = grp.Sum(Function(r) CType(r("Gamma"), Double)), _
-                SumTheta = grp.Sum(Function(r) CType(r("Theta"), Double)), _
-                SumVega = grp.Sum(Function(r) CType(r("Vega"), Double))
+            Dim listgrp = SumsByDealer(tableNetSummary)
 
             If listgrp.Count > 0 Then
                 ' The button stays disabled while the grid is rebuilt and is re-enabled only after
@@ -217,9 +205,7 @@ Partial Public Class frmDeltaView
                             ' The group margin sums the raw Margin column of every filtered margin
                             ' row, whatever the table type. A single dealer's row instead picks
                             ' current, previous or the difference.
-                            Dim gpMargin = From mrow In tableMarginSummary _
-                          Group mrow By Key = mrow.Field(Of String)("UserName") Into grp = Group _
-                          Select Key, SumMargin = grp.Sum(Function(r) CType(r("Margin"), Double))
+                            Dim gpMargin = MarginsByDealer(tableMarginSummary, Nothing)
                             For Each gptdealer In gpMargin
                                 gpdealerMargin += gptdealer.SumMargin
                             Next
@@ -248,12 +234,12 @@ Partial Public Class frmDeltaView
                     For Each tdealer In listgrp
 
                         ' This filter applies only to dealer rows; the group total above is
-                        ' already added. OUT keeps zero net quantity, LONG keeps more than 0 and
-                        ' SHORT keeps less than 0. Any other non-empty text that is not (ALL)
-                        ' behaves like OUT.
+                        ' already added. OUT keeps outstanding (non-zero) net quantity, LONG keeps
+                        ' more than 0 and SHORT keeps less than 0. Any other non-empty text that
+                        ' is not (ALL), such as ZERO, keeps zero net quantity.
                         If Me.comboQty.Text <> "" And Me.comboQty.Text <> "(ALL)" Then
                             If Me.comboQty.Text = "OUT" Then
-                                If tdealer.SumNetQty <> 0 Then Continue For
+                                If tdealer.SumNetQty = 0 Then Continue For
                             ElseIf Me.comboQty.Text = "LONG" Then
                                 If tdealer.SumNetQty <= 0 Then Continue For
                             ElseIf Me.comboQty.Text = "SHORT" Then
@@ -268,10 +254,7 @@ Partial Public Class frmDeltaView
                         Dim dealerMarginCurr As Double = 0
                         If blnMargin Then
 
-                            Dim MarginList = From mrow In tableMarginSummary _
-                          Where mrow.Field(Of String)("UserName") = tdealer.grpby.dealer _
-                          Group mrow By Key = mrow.Field(Of String)("UserName") Into grp = Group _
-                          Select Key, SumMargin = grp.Sum(Function(r) CType(r("Margin"), Double)), SumMarginPre = grp.Sum(Function(r) CType(r("MarginPre"), Double)), SumMarginCurr = grp.Sum(Function(r) CType(r("MarginCurr"), Double))
+                            Dim MarginList = MarginsByDealer(tableMarginSummary, tdealer.grpby.dealer)
 
                             If MarginList.Count > 0 Then
                                 For Each mlist In MarginList
@@ -385,6 +368,35 @@ Partial Public Class frmDeltaView
         End If
         oLog.Log(eLogCategory.eLogCategoryDeltaViewRefresh, "Out DeltaView")
     End Sub
+    ''' <summary>
+    ''' View's sums per dealer of the net position rows. They stand outside View, whose On Error
+    ''' Resume Next can't share a method with lambdas.
+    ''' </summary>
+    Private Function SumsByDealer(ByVal t As DataTable) As Object
+        Return (From nrow In t _
+                Group nrow By grpby = New With {Key .dealer = nrow.Field(Of String)("Dealer")} Into grp = Group _
+                Select grpby, SumNetQty = grp.Sum(Function(r) CType(r("NetQty"), Long)), _
+                SumNetValue = grp.Sum(Function(r) CType(r("NetVal"), Double)), _
+                SumMtm = grp.Sum(Function(r) CType(r("MTM"), Double)), _
+                SumToday = grp.Sum(Function(r) CType(r("TodayMTM"), Double)), _
+                SumMtmValue = grp.Sum(Function(r) CType(r("MTMVal"), Double)), _
+                SumDelta = grp.Sum(Function(r) CType(r("Delta"), Double)), _
+                SumDValue = grp.Sum(Function(r) CType(r("DValue"), Double)), _
+                SumGamma = grp.Sum(Function(r) CType(r("Gamma"), Double)), _
+                SumTheta = grp.Sum(Function(r) CType(r("Theta"), Double)), _
+                SumVega = grp.Sum(Function(r) CType(r("Vega"), Double))).ToList
+    End Function
+    ''' <summary>
+    ''' View's margin sums per dealer of the margin report rows, for one dealer or, with Nothing,
+    ''' for all.
+    ''' </summary>
+    Private Function MarginsByDealer(ByVal t As DataTable, ByVal dealer As String) As Object
+        Return (From mrow In t _
+                Where dealer Is Nothing OrElse mrow.Field(Of String)("Dealer") = dealer _
+                Group mrow By Key = mrow.Field(Of String)("Dealer") Into grp = Group _
+                Select Key, SumMargin = grp.Sum(Function(r) CType(r("TotalMargin"), Double)), SumMarginPre = grp.Sum(Function(r) CType(r("PrevMargin"), Double)), _
+                SumMarginCurr = grp.Sum(Function(r) CType(r("TotalMargin"), Double))).ToList
+    End Function
     ''' <summary>
     ''' Copies the positions of every dealer that passes the filters into the net position table for
     ''' the current table type.

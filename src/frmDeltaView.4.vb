@@ -151,7 +151,7 @@ Partial Public Class frmDeltaView
     Private Sub frmDeltaView_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Turn the timer off before saving, so no tick runs while the form is closing.
         otimer.Enabled = False
-        RemoveHandler otimer.Tick, AddressOf otimer_Tick
+        RemoveHandler otimer.Tick, AddressOf Timer_Tick
         Dim sv As New clsPostSave
         ' Both settings calls are keyed on the form's Text, as they are on load. The title must
         ' match between save and load for the settings to be found.

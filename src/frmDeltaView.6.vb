@@ -99,8 +99,8 @@ Partial Public Class frmDeltaView
             ' summing.
             Dim qry = From row In tblPortfolio _
                       Group By grpby = New With {Key .symbol = CStr(row.Item("Symbol"))} _
-                      Into SumNetQty = Sum(CLng(Val(row.Item("NetQty")))), SumNetValue = Sum(Val(row.Item("NetValue"))), _
-                          SumToday = Sum(Val(row.Item("TodayMtm"))), SumMtmValue = Sum(Val(row.Item("MTMValue"))), SumMtm = Sum(Val(row.Item("Mtm"))), _
+                      Into SumNetQty = Sum(CLng(Val(row.Item("NetQty")))), SumNetValue = Sum(Val(row.Item("NetVal"))), _
+                          SumToday = Sum(Val(row.Item("TodayMtm"))), SumMtmValue = Sum(Val(row.Item("MTMVal"))), SumMtm = Sum(Val(row.Item("Mtm"))), _
                           SumDelta = Sum(Val(row.Item("Delta"))), SumDValue = Sum(Val(row.Item("DValue"))), SumGamma = Sum(Val(row.Item("Gamma"))), _
                           SumTheta = Sum(Val(row.Item("Theta"))), SumVega = Sum(Val(row.Item("Vega")))
 

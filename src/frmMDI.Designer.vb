@@ -31,6 +31,8 @@ Partial Class frmMDI
         Me.menuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScreenToExchange = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuWindow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuMarginReport = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuDeltaView = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuIntraday = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuBOD = New System.Windows.Forms.ToolStripMenuItem()
         Me.StatusStrip = New System.Windows.Forms.StatusStrip()
@@ -67,6 +69,7 @@ Partial Class frmMDI
         '
         'menuView
         '
+        Me.menuView.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDeltaView, Me.menuMarginReport})
         Me.menuView.Name = "menuView"
         Me.menuView.Text = "&View"
         '
@@ -100,6 +103,16 @@ Partial Class frmMDI
         '
         Me.menuIntraday.Name = "menuIntraday"
         Me.menuIntraday.Text = "&Intraday Files"
+        '
+        'menuDeltaView
+        '
+        Me.menuDeltaView.Name = "menuDeltaView"
+        Me.menuDeltaView.Text = "&Delta Screen"
+        '
+        'menuMarginReport
+        '
+        Me.menuMarginReport.Name = "menuMarginReport"
+        Me.menuMarginReport.Text = "&Margin Report"
         '
         'StatusStrip
         '
@@ -178,6 +191,8 @@ Partial Class frmMDI
     Friend WithEvents menuScreenToExchange As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuBOD As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuIntraday As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuDeltaView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuMarginReport As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuWindow As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabelGneral As System.Windows.Forms.ToolStripStatusLabel

@@ -57,6 +57,12 @@ Public Class frmMDI
     Private Sub menuIntraday_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuIntraday.Click
         ShowChild(frmIntraday)
     End Sub
+    Private Sub menuDeltaView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDeltaView.Click
+        ShowChild(frmDeltaView)
+    End Sub
+    Private Sub menuMarginReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuMarginReport.Click
+        ShowChild(frmMarginReport)
+    End Sub
     Private Sub menuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExit.Click
         Me.Close()
     End Sub

@@ -45,7 +45,7 @@ Module modFeeder
     Public blnAutoLoadSpan As Boolean = False
     Public blnSpanThread As Boolean = False
     Public blnSpanBuzy As Boolean = False
-    Public intervalAutoRefresh As Integer = 10
+    Public intervalAutoRefresh As Integer = 30
     Public intervalAutoLoadSpan As Integer = 60
     Public Const defaultMapid As String = "(HO)"
     Public Const defaultIntRate As Double = 10

@@ -283,4 +283,16 @@ Public Module modPublic
         If main Is Nothing OrElse Not main.IsHandleCreated Then Exit Sub
         If main.InvokeRequired Then main.BeginInvoke(a) Else a()
     End Sub
+    ''' <summary>
+    ''' Copies a grid's visible columns, headers first, to the clipboard as tab-separated lines.
+    ''' </summary>
+    Public Sub dgvCopy(ByVal g As DataGridView)
+        Dim columns = g.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList
+        Dim text As New Text.StringBuilder
+        text.AppendLine(String.Join(vbTab, columns.Select(Function(c) c.HeaderText)))
+        For Each r As DataGridViewRow In g.Rows
+            If Not r.IsNewRow Then text.AppendLine(String.Join(vbTab, columns.Select(Function(c) CStr(r.Cells(c.Index).FormattedValue))))
+        Next
+        Clipboard.SetText(text.ToString)
+    End Sub
 End Module

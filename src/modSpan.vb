@@ -521,7 +521,7 @@ exitloop2:
             Exit Sub
         End If
 
-        SpanExe = "C:\Span4\Bin\spanit.exe"
+        SpanExe = My.Settings.SpanExe
         If File.Exists(SpanExe) = False Then
             MsgBox("SPAN Exe Not Found! at " & SpanExe)
             Exit Sub
@@ -1139,7 +1139,8 @@ exitloop2:
                     ' stops later rows of the same run from adding them again.
                     If InStr(foundrowssymbolarray, mykey) <= 0 Then
                         Dim posfound() As DataRow
-                        posfound = tableNetPos(postbl).Select("Dealer = '" & r.Item("Dealer") & "' AND Segment = " & r.Item("Segment") & " AND Symbol = '" & r.Item("Symbol") & "' AND Expiry > 0 AND Strike <= 0 AND NetQty <> 0", "Expiry")
+                        ' A copy of the legs, so the matching below does not change the positions.
+                        posfound = tableNetPos(postbl).Select("Dealer = '" & r.Item("Dealer") & "' AND Segment = " & r.Item("Segment") & " AND Symbol = '" & r.Item("Symbol") & "' AND Expiry > 0 AND Strike <= 0 AND NetQty <> 0", "Expiry").CopyToDataTable.Select("", "Expiry")
                         Dim m As Integer
                         Dim n As Integer
                         Dim tmpmin As Double
@@ -1222,6 +1223,8 @@ exitloop2:
         For Each myexprow In rowsdealermargin
 
             ExtraMargin = 0
+            ' Each row takes the rates of its own exchange.
+            DefExch = IIf(myexprow.Item("Segment") <= eSegment.eNCD, "NSE", "BSE")
             ' These are default percent rates, and a matching tableExposureMargin row replaces
             ' them. Example: Exposure 200000 at 5 gives ExpMargin 10000.
             If (myexprow.Item("Symbol") = "NIFTY") Or (myexprow.Item("Symbol") = "BANKNIFTY") Or (myexprow.Item("Symbol") = "FINNIFTY") Then

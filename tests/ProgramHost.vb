@@ -80,8 +80,8 @@ Public Module ProgramHost
 
     ''' <summary>
     ''' The day's BOD, run once from the main window's menu with the files in data/: contracts of
-    ''' all six segments, NCM, NFO and NCD bhavcopies, the AEL file, and back-office files in two
-    ''' CSV layouts and an .xlsx.
+    ''' all six segments, NCM, NFO and NCD bhavcopies, the AEL file, the NFO SPAN file (margins
+    ''' by the SPAN calculator's stand-in), and back-office files in two CSV layouts and an .xlsx.
     ''' </summary>
     Public Sub RunBOD()
         Dim main As frmMDI = Start()
@@ -89,6 +89,7 @@ Public Module ProgramHost
             If bodDone Then Exit Sub
             bodDone = True
             IO.File.Delete(IO.Path.Combine(globApplicationPath, "BodPaths.txt"))
+            Global.RMS.My.MySettings.Default.SpanExe = IO.Path.Combine(Application.StartupPath, "SpanIt.exe")
             OnUI(Sub()
                      main.menuBOD.PerformClick()
                      With Forms.frmBOD
@@ -106,6 +107,7 @@ Public Module ProgramHost
                          .txtBhavcopyNCD_FUT.Text = DataFile("cdfobhav.csv")
                          .txtBhavcopyNCD_OPT.Text = DataFile("cdopbhav.csv")
                          .txtAelNFO.Text = DataFile("ael.csv")
+                         .txtSpanNFO.Text = DataFile("nsccl.spn")
                          .txtBackofficeNCM.Text = DataFile("CAP.csv")
                          .txtBackofficeNFO.Text = DataFile("FO.xlsx")
                          .txtBackofficeNCD.Text = DataFile("CDS.csv")

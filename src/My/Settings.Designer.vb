@@ -29,6 +29,21 @@ Namespace My
                 Return CType(Me("FeedServer"), String)
             End Get
         End Property
+
+        ''' <summary>
+        ''' The SPAN calculator that CalculateMarginfor runs.
+        ''' </summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("C:\Span4\Bin\spanit.exe")> _
+        Public Property SpanExe() As String
+            Get
+                Return CType(Me("SpanExe"), String)
+            End Get
+            Set(ByVal value As String)
+                Me("SpanExe") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
