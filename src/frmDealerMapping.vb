@@ -142,6 +142,7 @@ Public Class frmDealerMapping
             ' Nothing happens unless the target differs from the stored one; an unchanged target
             ' shows no message.
             If ckey <> Me.comboToDealer.Text.Trim Then
+                dealerMapHash(Me.comboFromDealer.Text) = Me.comboToDealer.Text.Trim
                 Dim thecus As Object = dealerHash.Item(Me.comboFromDealer.Text)
                 If thecus Is Nothing Then
                 Else

@@ -31,6 +31,7 @@ Partial Class frmMDI
         Me.menuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScreenToExchange = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuWindow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuDealerMapping = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuMarginReport = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuDeltaView = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuIntraday = New System.Windows.Forms.ToolStripMenuItem()
@@ -75,6 +76,7 @@ Partial Class frmMDI
         '
         'menuSettings
         '
+        Me.menuSettings.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDealerMapping})
         Me.menuSettings.Name = "menuSettings"
         Me.menuSettings.Text = "&Settings"
         '
@@ -113,6 +115,11 @@ Partial Class frmMDI
         '
         Me.menuMarginReport.Name = "menuMarginReport"
         Me.menuMarginReport.Text = "&Margin Report"
+        '
+        'menuDealerMapping
+        '
+        Me.menuDealerMapping.Name = "menuDealerMapping"
+        Me.menuDealerMapping.Text = "&Dealer Mapping"
         '
         'StatusStrip
         '
@@ -193,6 +200,7 @@ Partial Class frmMDI
     Friend WithEvents menuIntraday As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuDeltaView As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuMarginReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuDealerMapping As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuWindow As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabelGneral As System.Windows.Forms.ToolStripStatusLabel

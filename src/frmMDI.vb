@@ -4,8 +4,8 @@
 ''' </summary>
 Public Class frmMDI
     ''' <summary>
-    ''' The start-up: the program's folder, segments, tables, mutexes, log, the "(HO)" dealer and
-    ''' the price feed.
+    ''' The start-up: the program's folder, segments, tables, mutexes, log, the "(HO)" dealer, the
+    ''' dealer map and its groups, and the price feed.
     ''' </summary>
     Private Sub frmMDI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         globApplicationPath = Application.StartupPath
@@ -16,6 +16,7 @@ Public Class frmMDI
         Next
         oLog = New clsLog(globApplicationPath & "\Log" & Format(Now, "yyyyMMdd") & ".txt")
         Dim headOffice As New clsDealer(defaultMapid)
+        loadDealers("Dealers.txt")
         feeder = New FeedHandler(Me, My.Settings.FeedServer, feedTCpPort, bcatPort)
         AddHandler feeder.Change, AddressOf feeder_Change
     End Sub
@@ -62,6 +63,9 @@ Public Class frmMDI
     End Sub
     Private Sub menuMarginReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuMarginReport.Click
         ShowChild(frmMarginReport)
+    End Sub
+    Private Sub menuDealerMapping_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDealerMapping.Click
+        ShowChild(frmDealerMapping)
     End Sub
     Private Sub menuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExit.Click
         Me.Close()

@@ -295,4 +295,32 @@ Public Module modPublic
         Next
         Clipboard.SetText(text.ToString)
     End Sub
+    ''' <summary>
+    ''' A bare file name is taken in the program's folder.
+    ''' </summary>
+    Private Function ProgramFile(ByVal file As String) As String
+        If InStr(file, "\") <= 0 Then Return globApplicationPath & "\" & file
+        Return file
+    End Function
+    ''' <summary>
+    ''' Writes the dealer map, one "From,To" line per mapping.
+    ''' </summary>
+    Public Sub saveDealers(ByVal file As String)
+        IO.File.WriteAllLines(ProgramFile(file), dealerMapHash.Cast(Of DictionaryEntry).Select(Function(m) CStr(m.Key & "," & m.Value)).ToArray)
+    End Sub
+    ''' <summary>
+    ''' Reads the dealer map saveDealers wrote, and makes each To dealer a group of itself and
+    ''' its From dealers.
+    ''' </summary>
+    Public Sub loadDealers(ByVal file As String)
+        If Not IO.File.Exists(ProgramFile(file)) Then Exit Sub
+        For Each line As String In IO.File.ReadAllLines(ProgramFile(file))
+            Dim f() As String = Split(line, ",")
+            If f.Length = 2 AndAlso f(0).Trim <> "" AndAlso f(1).Trim <> "" Then dealerMapHash(f(0).Trim) = f(1).Trim
+        Next
+        For Each m As DictionaryEntry In dealerMapHash
+            If hashGroup(m.Value) Is Nothing Then hashGroup(m.Value) = New clsGroup With {.Dealers = New List(Of String) From {m.Value}}
+            CType(hashGroup(m.Value), clsGroup).Dealers.Add(m.Key)
+        Next
+    End Sub
 End Module

@@ -14,6 +14,8 @@ Public Module ProgramHost
     Public Function Start() As frmMDI
         SyncLock GetType(ProgramHost)
             If uiThread Is Nothing Then
+                ' yesterday's dealer map: G1A and G1B trade for G1, MAPFROM for MAPTO
+                IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "Dealers.txt"), {"G1A,G1", "G1B,G1", "MAPFROM,MAPTO"})
                 uiThread = New Thread(Sub() Global.RMS.My.MyProject.Application.Run(New String() {}))
                 uiThread.SetApartmentState(ApartmentState.STA)
                 uiThread.IsBackground = True

@@ -1,0 +1,124 @@
+<Collection("Program")>
+Public Class DeltaViewTests
+    Private Shared ReadOnly nonPublic As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>
+    ''' Opens the delta screen from the menu and picks the filters top down; "" keeps the
+    ''' cascade's own choice.
+    ''' </summary>
+    Private Function OpenDelta(ByVal exchange As String, ByVal segment As String, ByVal symbol As String, ByVal group As String, ByVal dealer As String) As frmDeltaView
+        ' a screen left open by an earlier step starts afresh
+        If Forms.frmDeltaView.Visible Then Forms.frmDeltaView.Close()
+        Dim f As frmDeltaView = Forms.frmDeltaView
+        ProgramHost.Start().menuDeltaView.PerformClick()
+        For Each pick In {New With {.Combo = f.comboExchange, .Item = exchange}, New With {.Combo = f.comboSegment, .Item = segment},
+                          New With {.Combo = f.comboFO, .Item = "(ALL)"}, New With {.Combo = f.comboSymbol, .Item = symbol},
+                          New With {.Combo = f.comboGroup, .Item = group}, New With {.Combo = f.comboDealer, .Item = dealer}}
+            If pick.Item <> "" Then pick.Combo.SelectedItem = pick.Item
+        Next
+        f.buttonView.PerformClick()
+        Return f
+    End Function
+    Private Function DealerRow(ByVal f As frmDeltaView, ByVal dealer As String) As DataGridViewRow
+        Return f.dgvDealers.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) r.Cells("Dealer").Value = dealer)
+    End Function
+
+    <Fact>
+    Public Sub FilterCascadeNarrowsTheDealerGridAndSumsPerDealer()
+        RunBOD()
+        Dim dv1 As New clsDealer("DV1"), dv2 As New clsDealer("DV2")
+        dv1.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35001"), 10, 20000)
+        dv1.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35002"), 20, 300)
+        dv2.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35001"), -5, 20100)
+        dv2.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,2885"), 3, 2500)
+        OnUI(Sub()
+                 Dim f As frmDeltaView = OpenDelta("NSE", "FO", "NIFTY", "", "(ALL)")
+                 Assert.Equal(30L, CLng(DealerRow(f, "DV1").Cells("NetQty").Value))
+                 Assert.Equal(Math.Round(-10 * 20000 - 20 * 300.0, 0), CDbl(DealerRow(f, "DV1").Cells("NetVal").Value))
+                 Assert.Equal(-5L, CLng(DealerRow(f, "DV2").Cells("NetQty").Value))
+                 ' D1 holds only RELIANCE cash
+                 Assert.Null(DealerRow(f, "D1"))
+                 ' one dealer
+                 f.comboDealer.SelectedItem = "DV2"
+                 Assert.Equal({"DV2"}, f.dgvDealers.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Dealer").Value)))
+                 ' Copy puts the dealer grid on the clipboard
+                 f.menuDealerCopy.PerformClick()
+                 Assert.StartsWith("Dealer" & vbTab & "Margin" & vbTab & "Peak", Clipboard.GetText)
+                 Assert.Contains(vbLf & "DV2" & vbTab, Clipboard.GetText)
+                 f.Close()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QuantityFilterOutKeepsOutstandingDealersAndZeroFlatOnes()
+        RunBOD()
+        Dim flat As New clsDealer("DVFLAT"), open As New clsDealer("DVOPEN")
+        flat.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 5, 3400)
+        flat.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), -5, 3410)
+        open.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 5, 3400)
+        OnUI(Sub()
+                 Dim f As frmDeltaView = OpenDelta("NSE", "CM", "TCS", "", "(ALL)")
+                 f.comboQty.SelectedItem = "OUT"
+                 Assert.NotNull(DealerRow(f, "DVOPEN"))
+                 Assert.Null(DealerRow(f, "DVFLAT"))
+                 f.comboQty.SelectedItem = "ZERO"
+                 Assert.Null(DealerRow(f, "DVOPEN"))
+                 Assert.NotNull(DealerRow(f, "DVFLAT"))
+                 f.Close()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GroupOfTheDealerMapGetsATotalRow()
+        RunBOD()
+        Dim g1 As New clsDealer("G1"), g1a As New clsDealer("G1A")
+        g1.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35003"), 4, 2600)
+        g1a.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35003"), 6, 2610)
+        Assert.Equal({"G1", "G1A", "G1B"}, CType(hashGroup("G1"), clsGroup).Dealers)
+        OnUI(Sub()
+                 Dim f As frmDeltaView = OpenDelta("NSE", "FO", "RELIANCE", "G1", "(ALL)")
+                 Assert.Equal("G1", f.dgvDealers.Rows(0).Cells("Dealer").Value)
+                 Assert.Equal(10L, CLng(f.dgvDealers.Rows(0).Cells("NetQty").Value))
+                 Assert.Equal(3, f.dgvDealers.Rows.Count)
+                 f.Close()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DrillDownToPortfolioAndPositionOpensTheTradeTrail()
+        StartIntraday()
+        OnUI(Sub()
+                 Dim f As frmDeltaView = OpenDelta("NSE", "FO", "NIFTY", "", "TNFO")
+                 f.comboTable.SelectedItem = "Today"
+                 Dim key = GetType(Control).GetMethod("OnKeyDown", nonPublic)
+                 f.dgvDealers.CurrentCell = f.dgvDealers.Rows(0).Cells(0)
+                 key.Invoke(f.dgvDealers, {New KeyEventArgs(Keys.Add)})
+                 Assert.Equal("NIFTY", f.dgvPortfolio.Rows(0).Cells("Symbol").Value)
+                 f.dgvPortfolio.CurrentCell = f.dgvPortfolio.Rows(0).Cells(0)
+                 key.Invoke(f.dgvPortfolio, {New KeyEventArgs(Keys.Add)})
+                 Assert.Equal(50L, CLng(f.dgvPosition.Rows(0).Cells("NetQty").Value))
+                 ' a double-click on the position shows the trades behind it
+                 GetType(Control).GetMethod("OnDoubleClick", nonPublic).Invoke(f.dgvPosition, {EventArgs.Empty})
+                 With Forms.frmTradeTrail
+                     Assert.Same(f.MdiParent, .MdiParent)
+                     Assert.Equal({2001L}, .DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CLng(r.Cells("TradeNo").Value)))
+                     .Close()
+                 End With
+                 f.Close()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoRefreshRunsView()
+        RunBOD()
+        OnUI(Sub()
+                 Dim f As frmDeltaView = OpenDelta("NSE", "FO", "NIFTY", "", "(ALL)")
+                 Dim later As New clsDealer("DVLATE")
+                 later.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35001"), 1, 20000)
+                 Assert.Null(DealerRow(f, "DVLATE"))
+                 GetType(frmDeltaView).GetMethod("Timer_Tick", nonPublic).Invoke(f, {Nothing, EventArgs.Empty})
+                 Assert.NotNull(DealerRow(f, "DVLATE"))
+                 f.Close()
+             End Sub)
+    End Sub
+End Class
