@@ -31,6 +31,8 @@ Partial Class frmMDI
         Me.menuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScreenToExchange = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuWindow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuAlerts = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuLimits = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuDealerMapping = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuMarginReport = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuDeltaView = New System.Windows.Forms.ToolStripMenuItem()
@@ -70,13 +72,13 @@ Partial Class frmMDI
         '
         'menuView
         '
-        Me.menuView.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDeltaView, Me.menuMarginReport})
+        Me.menuView.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDeltaView, Me.menuMarginReport, Me.menuAlerts})
         Me.menuView.Name = "menuView"
         Me.menuView.Text = "&View"
         '
         'menuSettings
         '
-        Me.menuSettings.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDealerMapping})
+        Me.menuSettings.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDealerMapping, Me.menuLimits})
         Me.menuSettings.Name = "menuSettings"
         Me.menuSettings.Text = "&Settings"
         '
@@ -120,6 +122,16 @@ Partial Class frmMDI
         '
         Me.menuDealerMapping.Name = "menuDealerMapping"
         Me.menuDealerMapping.Text = "&Dealer Mapping"
+        '
+        'menuLimits
+        '
+        Me.menuLimits.Name = "menuLimits"
+        Me.menuLimits.Text = "&Limits"
+        '
+        'menuAlerts
+        '
+        Me.menuAlerts.Name = "menuAlerts"
+        Me.menuAlerts.Text = "&Alerts"
         '
         'StatusStrip
         '
@@ -201,6 +213,8 @@ Partial Class frmMDI
     Friend WithEvents menuDeltaView As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuMarginReport As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuDealerMapping As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuLimits As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuAlerts As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuWindow As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabelGneral As System.Windows.Forms.ToolStripStatusLabel

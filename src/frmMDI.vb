@@ -5,7 +5,7 @@
 Public Class frmMDI
     ''' <summary>
     ''' The start-up: the program's folder, segments, tables, mutexes, log, the "(HO)" dealer, the
-    ''' dealer map and its groups, and the price feed.
+    ''' dealer map and its groups, the limits, and the price feed.
     ''' </summary>
     Private Sub frmMDI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         globApplicationPath = Application.StartupPath
@@ -17,6 +17,7 @@ Public Class frmMDI
         oLog = New clsLog(globApplicationPath & "\Log" & Format(Now, "yyyyMMdd") & ".txt")
         Dim headOffice As New clsDealer(defaultMapid)
         loadDealers("Dealers.txt")
+        loadRMSFile("RMS.txt")
         feeder = New FeedHandler(Me, My.Settings.FeedServer, feedTCpPort, bcatPort)
         AddHandler feeder.Change, AddressOf feeder_Change
     End Sub
@@ -66,6 +67,12 @@ Public Class frmMDI
     End Sub
     Private Sub menuDealerMapping_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuDealerMapping.Click
         ShowChild(frmDealerMapping)
+    End Sub
+    Private Sub menuLimits_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuLimits.Click
+        ShowChild(frmRMSSettings)
+    End Sub
+    Private Sub menuAlerts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuAlerts.Click
+        ShowChild(frmAlerts)
     End Sub
     Private Sub menuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExit.Click
         Me.Close()

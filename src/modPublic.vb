@@ -208,7 +208,8 @@ Public Module modPublic
     End Function
     ''' <summary>
     ''' Checks a net portfolio against each checked limit of its rule. A breach is reported once,
-    ''' until the figure is back within its limit, as a line of Alerts.txt.
+    ''' until the figure is back within its limit: a line of Alerts.txt, and a row of the alerts
+    ''' list when it is open.
     ''' </summary>
     Public Sub checkRMSGlobal(ByVal p As clsPortfolio)
         Dim r As clsRMSSettings = p.RMS
@@ -236,6 +237,11 @@ Public Module modPublic
             IO.File.AppendAllText(globApplicationPath & "\Alerts.txt", time & "," & p.RMS.id & "," & p.RMS.symbol & "," & p.id & "," & p.Symbol & "," & type & "," & _
                                   Math.Round(used, 4) & "," & Math.Round(limit, 4) & vbCrLf)
         End SyncLock
+        OnUIThread(Sub()
+                       For Each f As frmAlerts In Application.OpenForms.OfType(Of frmAlerts).ToList
+                           f.Alert(p.RMS.id, p.RMS.symbol, type, p.id, p.Symbol, used, limit, time)
+                       Next
+                   End Sub)
     End Sub
 
     ''' <summary>
@@ -321,6 +327,82 @@ Public Module modPublic
         For Each m As DictionaryEntry In dealerMapHash
             If hashGroup(m.Value) Is Nothing Then hashGroup(m.Value) = New clsGroup With {.Dealers = New List(Of String) From {m.Value}}
             CType(hashGroup(m.Value), clsGroup).Dealers.Add(m.Key)
+        Next
+    End Sub
+    ''' <summary>
+    ''' A rule's limits under their tableRMS names: MTM is held as its short value, Exposure and
+    ''' Margin as their long ones, the others as both.
+    ''' </summary>
+    Private Function RMSLimits(ByVal r As clsRMSSettings) As Dictionary(Of String, clsRMSValue)
+        Return New Dictionary(Of String, clsRMSValue) From {{"MTM", r.MTM}, {"Exposure", r.Exposure}, {"Margin", r.Margin}, {"Equity", r.Stock}, _
+            {"Future", r.Future}, {"Strike", r.Strike}, {"DN", r.DN}, {"Gamma", r.Gamma}, {"Theta", r.Theta}, {"Vega", r.Vega}, {"Rho", r.Rho}}
+    End Function
+    ''' <summary>
+    ''' Adds the tableRMS row of a rule.
+    ''' </summary>
+    Public Sub addRowFromClsRMS(ByVal r As clsRMSSettings)
+        Dim row As DataRow = tableRMS.NewRow
+        row("Dealer") = r.id
+        row("Symbol") = r.symbol
+        For Each l In RMSLimits(r)
+            row(l.Key & "Check") = l.Value.Check
+            Select Case l.Key
+                Case "MTM"
+                    row(l.Key) = l.Value.Shortvalue
+                Case "Exposure", "Margin"
+                    row(l.Key) = l.Value.LongValue
+                Case Else
+                    row(l.Key & "Long") = l.Value.LongValue
+                    row(l.Key & "Short") = l.Value.Shortvalue
+            End Select
+        Next
+        row("SymbolCheck") = r.Allowed.Check
+        row("SymbolAllow") = r.Allowed.Allowed
+        row("SymbolBlock") = r.Allowed.Blocked
+        tableRMS.Rows.Add(row)
+    End Sub
+    ''' <summary>
+    ''' Writes the rules of tableRMS, deleted rows left out, under a header line of column names.
+    ''' </summary>
+    Public Sub saveRMSFile(ByVal file As String)
+        Dim lines As New List(Of String) From {String.Join(",", tableRMS.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))}
+        For Each row As DataRow In tableRMS.Select()
+            lines.Add(String.Join(",", row.ItemArray.Select(Function(v) CStr(v))))
+        Next
+        IO.File.WriteAllLines(ProgramFile(file), lines.ToArray)
+    End Sub
+    ''' <summary>
+    ''' Reads the rules saveRMSFile wrote into tableRMS and into their clsRMSSettings.
+    ''' </summary>
+    Public Sub loadRMSFile(ByVal file As String)
+        If Not IO.File.Exists(ProgramFile(file)) Then Exit Sub
+        Dim lines() As String = IO.File.ReadAllLines(ProgramFile(file))
+        If lines.Length = 0 Then Exit Sub
+        Dim header() As String = Split(lines(0), ",")
+        For i As Integer = 1 To lines.Length - 1
+            Dim f() As String = Split(lines(i), ",")
+            If f.Length <> header.Length Then Continue For
+            Dim row As DataRow = tableRMS.NewRow
+            For c As Integer = 0 To header.Length - 1
+                If tableRMS.Columns.Contains(header(c)) Then row(header(c)) = Convert.ChangeType(f(c), tableRMS.Columns(header(c)).DataType)
+            Next
+            tableRMS.Rows.Add(row)
+            Dim r As New clsRMSSettings(row("Dealer"), row("Symbol"))
+            For Each l In RMSLimits(r)
+                l.Value.Check = row(l.Key & "Check")
+                Select Case l.Key
+                    Case "MTM"
+                        l.Value.Shortvalue = row(l.Key)
+                    Case "Exposure", "Margin"
+                        l.Value.LongValue = row(l.Key)
+                    Case Else
+                        l.Value.LongValue = row(l.Key & "Long")
+                        l.Value.Shortvalue = row(l.Key & "Short")
+                End Select
+            Next
+            r.Allowed.Check = row("SymbolCheck")
+            r.Allowed.Allowed = row("SymbolAllow")
+            r.Allowed.Blocked = row("SymbolBlock")
         Next
     End Sub
 End Module

@@ -16,6 +16,14 @@ Public Module ProgramHost
             If uiThread Is Nothing Then
                 ' yesterday's dealer map: G1A and G1B trade for G1, MAPFROM for MAPTO
                 IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "Dealers.txt"), {"G1A,G1", "G1B,G1", "MAPFROM,MAPTO"})
+                ' yesterday's limits: RULEDLR's NIFTY MTM at -1000; no alerts yet
+                Dim limits As String = "Dealer,Symbol,MTMCheck,MTM,ExposureCheck,Exposure,MarginCheck,Margin"
+                For Each limit As String In {"Equity", "Future", "Strike", "DN", "Gamma", "Theta", "Vega", "Rho"}
+                    limits &= "," & limit & "Check," & limit & "Long," & limit & "Short"
+                Next
+                IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "RMS.txt"),
+                                      {limits & ",SymbolCheck,SymbolAllow,SymbolBlock", "RULEDLR,NIFTY,True,-1000" & String.Concat(Enumerable.Repeat(",False,0", 2)) & String.Concat(Enumerable.Repeat(",False,0,0", 8)) & ",False,,"})
+                IO.File.Delete(IO.Path.Combine(Application.StartupPath, "Alerts.txt"))
                 uiThread = New Thread(Sub() Global.RMS.My.MyProject.Application.Run(New String() {}))
                 uiThread.SetApartmentState(ApartmentState.STA)
                 uiThread.IsBackground = True

@@ -1,0 +1,83 @@
+<Collection("Program")>
+Public Class LimitTests
+    Private Function RMSLines() As String()
+        Return IO.File.ReadAllLines(IO.Path.Combine(globApplicationPath, "RMS.txt"))
+    End Function
+
+    <Fact>
+    Public Sub RulesAddedEditedAndDeletedOnTheScreensAreSavedAndReadBackAtStart()
+        Dim main As frmMDI = ProgramHost.Start()
+        ' the rule of RMS.txt, read at start
+        Dim rule As clsRMSSettings = rmsHash("RULEDLR,NIFTY")
+        Assert.True(rule.MTM.Check)
+        Assert.Equal(-1000.0, rule.MTM.Shortvalue)
+        Assert.Equal(1, tableRMS.Select("Dealer = 'RULEDLR' AND Symbol = 'NIFTY'").Length)
+        OnUI(Sub()
+                 main.menuLimits.PerformClick()
+                 Forms.frmRMSSettings.comboDealer.Text = "RD2"
+                 Forms.frmRMSSettings.comboSymbol.Text = "TCS"
+                 Forms.frmRMSSettings.buttonAdd.PerformClick()
+                 With Forms.frmRMSAdd
+                     Assert.Same(main, .MdiParent)
+                     .chkMTM.Checked = True
+                     .numMTMShort.Value = -500
+                     .buttonAdd.PerformClick()
+                 End With
+             End Sub)
+        Assert.Contains(RMSLines, Function(l) l.StartsWith("RD2,TCS,True,-500,"))
+        Assert.Equal(-500.0, CType(rmsHash("RD2,TCS"), clsRMSSettings).MTM.Shortvalue)
+        OnUI(Sub()
+                 Forms.frmRMSSettings.buttonEdit.PerformClick()
+                 With Forms.frmRMSAdd
+                     Assert.Equal(-500D, .numMTMShort.Value)
+                     .numMTMShort.Value = -700
+                     .buttonEdit.PerformClick()
+                 End With
+             End Sub)
+        Assert.Contains(RMSLines, Function(l) l.StartsWith("RD2,TCS,True,-700,"))
+        Assert.Equal(-700.0, CType(rmsHash("RD2,TCS"), clsRMSSettings).MTM.Shortvalue)
+        OnUI(Sub()
+                 Forms.frmRMSAdd.buttonDelete.PerformClick()
+                 Forms.frmRMSAdd.Close()
+                 Forms.frmRMSSettings.Close()
+             End Sub)
+        Assert.DoesNotContain(RMSLines, Function(l) l.StartsWith("RD2,TCS,"))
+        Assert.Contains(RMSLines, Function(l) l.StartsWith("RULEDLR,NIFTY,True,-1000,"))
+        Assert.Null(rmsHash("RD2,TCS"))
+    End Sub
+
+    <Fact>
+    Public Sub PositionPastALimitRaisesOneAlertShownAndWrittenAndTheListFilters()
+        Dim main As frmMDI = ProgramHost.Start()
+        RunBOD()
+        Dim rule As New clsRMSSettings("AL1", "TCS")
+        rule.Stock.Check = True
+        rule.Stock.LongValue = 10
+        OnUI(Sub() main.menuAlerts.PerformClick())
+        Dim d As New clsDealer("AL1")
+        Dim alerts = Function() IO.File.ReadAllLines(IO.Path.Combine(globApplicationPath, "Alerts.txt")).Where(Function(l) l.Contains(",AL1,TCS,Stock Long,")).ToList
+        d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 5, 3400)
+        Assert.False(IO.File.Exists(IO.Path.Combine(globApplicationPath, "Alerts.txt")) AndAlso alerts().Any)
+        d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 10, 3400)
+        d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 1, 3400)
+        Assert.Single(alerts())
+        Assert.EndsWith(",AL1,TCS,AL1,TCS,Stock Long,15,10", alerts()(0))
+        Dim shown = Function() OnUI(Function() Forms.frmAlerts.DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Cells("Dealer").Value = "AL1"))
+        Assert.True(WaitFor(Function() shown() = 1))
+        ' another dealer's breach, then the list filtered by dealer
+        Dim rule2 As New clsRMSSettings("AL2", "TCS")
+        rule2.Stock.Check = True
+        rule2.Stock.Shortvalue = -1
+        CType(New clsDealer("AL2"), clsDealer).AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), -3, 3400)
+        OnUI(Sub()
+                 With Forms.frmAlerts
+                     .buttonView.PerformClick()
+                     Assert.Equal(1, .DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Cells("Dealer").Value = "AL2"))
+                     .comboDealer.Text = "AL1"
+                     .buttonView.PerformClick()
+                     Assert.Equal({"AL1"}, .DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Dealer").Value)).Distinct)
+                     .Close()
+                 End With
+             End Sub)
+    End Sub
+End Class
