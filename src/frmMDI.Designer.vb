@@ -31,6 +31,9 @@ Partial Class frmMDI
         Me.menuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScreenToExchange = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuWindow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuTestLiveMargin = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuSimulation = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuScenarios = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuAlerts = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuLimits = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuDealerMapping = New System.Windows.Forms.ToolStripMenuItem()
@@ -78,13 +81,13 @@ Partial Class frmMDI
         '
         'menuSettings
         '
-        Me.menuSettings.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDealerMapping, Me.menuLimits})
+        Me.menuSettings.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDealerMapping, Me.menuLimits, Me.menuScenarios})
         Me.menuSettings.Name = "menuSettings"
         Me.menuSettings.Text = "&Settings"
         '
         'menuTools
         '
-        Me.menuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuScreenToExchange})
+        Me.menuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuScreenToExchange, Me.menuSimulation, Me.menuTestLiveMargin})
         Me.menuTools.Name = "menuTools"
         Me.menuTools.Text = "&Tools"
         '
@@ -132,6 +135,21 @@ Partial Class frmMDI
         '
         Me.menuAlerts.Name = "menuAlerts"
         Me.menuAlerts.Text = "&Alerts"
+        '
+        'menuScenarios
+        '
+        Me.menuScenarios.Name = "menuScenarios"
+        Me.menuScenarios.Text = "&Scenarios"
+        '
+        'menuSimulation
+        '
+        Me.menuSimulation.Name = "menuSimulation"
+        Me.menuSimulation.Text = "&Simulation"
+        '
+        'menuTestLiveMargin
+        '
+        Me.menuTestLiveMargin.Name = "menuTestLiveMargin"
+        Me.menuTestLiveMargin.Text = "&Test Live Margin"
         '
         'StatusStrip
         '
@@ -215,6 +233,9 @@ Partial Class frmMDI
     Friend WithEvents menuDealerMapping As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuLimits As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuAlerts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuScenarios As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuSimulation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuTestLiveMargin As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuWindow As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabelGneral As System.Windows.Forms.ToolStripStatusLabel

@@ -5,7 +5,7 @@
 Public Class frmMDI
     ''' <summary>
     ''' The start-up: the program's folder, segments, tables, mutexes, log, the "(HO)" dealer, the
-    ''' dealer map and its groups, the limits, and the price feed.
+    ''' dealer map and its groups, the limits, the scenarios, and the price feed.
     ''' </summary>
     Private Sub frmMDI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         globApplicationPath = Application.StartupPath
@@ -18,6 +18,7 @@ Public Class frmMDI
         Dim headOffice As New clsDealer(defaultMapid)
         loadDealers("Dealers.txt")
         loadRMSFile("RMS.txt")
+        frmSimScenerio.LoadScenarioSetting()
         feeder = New FeedHandler(Me, My.Settings.FeedServer, feedTCpPort, bcatPort)
         AddHandler feeder.Change, AddressOf feeder_Change
     End Sub
@@ -73,6 +74,15 @@ Public Class frmMDI
     End Sub
     Private Sub menuAlerts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuAlerts.Click
         ShowChild(frmAlerts)
+    End Sub
+    Private Sub menuScenarios_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuScenarios.Click
+        ShowChild(frmSimScenerio)
+    End Sub
+    Private Sub menuSimulation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuSimulation.Click
+        ShowChild(frmSimulation)
+    End Sub
+    Private Sub menuTestLiveMargin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuTestLiveMargin.Click
+        ShowChild(frmTestLiveMargin)
     End Sub
     Private Sub menuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExit.Click
         Me.Close()

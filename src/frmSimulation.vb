@@ -26,9 +26,8 @@ Public Class frmSimulation
         Dim clsPostSaveSimul As New clsPostSave
         clsPostSaveSimul.Load(Me)
 
-        Dim tempstr As String = frmDeltaView.Text
-        tempstr = "Delta Screen"
-        ' Font and colours are read under the "Delta Screen" key.
+        Dim tempstr As String = Me.Text
+        ' Font and colours are read under the form's own title, the key FormClosing saves them under.
         clsPostSaveSimul.LoadFontColorMy(tempstr, DataGridView1)
         Dim tempcolor As Color()
         tempcolor = clsPostSaveSimul.GetUpDownColorsMy(tempstr)

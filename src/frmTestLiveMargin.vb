@@ -31,6 +31,7 @@ Public Class frmTestLiveMargin
             .Columns.Add("PBV", GetType(Double))
             .Columns.Add("PSQ", GetType(Double))
             .Columns.Add("PSV", GetType(Double))
+            .Columns.Add("PQ", GetType(Double))
             .Columns.Add("PD", GetType(Double))
             .Columns.Add("N1", GetType(Double))
             .Columns.Add("N2", GetType(Double))
@@ -188,6 +189,27 @@ Public Class frmTestLiveMargin
             sec1 = CType(o, security)
             AddRow(sec1)
             NewOrder(sec1)
+        End If
+    End Sub
+
+    Private Sub butModify_Click(sender As Object, e As EventArgs) Handles butModify.Click
+        Dim secCode As String = "2," & lblToken.Text
+        Dim o As Object = secHash.Item(secCode)
+        If o Is Nothing = False Then
+            Dim sec1 As security
+            sec1 = CType(o, security)
+            AddRow(sec1)
+            ModifyOrder(sec1)
+        End If
+    End Sub
+    Private Sub butCancel_Click(sender As Object, e As EventArgs) Handles butCancel.Click
+        Dim secCode As String = "2," & lblToken.Text
+        Dim o As Object = secHash.Item(secCode)
+        If o Is Nothing = False Then
+            Dim sec1 As security
+            sec1 = CType(o, security)
+            AddRow(sec1)
+            CancelOrder(sec1)
         End If
     End Sub
 

@@ -267,6 +267,8 @@ Public Module modPublic
             Return 0
         End If
         Dim sec As security = o
+        ' Like a traded contract, a carried one follows the feed from now on.
+        If Not sec.isSubscribed Then sec.Subscribe()
         Dim id As String = dealer
         If dealerMapHash(dealer) IsNot Nothing Then id = dealerMapHash(dealer)
         Dim d As clsDealer = dealerHash(id)

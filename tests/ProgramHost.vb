@@ -24,6 +24,7 @@ Public Module ProgramHost
                 IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "RMS.txt"),
                                       {limits & ",SymbolCheck,SymbolAllow,SymbolBlock", "RULEDLR,NIFTY,True,-1000" & String.Concat(Enumerable.Repeat(",False,0", 2)) & String.Concat(Enumerable.Repeat(",False,0,0", 8)) & ",False,,"})
                 IO.File.Delete(IO.Path.Combine(Application.StartupPath, "Alerts.txt"))
+                IO.File.WriteAllText(IO.Path.Combine(Application.StartupPath, "SCENARIO.txt"), "2,-2,4,-4" & vbCrLf)
                 uiThread = New Thread(Sub() Global.RMS.My.MyProject.Application.Run(New String() {}))
                 uiThread.SetApartmentState(ApartmentState.STA)
                 uiThread.IsBackground = True
