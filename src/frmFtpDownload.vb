@@ -21,10 +21,11 @@ Public Class frmFtpDownload
         ' extraction never runs.
         wc.DownloadFile(strFtpUrl, strFtpFile)
 
+        ' The downloaded file is extracted beside it.
         If File.Exists(strFtpFile) Then
             Dim objShell As New Shell32.ShellClass
-            Dim objFolder As Shell32.Folder = objShell.NameSpace("I:\vs2008 projects\WatchFolder\WatchFolder\bin\Debug\contract.gz")
-            Dim objFolderTo As Shell32.Folder = objShell.NameSpace("I:\vs2008 projects\WatchFolder\WatchFolder\bin\Debug\unzip")
+            Dim objFolder As Shell32.Folder = objShell.NameSpace(Path.GetFullPath(strFtpFile))
+            Dim objFolderTo As Shell32.Folder = objShell.NameSpace(Path.GetDirectoryName(Path.GetFullPath(strFtpFile)))
             ' Retrieve Items collection
             Dim colItems As Shell32.FolderItems = objFolder.Items()
             ' Copy all items

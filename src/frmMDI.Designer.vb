@@ -31,6 +31,12 @@ Partial Class frmMDI
         Me.menuTools = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScreenToExchange = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuWindow = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuFtpDownload = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuStockWatch = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuSpreadCharges = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuExpiry = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuFutures = New System.Windows.Forms.ToolStripMenuItem()
+        Me.menuContracts = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuTestLiveMargin = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuSimulation = New System.Windows.Forms.ToolStripMenuItem()
         Me.menuScenarios = New System.Windows.Forms.ToolStripMenuItem()
@@ -75,7 +81,7 @@ Partial Class frmMDI
         '
         'menuView
         '
-        Me.menuView.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDeltaView, Me.menuMarginReport, Me.menuAlerts})
+        Me.menuView.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuDeltaView, Me.menuMarginReport, Me.menuAlerts, Me.menuContracts, Me.menuFutures, Me.menuExpiry, Me.menuSpreadCharges, Me.menuStockWatch})
         Me.menuView.Name = "menuView"
         Me.menuView.Text = "&View"
         '
@@ -87,7 +93,7 @@ Partial Class frmMDI
         '
         'menuTools
         '
-        Me.menuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuScreenToExchange, Me.menuSimulation, Me.menuTestLiveMargin})
+        Me.menuTools.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.menuScreenToExchange, Me.menuSimulation, Me.menuTestLiveMargin, Me.menuFtpDownload})
         Me.menuTools.Name = "menuTools"
         Me.menuTools.Text = "&Tools"
         '
@@ -150,6 +156,36 @@ Partial Class frmMDI
         '
         Me.menuTestLiveMargin.Name = "menuTestLiveMargin"
         Me.menuTestLiveMargin.Text = "&Test Live Margin"
+        '
+        'menuContracts
+        '
+        Me.menuContracts.Name = "menuContracts"
+        Me.menuContracts.Text = "&Contracts"
+        '
+        'menuFutures
+        '
+        Me.menuFutures.Name = "menuFutures"
+        Me.menuFutures.Text = "&Futures"
+        '
+        'menuExpiry
+        '
+        Me.menuExpiry.Name = "menuExpiry"
+        Me.menuExpiry.Text = "&Expiry"
+        '
+        'menuSpreadCharges
+        '
+        Me.menuSpreadCharges.Name = "menuSpreadCharges"
+        Me.menuSpreadCharges.Text = "S&pread Charges"
+        '
+        'menuStockWatch
+        '
+        Me.menuStockWatch.Name = "menuStockWatch"
+        Me.menuStockWatch.Text = "S&tock Watch"
+        '
+        'menuFtpDownload
+        '
+        Me.menuFtpDownload.Name = "menuFtpDownload"
+        Me.menuFtpDownload.Text = "&FTP Download"
         '
         'StatusStrip
         '
@@ -236,6 +272,12 @@ Partial Class frmMDI
     Friend WithEvents menuScenarios As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuSimulation As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuTestLiveMargin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuContracts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFutures As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuExpiry As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuSpreadCharges As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuStockWatch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFtpDownload As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents menuWindow As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
     Friend WithEvents StatusLabelGneral As System.Windows.Forms.ToolStripStatusLabel

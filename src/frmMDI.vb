@@ -84,6 +84,24 @@ Public Class frmMDI
     Private Sub menuTestLiveMargin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuTestLiveMargin.Click
         ShowChild(frmTestLiveMargin)
     End Sub
+    Private Sub menuContracts_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuContracts.Click
+        ShowChild(frmContracts)
+    End Sub
+    Private Sub menuFutures_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuFutures.Click
+        ShowChild(frmFutures)
+    End Sub
+    Private Sub menuExpiry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExpiry.Click
+        ShowChild(frmExpiry)
+    End Sub
+    Private Sub menuSpreadCharges_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuSpreadCharges.Click
+        ShowChild(frmSpreadCharges)
+    End Sub
+    Private Sub menuStockWatch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuStockWatch.Click
+        ShowChild(frmStockWatch)
+    End Sub
+    Private Sub menuFtpDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuFtpDownload.Click
+        ShowChild(frmFtpDownload)
+    End Sub
     Private Sub menuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuExit.Click
         Me.Close()
     End Sub

@@ -87,12 +87,12 @@ Public Class frmStockWatch
 
         Dim sec As security
         Dim sstr As Object
-        ' The key is "1," plus symbol, expiry, strike and option text joined by commas; with no
-        ' match the label keeps its previous price.
-        sstr = secHash("1," & comboSymbol.Text & "," & comboExpiry.Text & "," & comboStrike.Text & "," & comboOpt.Text)
+        ' The contract's key from the chosen symbol, expiry, strike and option type; with no
+        ' match the label keeps its previous price, shown in rupees.
+        sstr = secHash(ContractKey(eSegment.eNCM, comboSymbol.Text, Val(comboExpiry.Text), Val(comboStrike.Text), comboOpt.Text))
         If sstr IsNot Nothing Then
             sec = CType(sstr, security)
-            lblLTP.Text = CStr(sec.Price)
+            lblLTP.Text = CStr(sec.Price / sec.PriceMultiplierBcast)
         End If
 
     End Sub

@@ -60,7 +60,10 @@ Public Module ProgramHost
                     SyncLock Messages
                         Messages.Add(f.Text & ": " & CStr(text))
                     End SyncLock
-                    f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                    Dim box As Form = f
+                    f.BeginInvoke(New MethodInvoker(Sub()
+                                                        If box.AcceptButton IsNot Nothing Then box.AcceptButton.PerformClick() Else box.Close()
+                                                    End Sub))
                 End If
             Next
         End While
