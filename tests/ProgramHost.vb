@@ -213,4 +213,31 @@ Public Module ProgramHost
         End While
         Return condition()
     End Function
+
+    ''' <summary>
+    ''' Closes the program as a user does, with its settings as they were before the tests
+    ''' changed them, and stops the feed stand-in.
+    ''' </summary>
+    Public Sub [Stop]()
+        If mainWindow Is Nothing Then Exit Sub
+        Global.RMS.My.MySettings.Default.Reload()
+        mainWindow.Invoke(New MethodInvoker(AddressOf mainWindow.Close))
+        uiThread.Join(10000)
+        If FeedServer IsNot Nothing AndAlso Not FeedServer.HasExited Then FeedServer.Kill()
+    End Sub
 End Module
+
+<CollectionDefinition("Program")>
+Public Class ProgramCollection
+    Implements ICollectionFixture(Of ProgramShutdown)
+End Class
+
+''' <summary>
+''' Closes the program once the tests that share it are done.
+''' </summary>
+Public Class ProgramShutdown
+    Implements IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ProgramHost.Stop()
+    End Sub
+End Class
