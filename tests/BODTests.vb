@@ -4,10 +4,7 @@ Public Class BODTests
         Return CType(secHash(key), security)
     End Function
     Private Function NetQty(ByVal dealer As String, ByVal key As String) As Object
-        Dim s As security = Sec(key)
-        Dim r As DataRow = tableNetPos(ePosTable.ePrev).Rows.Find(New Object() {dealer, s.Segment, s.Token})
-        If r Is Nothing Then Return Nothing
-        Return r("NetQty")
+        Return PositionQty(ePosTable.ePrev, dealer, key)
     End Function
 
     <Fact>

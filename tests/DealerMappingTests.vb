@@ -37,8 +37,8 @@ Public Class DealerMappingTests
     Public Sub TradeOfAMappedCodeIsBookedToItsToDealerFromTheStart()
         StartIntraday()
         IO.File.AppendAllText(TradeFile("NFO"), NFOLine(2101, "MAPFROM", "NIFTY", 1, 7, 20150) & vbCrLf)
-        Assert.True(WaitFor(Function() dealerHash("MAPTO") IsNot Nothing AndAlso tableNetPos(ePosTable.eToday).Rows.Find(New Object() {"MAPTO", 2, 35001}) IsNot Nothing))
-        Assert.Equal(7L, tableNetPos(ePosTable.eToday).Rows.Find(New Object() {"MAPTO", 2, 35001})("NetQty"))
+        Assert.True(WaitFor(Function() PositionQty(ePosTable.eToday, "MAPTO", "2,35001") IsNot Nothing))
+        Assert.Equal(7L, PositionQty(ePosTable.eToday, "MAPTO", "2,35001"))
         Assert.Null(dealerHash("MAPFROM"))
     End Sub
 End Class

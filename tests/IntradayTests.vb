@@ -1,10 +1,7 @@
 <Collection("Program")>
 Public Class IntradayTests
     Private Function TodayQty(ByVal dealer As String, ByVal key As String) As Object
-        Dim s As security = secHash(key)
-        Dim r As DataRow = tableNetPos(ePosTable.eToday).Rows.Find(New Object() {dealer, s.Segment, s.Token})
-        If r Is Nothing Then Return Nothing
-        Return r("NetQty")
+        Return PositionQty(ePosTable.eToday, dealer, key)
     End Function
 
     <Fact>

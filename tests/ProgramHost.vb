@@ -204,6 +204,16 @@ Public Module ProgramHost
     End Sub
 
     ''' <summary>
+    ''' A dealer's net quantity in a table for the contract of a secHash key, Nothing without a row.
+    ''' </summary>
+    Public Function PositionQty(ByVal t As ePosTable, ByVal dealer As String, ByVal key As String) As Object
+        Dim s As security = secHash(key)
+        Dim r As DataRow = tableNetPos(t).Rows.Find(New Object() {dealer, s.Segment, s.Token})
+        If r Is Nothing Then Return Nothing
+        Return r("NetQty")
+    End Function
+
+    ''' <summary>
     ''' Waits up to ten seconds for a condition the program reaches on its own threads.
     ''' </summary>
     Public Function WaitFor(ByVal condition As Func(Of Boolean)) As Boolean
