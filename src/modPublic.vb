@@ -177,10 +177,18 @@ Public Module modPublic
     End Sub
 
     ''' <summary>
+    ''' tableContracts by symbol, for the lookups that loaders and readers make row by row.
+    ''' </summary>
+    Private contractsBySymbol As DataView
+    Private Function ContractsOf(ByVal symbol As String) As IEnumerable(Of DataRow)
+        If contractsBySymbol Is Nothing Then contractsBySymbol = New DataView(tableContracts, "", "Symbol", DataViewRowState.CurrentRows)
+        Return contractsBySymbol.FindRows(symbol).Select(Function(v) v.Row)
+    End Function
+    ''' <summary>
     ''' True for a currency underlying, one listed among the NSE or BSE currency contracts.
     ''' </summary>
     Public Function isCDSymbol(ByVal symbol As String) As Boolean
-        Return tableContracts.Select("(Segment = " & CInt(eSegment.eNCD) & " OR Segment = " & CInt(eSegment.eBCD) & ") AND Symbol = '" & symbol.Replace("'", "''") & "'").Length > 0
+        Return ContractsOf(symbol).Any(Function(r) r("Segment") = eSegment.eNCD Or r("Segment") = eSegment.eBCD)
     End Function
     ''' <summary>
     ''' The symbol's preferred cash series (EQ, then BE, then the first by name), or "" when the
@@ -197,8 +205,8 @@ Public Module modPublic
         Return r("Token")
     End Function
     Private Function BestSeriesRow(ByVal seg As eSegment, ByVal symbol As String) As DataRow
-        Dim rows() As DataRow = tableContracts.Select("Segment = " & CInt(seg) & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry <= 0", "OptType")
-        If rows.Length = 0 Then Return Nothing
+        Dim rows = ContractsOf(symbol).Where(Function(r) r("Segment") = seg And r("Expiry") <= 0).OrderBy(Function(r) CStr(r("OptType"))).ToList
+        If rows.Count = 0 Then Return Nothing
         For Each series As String In {"EQ", "BE"}
             For Each r As DataRow In rows
                 If r("OptType") = series Then Return r
