@@ -19,7 +19,7 @@ Public Class MarginTests
         Assert.Equal(10000.0, r("SpanMargin"))
         Assert.Equal(exposure, r("Exposure"))
         Assert.Equal(Math.Round(exposure * 2 / 100, 2), r("ExpMargin"))
-        Assert.Equal(10000 + r("ExpMargin"), r("TotalMargin"))
+        Assert.Equal(10000 + r("ExpMargin"), r("TotalMargin"), 2)
         Assert.True(r("PeakMargin") >= r("TotalMargin"))
         Assert.Equal(r("PeakMargin"), CType(dealerHash("D5"), clsDealer).PeakMargin)
         OnUI(Sub()

@@ -37,6 +37,9 @@ Public Module ProgramHost
                     Next
                 End While
                 Assert.NotNull(mainWindow)
+                ' the window shows before its Load ends; a call on its thread runs once Load is done
+                mainWindow.Invoke(New MethodInvoker(Sub()
+                                                    End Sub))
                 Dim closer As New Thread(AddressOf CloseMessageBoxes)
                 closer.IsBackground = True
                 closer.Start()
