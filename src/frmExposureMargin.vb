@@ -25,10 +25,9 @@ Public Class frmExposureMargin
             If myfilter <> "" Then myfilter &= " AND "
             myfilter &= "Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'"
         End If
+        Dim rows As DataRow() = tableExposureMargin.Select(myfilter, "Exchange,Symbol")
         DataGridView1.DataSource = Nothing
-        If tableExposureMargin.Select(myfilter).Length > 0 Then
-            DataGridView1.DataSource = tableExposureMargin.Select(myfilter, "Exchange,Symbol").CopyToDataTable
-        End If
+        If rows.Length > 0 Then DataGridView1.DataSource = rows.CopyToDataTable
     End Sub
 
     Private Sub buttonView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonView.Click

@@ -192,24 +192,14 @@ Public Class frmTestLiveMargin
         End If
     End Sub
 
-    Private Sub butModify_Click(sender As Object, e As EventArgs) Handles butModify.Click
+    Private Sub butModify_Click(sender As Object, e As EventArgs) Handles butModify.Click, butCancel.Click
         Dim secCode As String = "2," & lblToken.Text
         Dim o As Object = secHash.Item(secCode)
         If o Is Nothing = False Then
             Dim sec1 As security
             sec1 = CType(o, security)
             AddRow(sec1)
-            ModifyOrder(sec1)
-        End If
-    End Sub
-    Private Sub butCancel_Click(sender As Object, e As EventArgs) Handles butCancel.Click
-        Dim secCode As String = "2," & lblToken.Text
-        Dim o As Object = secHash.Item(secCode)
-        If o Is Nothing = False Then
-            Dim sec1 As security
-            sec1 = CType(o, security)
-            AddRow(sec1)
-            CancelOrder(sec1)
+            If sender Is butModify Then ModifyOrder(sec1) Else CancelOrder(sec1)
         End If
     End Sub
 
