@@ -61,10 +61,10 @@ Public Class MarginTests
         Assert.Equal(-150.0, MarginRow("DM1", "NIFTY")("SpanMargin"))
         ' with the calculator missing, or no SPAN file, the last span figures stay
         Dim exe As String = Global.RMS.My.MySettings.Default.SpanExe
-        Global.RMS.My.MySettings.Default.SpanExe = IO.Path.Combine(globApplicationPath, "nosuch.exe")
+        SetSetting("SpanExe", IO.Path.Combine(globApplicationPath, "nosuch.exe"))
         Messages.Clear()
         OnUI(Sub() CalculateMarginfor(eSegment.eNFO))
-        Global.RMS.My.MySettings.Default.SpanExe = exe
+        SetSetting("SpanExe", exe)
         Assert.Contains(Messages, Function(m) m.Contains("SPAN Exe Not Found"))
         Assert.Equal(-150.0, MarginRow("DM1", "NIFTY")("SpanMargin"))
         Dim spn As String = spanfilefullpath(eSegment.eNFO)

@@ -106,7 +106,7 @@ Public Module ProgramHost
             If bodDone Then Exit Sub
             bodDone = True
             IO.File.Delete(IO.Path.Combine(globApplicationPath, "BodPaths.txt"))
-            Global.RMS.My.MySettings.Default.SpanExe = IO.Path.Combine(Application.StartupPath, "SpanIt.exe")
+            SetSetting("SpanExe", IO.Path.Combine(Application.StartupPath, "SpanIt.exe"))
             OnUI(Sub()
                      main.menuBOD.PerformClick()
                      With Forms.frmBOD
@@ -132,6 +132,24 @@ Public Module ProgramHost
                      End With
                  End Sub)
         End SyncLock
+    End Sub
+
+    Private configText As String
+    ''' <summary>
+    ''' Sets one of the program's settings as a user does, in the running program's configuration
+    ''' file in RMS.exe.config's layout, and has the program read its settings anew.
+    ''' </summary>
+    Public Sub SetSetting(ByVal name As String, ByVal value As String)
+        Dim file As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
+        If configText Is Nothing Then configText = IO.File.ReadAllText(file)
+        Dim config As XDocument = XDocument.Load(file)
+        Dim program As XDocument = XDocument.Load(IO.Path.Combine(Application.StartupPath, "RMS.exe.config"))
+        If config.Root.<configSections>.Count = 0 Then config.Root.AddFirst(program.Root.<configSections>)
+        If config.Root.<applicationSettings>.Count = 0 Then config.Root.Add(program.Root.<applicationSettings>)
+        config.Root.<applicationSettings>.<RMS.My.MySettings>.<setting>.Single(Function(x) x.@name = name).<value>.Single.Value = value
+        config.Save(file)
+        Configuration.ConfigurationManager.RefreshSection("applicationSettings/RMS.My.MySettings")
+        Global.RMS.My.MySettings.Default.Reload()
     End Sub
 
     Private intradayStarted As Boolean
@@ -233,7 +251,7 @@ Public Module ProgramHost
     ''' </summary>
     Public Sub [Stop]()
         If mainWindow Is Nothing Then Exit Sub
-        Global.RMS.My.MySettings.Default.Reload()
+        If configText IsNot Nothing Then IO.File.WriteAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile, configText)
         mainWindow.Invoke(New MethodInvoker(AddressOf mainWindow.Close))
         uiThread.Join(10000)
         If FeedServer IsNot Nothing AndAlso Not FeedServer.HasExited Then FeedServer.Kill()

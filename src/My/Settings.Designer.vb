@@ -33,16 +33,13 @@ Namespace My
         ''' <summary>
         ''' The SPAN calculator that CalculateMarginfor runs.
         ''' </summary>
-        <Global.System.Configuration.UserScopedSettingAttribute(), _
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("C:\Span4\Bin\spanit.exe")> _
-        Public Property SpanExe() As String
+        Public ReadOnly Property SpanExe() As String
             Get
                 Return CType(Me("SpanExe"), String)
             End Get
-            Set(ByVal value As String)
-                Me("SpanExe") = value
-            End Set
         End Property
     End Class
 End Namespace
