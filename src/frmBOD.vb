@@ -310,6 +310,8 @@ Public Class frmBOD
             LoadBhavCopy(eSegment.eNFO, Me.txtBhavcopyNFO.Text)
         End If
         If Me.chkBFO.CheckState = CheckState.Checked Then
+            Me.txtBhavcopyBFO.Focus()
+            LoadBhavCopy(eSegment.eBFO, Me.txtBhavcopyBFO.Text)
         End If
         ' NCD loads both the futures and the options bhavcopy into the same segment, futures
         ' first.

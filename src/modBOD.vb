@@ -8,8 +8,9 @@ Module modBOD
     ''' <summary>
     ''' Loads one segment's contract master into tableContracts and secHash: NSE security.txt,
     ''' contract.txt and cd_contract.txt (pipe-delimited), BSE SCRIP_ddMMyy.TXT (pipe-delimited)
-    ''' and EQD_COddMMyy.csv / BFX_COddMMyy.csv (CSV with a header row). Lines that are not
-    ''' contracts, such as the NSE header line, are passed over; a token already loaded is kept.
+    ''' and EQD_COddMMyy.csv / BFX_COddMMyy.csv (CSV with a header row). Lines that are not the
+    ''' segment's contracts, such as the NSE header line, and a BSE file whose header lacks its
+    ''' columns are passed over; a token already loaded is kept.
     ''' </summary>
     Public Sub LoadContracts(ByVal seg As eSegment, ByVal file As String)
         frmMDI.StatusLabelGneral.Text = "Loading..." & file
@@ -20,20 +21,23 @@ Module modBOD
                 ' Token|Symbol|Series|...
                 For Each line As String In lines
                     Dim f() As String = Split(line, "|")
-                    If f.Length >= 3 AndAlso IsNumeric(f(0)) Then AddContract(seg, f(0), f(1), 0, 0, f(2), 1, "EQ")
+                    If f.Length >= 3 AndAlso IsNumeric(f(0)) AndAlso InstrumentOf(f) = "" Then AddContract(seg, f(0), f(1), 0, 0, f(2), 1, "EQ")
                 Next
             Case eSegment.eNFO, eSegment.eNCD
                 ' Token|AssetToken|InstrumentName|Symbol|Series|ExpiryDate|StrikePrice|OptionType|...,
-                ' with the minimum lot quantity in field 30.
+                ' with the minimum lot quantity in field 30. Currency lines (FUTCUR, OPTCUR, FUTIRD, ...)
+                ' are NCD's, the other F&O lines NFO's.
                 For Each line As String In lines
                     Dim f() As String = Split(line, "|")
-                    If f.Length >= 31 AndAlso IsNumeric(f(0)) Then AddContract(seg, f(0), f(3), f(5), f(6), f(7), f(30), f(2))
+                    Dim instrument As String = InstrumentOf(f)
+                    If f.Length >= 31 AndAlso IsNumeric(f(0)) AndAlso instrument <> "" AndAlso _
+                       (seg = eSegment.eNCD) = (instrument Like "???CUR" Or instrument Like "???IR?") Then AddContract(seg, f(0), f(3), f(5), f(6), f(7), f(30), f(2))
                 Next
             Case eSegment.eBCM
                 ' ScripCode|ScripId|ScripName|Status|Group|FaceValue|MarketLot|...
                 For Each line As String In lines
                     Dim f() As String = Split(line, "|")
-                    If f.Length >= 7 AndAlso IsNumeric(f(0)) Then AddContract(seg, f(0), f(1), 0, 0, f(4), f(6), "EQ")
+                    If f.Length >= 7 AndAlso IsNumeric(f(0)) AndAlso InstrumentOf(f) = "" Then AddContract(seg, f(0), f(1), 0, 0, f(4), f(6), "EQ")
                 Next
             Case eSegment.eBFO, eSegment.eBCD
                 If lines.Length = 0 Then Exit Sub
@@ -46,6 +50,7 @@ Module modBOD
                 Dim cStrike As Integer = HeaderIndex(h, "STRIKEPRICE", "STRIKE")
                 Dim cOpt As Integer = HeaderIndex(h, "OPTIONTYPE")
                 Dim cLot As Integer = HeaderIndex(h, "LOTSIZE", "MARKETLOT")
+                If New Integer() {cToken, cInstrument, cSymbol, cExpiry, cStrike, cOpt, cLot}.Min < 0 Then Exit Sub
                 Dim mult As Double = IIf(seg = eSegment.eBCD, 10000000, 100)
                 For i As Integer = 1 To lines.Length - 1
                     Dim f() As String = Split(lines(i), ",")
@@ -61,12 +66,21 @@ Module modBOD
         End Select
     End Sub
     ''' <summary>
-    ''' Contracts listed during the day, in the segment's contract layout; a missing file is
-    ''' skipped.
+    ''' Contracts listed during the day, in the segment's contract layout; a bare file name is
+    ''' taken in the program's folder, and a missing file is skipped.
     ''' </summary>
     Public Sub LoadIntradayContract(ByVal seg As eSegment, ByVal file As String)
+        file = ProgramFile(file)
         If IO.File.Exists(file) Then LoadContracts(seg, file)
     End Sub
+    ''' <summary>
+    ''' The instrument name (FUTIDX, OPTSTK, FUTCUR, ...) field 2 of an NSE F&O or currency
+    ''' contract line holds; "" for a cash line, which has none.
+    ''' </summary>
+    Private Function InstrumentOf(ByVal f() As String) As String
+        If f.Length > 2 AndAlso (f(2) Like "FUT???" Or f(2) Like "OPT???") Then Return f(2)
+        Return ""
+    End Function
     ''' <summary>
     ''' The key a contract is found by, besides "segment,token": "segment,symbol,series" for cash,
     ''' "segment,symbol,expiry" for futures and "segment,symbol,expiry,strike,option type" for
@@ -102,8 +116,8 @@ Module modBOD
     ''' <summary>
     ''' Sets each listed contract's Close, and its Price until the feed gives one, from a
     ''' bhavcopy: NSE cmddMMMyyyybhav.csv, foddMMMyyyybhav.csv, CD_NSE_FOddMMyy.csv and
-    ''' CD_NSE_OPddMMyy.csv, BSE EQddMMyy.CSV and CurrencyBhavCopy_yyyyMMdd.CSV. An empty or
-    ''' missing path is skipped.
+    ''' CD_NSE_OPddMMyy.csv, BSE EQddMMyy.CSV, BhavCopy_BSE_FO_0_0_0_yyyyMMdd_F_0000.CSV and
+    ''' CurrencyBhavCopy_yyyyMMdd.CSV. An empty or missing path is skipped.
     ''' </summary>
     Public Sub LoadBhavCopy(ByVal seg As eSegment, ByVal file As String)
         If file = "" OrElse Not IO.File.Exists(file) Then Exit Sub
@@ -118,8 +132,8 @@ Module modBOD
         Dim cStrike As Integer = HeaderIndex(h, "STRIKEPR")
         Dim cOpt As Integer = HeaderIndex(h, "OPTIONTYP")
         Dim cContract As Integer = HeaderIndex(h, "CONTRACTD")
-        Dim cCode As Integer = HeaderIndex(h, "SCCODE", "SERIESCODE", "CONTRACTCODE", "TOKEN")
-        Dim cClose As Integer = HeaderIndex(h, "SETTLEPR", "SETTLEMENT", "CLOSEPRIC", "CLOSE", "CLOSEPRICE")
+        Dim cCode As Integer = HeaderIndex(h, "SCCODE", "SERIESCODE", "CONTRACTCODE", "TOKEN", "FININSTRMID")
+        Dim cClose As Integer = HeaderIndex(h, "SETTLEPR", "SETTLEMENT", "CLOSEPRIC", "CLOSE", "CLOSEPRICE", "CLSPRIC")
         Dim mult As Double = IIf(seg = eSegment.eNCD Or seg = eSegment.eBCD, 10000000, 100)
         For i As Integer = 1 To lines.Length - 1
             Dim f() As String = Split(lines(i), ",")

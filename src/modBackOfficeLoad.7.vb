@@ -290,7 +290,7 @@ Partial Module modBackofficeLoad
 
                     If ScripSegment = seg Then
 
-                        Dim ret As Integer = positionAdd(1, GrossExposure, ScripSegment, NSECode, ScripName, expU, strike, optType, blQty, blPrice, slQty, avgPrice, 0, "")
+                        Dim ret As Integer = positionAdd(1, GrossExposure, ScripSegment, NSECode, ScripName, expU, strike, optType, blQty, blQty * blPrice, slQty, slQty * avgPrice, 0, "")
 
                         If ret > 0 Then
                             ' The dealer key is column 1; an unknown dealer still gets the

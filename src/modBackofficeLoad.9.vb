@@ -236,7 +236,7 @@ Partial Module modBackofficeLoad
                     ' Rows whose resolved segment differs from seg are skipped without any
                     ' message.
                     If (loadSegment = seg) Then
-                        If (positionAdd(1, dealercode, loadSegment, token, symbol, expiry, strikeValue, optiontype, buyQty, buyRate, sellQty, sellRate, 0.0, "") > 0) Then
+                        If (positionAdd(1, dealercode, loadSegment, token, symbol, expiry, strikeValue, optiontype, buyQty, buyQty * buyRate, sellQty, sellQty * sellRate, 0.0, "") > 0) Then
                             affectedDealer = dealerHash.Item(dealercode)
                             If (Not affectedDealer Is Nothing) Then
                                 affectedDealers.Add(affectedDealer)

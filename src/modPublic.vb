@@ -185,10 +185,11 @@ Public Module modPublic
         Return contractsBySymbol.FindRows(symbol).Select(Function(v) v.Row)
     End Function
     ''' <summary>
-    ''' True for a currency underlying, one listed among the NSE or BSE currency contracts.
+    ''' True for a currency underlying, one listed among the NSE or BSE currency contracts; for a
+    ''' contract's description ("USDINR 30-Mar-2028"), the symbol it begins with.
     ''' </summary>
     Public Function isCDSymbol(ByVal symbol As String) As Boolean
-        Return ContractsOf(symbol).Any(Function(r) r("Segment") = eSegment.eNCD Or r("Segment") = eSegment.eBCD)
+        Return ContractsOf(Split(symbol, " ")(0)).Any(Function(r) r("Segment") = eSegment.eNCD Or r("Segment") = eSegment.eBCD)
     End Function
     ''' <summary>
     ''' The symbol's preferred cash series (EQ, then BE, then the first by name), or "" when the
@@ -314,7 +315,7 @@ Public Module modPublic
     ''' <summary>
     ''' A bare file name is taken in the program's folder.
     ''' </summary>
-    Private Function ProgramFile(ByVal file As String) As String
+    Public Function ProgramFile(ByVal file As String) As String
         If InStr(file, "\") <= 0 Then Return globApplicationPath & "\" & file
         Return file
     End Function

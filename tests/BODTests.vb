@@ -21,10 +21,16 @@ Public Class BODTests
         Assert.Same(Sec("5,800001"), Sec(CInt(eSegment.eBSE_FUT) & ",1"))
         Assert.Same(Sec("4,500325"), Sec("4,RELIANCE,A"))
         Assert.Equal(35001L, tableFutures.Select("Segment = 2 AND Symbol = 'NIFTY'")(0)("M1"))
+        ' intraday_contracts.txt's NFO line is an NFO contract only
+        Assert.Same(Sec("2,41007"), Sec("2,NIFTY,1517063400,2100000,CE"))
+        Assert.Null(secHash("1,41007"))
+        Assert.Null(secHash("3,41007"))
+        Assert.Null(secHash("4,41007"))
         ' closes from the bhavcopies
         Assert.Equal(250050L, Sec("1,RELIANCE,EQ").Close)
         Assert.Equal(2010550L, Sec("2,35001").Close)
         Assert.Equal(832125000L, Sec("3,1001").Close)
+        Assert.Equal(7105025L, Sec("5,800001").Close)
         ' exposure rates: the AEL file's, else the defaults
         Assert.Equal(2.0, tableExposureMargin.Select("Exchange = 'NSE' AND Symbol = 'NIFTY'")(0)("Rate"))
         Assert.Equal(defaultExposureStock, tableExposureMargin.Select("Exchange = 'NSE' AND Symbol = 'USDINR'")(0)("Rate"))
@@ -34,6 +40,9 @@ Public Class BODTests
         Assert.Equal(50L, NetQty("D5", "2,35002"))
         Assert.Equal(-25L, NetQty("D5", "2,35001"))
         Assert.Equal(2L, NetQty("D4", "3,1001"))
+        ' the workbook's currency row, when the workbook is given for NCD
+        OnUI(Sub() LoadExcelBackOffice(eSegment.eNCD, DataFile("FO.xlsx"), New List(Of clsDealer)))
+        Assert.Equal(3L, NetQty("D10", "3,1001"))
         Assert.Equal(-240000.0, tableNetPos(ePosTable.ePrev).Rows.Find(New Object() {"D1", 1, 2885})("NetVal"))
         Assert.Equal(100L, tableNetPos(ePosTable.eNet).Rows.Find(New Object() {"(HO)", 1, 2885})("NetQty"))
         Assert.True(CType(dealerHash("D1"), clsDealer).Enable)
@@ -60,5 +69,13 @@ Public Class BODTests
         OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
         Assert.Contains(Messages, Function(m) m.Contains("Column Not Matching"))
         Assert.Null(dealerHash("D7"))
+        ' SURAT_TALMENO (16 fields, "A" and "HO") and SMARTDELTA ("CLIENTID") rows hold rates:
+        ' bought 10 at 2500, sold 4 at 2510; short 50 at 120.5
+        IO.File.WriteAllLines(file, {"1,X,A,D8,HO,X,RELIANCE,RELIANCE,EQ,,,,10,2500,4,2510"})
+        OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
+        Assert.Equal(-14960.0, tableNetPos(ePosTable.ePrev).Rows.Find(New Object() {"D8", 1, 2885})("NetVal"))
+        IO.File.WriteAllLines(file, {"SrNo,ClientId,X,Exchange,X,Scrip,Expiry,NetQty,X,Price,X,X,X,X", "1,D9,X,NSE_CASH,X,RELIANCE,,-50,X,120.5,X,X,X,X"})
+        OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
+        Assert.Equal(6025.0, tableNetPos(ePosTable.ePrev).Rows.Find(New Object() {"D9", 1, 2885})("NetVal"))
     End Sub
 End Class

@@ -98,7 +98,8 @@ Public Module ProgramHost
     ''' <summary>
     ''' The day's BOD, run once from the main window's menu with the files in data/: contracts of
     ''' all six segments, NCM, NFO and NCD bhavcopies, the AEL file, the NFO SPAN file (margins
-    ''' by the SPAN calculator's stand-in), and back-office files in two CSV layouts and an .xlsx.
+    ''' by the SPAN calculator's stand-in), the BFO bhavcopy, back-office files in two CSV layouts
+    ''' and an .xlsx, and an intraday_contracts.txt of one NFO contract.
     ''' </summary>
     Public Sub RunBOD()
         Dim main As frmMDI = Start()
@@ -106,6 +107,8 @@ Public Module ProgramHost
             If bodDone Then Exit Sub
             bodDone = True
             IO.File.Delete(IO.Path.Combine(globApplicationPath, "BodPaths.txt"))
+            IO.File.WriteAllText(IO.Path.Combine(globApplicationPath, "intraday_contracts.txt"),
+                                 "41007|26000|OPTIDX|NIFTY||1517063400|2100000|CE" & String.Concat(Enumerable.Repeat("|0", 22)) & "|50|5|1|0|NIFTY" & vbCrLf)
             SetSetting("SpanExe", IO.Path.Combine(Application.StartupPath, "SpanIt.exe"))
             OnUI(Sub()
                      main.menuBOD.PerformClick()
@@ -121,6 +124,7 @@ Public Module ProgramHost
                          .txtContractNCD.Text = DataFile("cd_contract.txt")
                          .txtBhavcopyNCM.Text = DataFile("cmbhav.csv")
                          .txtBhavcopyNFO.Text = DataFile("fobhav.csv")
+                         .txtBhavcopyBFO.Text = DataFile("bfobhav.csv")
                          .txtBhavcopyNCD_FUT.Text = DataFile("cdfobhav.csv")
                          .txtBhavcopyNCD_OPT.Text = DataFile("cdopbhav.csv")
                          .txtAelNFO.Text = DataFile("ael.csv")

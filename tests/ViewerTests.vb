@@ -13,7 +13,7 @@ Public Class ViewerTests
                  With Forms.frmContracts
                      .ComboBox1.Text = "NIFTY"
                      .Button1.PerformClick()
-                     Assert.Equal({"NIFTY", "NIFTY"}, Column(.DataGridView1, "Symbol"))
+                     Assert.Equal({"NIFTY", "NIFTY", "NIFTY"}, Column(.DataGridView1, "Symbol"))
                      ' a contract's close, edited on the screen, reaches its security
                      .DataGridView1.CurrentCell = .DataGridView1.Rows(1).Cells("Symbol")
                      Dim sec As security = secHash("2," & .DataGridView1.CurrentRow.Cells("Token").Value)
