@@ -413,8 +413,8 @@ Public Class clsPortfolio
                 ' neither exists, no limits apply.
                 ty = rmsHash("(ALL)," & Symbol)
                 If ty Is Nothing Then Exit Sub
-                RMS = ty
             End If
+            RMS = ty
         End If
         If Not RMS Is Nothing Then checkRMSGlobal(Me)
     End Sub

@@ -125,8 +125,14 @@ Public Class frmRMSAdd
             rmsDs = rmsHash(d & "," & s)
             If Not rmsDs Is Nothing Then
                 ' The settings object is also dropped from the hash, so a later Add for the same
-                ' pair is not refused with "Already Exists".
+                ' pair is not refused with "Already Exists", and from the portfolios that hold it,
+                ' which look their rule up again at their next check.
                 rmsHash.Remove(d & "," & s)
+                For Each dlr As clsDealer In dealerHash.Values
+                    For Each portfolio As clsPortfolio In dlr.PortfolioHash(ePosTable.eNet).Values
+                        If portfolio.RMS Is rmsDs Then portfolio.RMS = Nothing
+                    Next
+                Next
                 rmsDs = Nothing
             End If
 

@@ -47,16 +47,25 @@ Public Class LimitTests
     End Sub
 
     <Fact>
-    Public Sub PositionPastALimitRaisesOneAlertShownAndWrittenAndTheListFilters()
+    Public Sub RuleAddedForAHeldSymbolRaisesOneAlertShownAndWrittenUntilDeletedAndTheListFilters()
         Dim main As frmMDI = ProgramHost.Start()
         RunBOD()
-        Dim rule As New clsRMSSettings("AL1", "TCS")
-        rule.Stock.Check = True
-        rule.Stock.LongValue = 10
         OnUI(Sub() main.menuAlerts.PerformClick())
         Dim d As New clsDealer("AL1")
         Dim alerts = Function() IO.File.ReadAllLines(IO.Path.Combine(globApplicationPath, "Alerts.txt")).Where(Function(l) l.Contains(",AL1,TCS,Stock Long,")).ToList
         d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 5, 3400)
+        ' AL1 holds TCS when its rule, Stock Long at 10, is added on the Limits screen
+        OnUI(Sub()
+                 main.menuLimits.PerformClick()
+                 Forms.frmRMSSettings.comboDealer.Text = "AL1"
+                 Forms.frmRMSSettings.comboSymbol.Text = "TCS"
+                 Forms.frmRMSSettings.buttonAdd.PerformClick()
+                 With Forms.frmRMSAdd
+                     .chkStock.Checked = True
+                     .numStockLong.Value = 10
+                     .buttonAdd.PerformClick()
+                 End With
+             End Sub)
         Assert.False(IO.File.Exists(IO.Path.Combine(globApplicationPath, "Alerts.txt")) AndAlso alerts().Any)
         d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 10, 3400)
         d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 1, 3400)
@@ -64,7 +73,18 @@ Public Class LimitTests
         Assert.EndsWith(",AL1,TCS,AL1,TCS,Stock Long,15,10", alerts()(0))
         Dim shown = Function() OnUI(Function() Forms.frmAlerts.DataGridView1.Rows.Cast(Of DataGridViewRow).Count(Function(r) r.Cells("Dealer").Value = "AL1"))
         Assert.True(WaitFor(Function() shown() = 1))
-        ' another dealer's breach, then the list filtered by dealer
+        ' back under the limit, the rule deleted on the screen: the same breach raises none
+        d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), -10, 3400)
+        OnUI(Sub()
+                 Forms.frmRMSSettings.buttonEdit.PerformClick()
+                 Forms.frmRMSAdd.buttonDelete.PerformClick()
+                 Forms.frmRMSAdd.Close()
+                 Forms.frmRMSSettings.Close()
+             End Sub)
+        d.AddPositionByAvgPrice(ePosTable.eToday, secHash("1,11536"), 10, 3400)
+        Assert.Single(alerts())
+        ' a rule made before its dealer exists (as RMS.txt's at start); another dealer's breach,
+        ' then the list filtered by dealer
         Dim rule2 As New clsRMSSettings("AL2", "TCS")
         rule2.Stock.Check = True
         rule2.Stock.Shortvalue = -1
