@@ -113,10 +113,16 @@ Public Class clsDealer
     End Sub
     ''' <summary>
     ''' Fills dSimScene with the P&L of the dealer's net positions under each market move of
-    ''' senerio, for one symbol and segment or, with "" or "(ALL)", for all.
+    ''' senerio, for one symbol and segment or, with "" or "(ALL)", for all, and each of its
+    ''' portfolios' dSimScene under the same moves.
     ''' </summary>
     Public Sub CalcScenerio(ByVal symbol As String, ByVal segment As String)
         clsPortfolio.CalcScenario(dealerid, symbol, segment, dSimScene)
+        For Each h As Hashtable In hPortfolio
+            For Each p As clsPortfolio In PortfolioList(h)
+                p.CalcScenario()
+            Next
+        Next
     End Sub
     Private Function PortfolioList(ByVal h As Hashtable) As List(Of clsPortfolio)
         SyncLock h

@@ -280,7 +280,6 @@ Partial Public Class frmDeltaView
                         Dim List As clsGroup = hashGroup(d.Key)
                         If List.Dealers.Contains(dRow(0)) Then
                             comboGroup.Items.Add(d.Key)
-                            Exit For
                         End If
                     Next
                 Next

@@ -53,10 +53,12 @@ Partial Public Class frmDeltaView
                 frmTradeTrail.comboExpiry.Text = expiry
 
                 ' A zero or negative strike is shown as blank. The option type is kept only when
-                ' the strike is positive or the expiry is not a date.
+                ' the strike is positive or the expiry is not a date; a future's trail leaves out
+                ' the options of its symbol and expiry.
                 If IsNumeric(strike) Then
                     frmTradeTrail.comboStrike.Text = IIf(strike > 0, strike, "")
                     frmTradeTrail.comboOpt.Text = IIf((strike > 0 Or (IsDate(expiry) = False)), option_, "")
+                    If strike <= 0 And IsDate(expiry) Then frmTradeTrail.comboFO.Text = "F"
                 Else
                     frmTradeTrail.comboStrike.Text = strike
                     frmTradeTrail.comboOpt.Text = option_

@@ -69,17 +69,27 @@ Public Class DeltaViewTests
     End Sub
 
     <Fact>
-    Public Sub GroupOfTheDealerMapGetsATotalRow()
+    Public Sub GroupsOfTheDealerMapAreListedAndGetATotalRow()
         RunBOD()
-        Dim g1 As New clsDealer("G1"), g1a As New clsDealer("G1A")
+        Dim g1 As New clsDealer("G1"), g1a As New clsDealer("G1A"), g2 As New clsDealer("G2")
         g1.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35003"), 4, 2600)
         g1a.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35003"), 6, 2610)
+        g2.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35003"), 5, 2620)
+        g1.AddPositionByAvgPrice(ePosTable.eToday, secHash("2,35001"), 1, 20000)
         Assert.Equal({"G1", "G1A", "G1B"}, CType(hashGroup("G1"), clsGroup).Dealers)
         OnUI(Sub()
                  Dim f As frmDeltaView = OpenDelta("NSE", "FO", "RELIANCE", "G1", "(ALL)")
                  Assert.Equal("G1", f.dgvDealers.Rows(0).Cells("Dealer").Value)
                  Assert.Equal(10L, CLng(f.dgvDealers.Rows(0).Cells("NetQty").Value))
                  Assert.Equal(3, f.dgvDealers.Rows.Count)
+                 ' the desk's total is its dealers' sum
+                 f = OpenDelta("NSE", "FO", "RELIANCE", "DESK", "(ALL)")
+                 Assert.Equal("DESK", f.dgvDealers.Rows(0).Cells("Dealer").Value)
+                 Assert.Equal(9L, CLng(f.dgvDealers.Rows(0).Cells("NetQty").Value))
+                 ' G1, alone in NIFTY, lists both its groups
+                 f = OpenDelta("NSE", "FO", "NIFTY", "", "(ALL)")
+                 Assert.Contains("G1", f.comboGroup.Items.Cast(Of String))
+                 Assert.Contains("DESK", f.comboGroup.Items.Cast(Of String))
                  f.Close()
              End Sub)
     End Sub
@@ -87,6 +97,15 @@ Public Class DeltaViewTests
     <Fact>
     Public Sub DrillDownToPortfolioAndPositionOpensTheTradeTrail()
         StartIntraday()
+        ' TNFO, long the NIFTY future, also buys the call of the same expiry
+        IO.File.AppendAllText(TradeFile("NFO"), Line(27, ",", 0, 2002, 3, "NIFTY", 4, "27-Jan-2028", 5, 20000, 6, "CE", 11, "TNFO", 13, 1, 14, 20, 15, 350, 16, 2, 17, "",
+                                                     21, "27-Dec-2027 09:16:30", 23, 1) & vbCrLf)
+        Assert.True(WaitFor(Function() PositionQty(ePosTable.eToday, "TNFO", "2,35002") IsNot Nothing))
+        ' the margins' run computes the scenarios
+        OnUI(Sub()
+                 Forms.frmIntraday.txtSpanNFO.Text = DataFile("nsccl.spn")
+                 Forms.frmIntraday.buttonLoad.PerformClick()
+             End Sub)
         OnUI(Sub()
                  Dim f As frmDeltaView = OpenDelta("NSE", "FO", "NIFTY", "", "TNFO")
                  f.comboTable.SelectedItem = "Today"
@@ -94,10 +113,14 @@ Public Class DeltaViewTests
                  f.dgvDealers.CurrentCell = f.dgvDealers.Rows(0).Cells(0)
                  key.Invoke(f.dgvDealers, {New KeyEventArgs(Keys.Add)})
                  Assert.Equal("NIFTY", f.dgvPortfolio.Rows(0).Cells("Symbol").Value)
+                 ' TNFO holds NIFTY alone: the portfolio's scenario P&L is the dealer's
+                 Dim s1 As Double = CType(dealerHash("TNFO"), clsDealer).dSimScene(1)
+                 Assert.NotEqual(0.0, s1)
+                 Assert.Equal(s1, CDbl(f.dgvPortfolio.Rows(0).Cells("Scene1").Value))
                  f.dgvPortfolio.CurrentCell = f.dgvPortfolio.Rows(0).Cells(0)
                  key.Invoke(f.dgvPortfolio, {New KeyEventArgs(Keys.Add)})
-                 Assert.Equal(50L, CLng(f.dgvPosition.Rows(0).Cells("NetQty").Value))
-                 ' a double-click on the position shows the trades behind it
+                 ' a double-click on the future shows the trades behind it, not the call's
+                 f.dgvPosition.CurrentCell = f.dgvPosition.Rows.Cast(Of DataGridViewRow).First(Function(r) CLng(r.Cells("NetQty").Value) = 50).Cells(0)
                  GetType(Control).GetMethod("OnDoubleClick", nonPublic).Invoke(f.dgvPosition, {EventArgs.Empty})
                  With Forms.frmTradeTrail
                      Assert.Same(f.MdiParent, .MdiParent)

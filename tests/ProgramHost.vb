@@ -14,8 +14,9 @@ Public Module ProgramHost
     Public Function Start() As frmMDI
         SyncLock GetType(ProgramHost)
             If uiThread Is Nothing Then
-                ' yesterday's dealer map: G1A and G1B trade for G1, MAPFROM for MAPTO
-                IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "Dealers.txt"), {"G1A,G1", "G1B,G1", "MAPFROM,MAPTO"})
+                ' yesterday's dealer map: G1A and G1B trade for G1, G1 and G2 for the desk DESK,
+                ' MAPFROM for MAPTO
+                IO.File.WriteAllLines(IO.Path.Combine(Application.StartupPath, "Dealers.txt"), {"G1A,G1", "G1B,G1", "G1,DESK", "G2,DESK", "MAPFROM,MAPTO"})
                 ' yesterday's limits: RULEDLR's NIFTY MTM at -1000; no alerts yet
                 Dim limits As String = "Dealer,Symbol,MTMCheck,MTM,ExposureCheck,Exposure,MarginCheck,Margin"
                 For Each limit As String In {"Equity", "Future", "Strike", "DN", "Gamma", "Theta", "Vega", "Rho"}
