@@ -97,24 +97,25 @@ Public Class DeltaViewTests
     <Fact>
     Public Sub DrillDownToPortfolioAndPositionOpensTheTradeTrail()
         StartIntraday()
-        ' TNFO, long the NIFTY future, also buys the call of the same expiry
-        IO.File.AppendAllText(TradeFile("NFO"), Line(27, ",", 0, 2002, 3, "NIFTY", 4, "27-Jan-2028", 5, 20000, 6, "CE", 11, "TNFO", 13, 1, 14, 20, 15, 350, 16, 2, 17, "",
-                                                     21, "27-Dec-2027 09:16:30", 23, 1) & vbCrLf)
-        Assert.True(WaitFor(Function() PositionQty(ePosTable.eToday, "TNFO", "2,35002") IsNot Nothing))
+        ' TTRL buys the NIFTY future and the call of the same expiry
+        IO.File.AppendAllText(TradeFile("NFO"), NFOLine(2201, "TTRL", "NIFTY", 1, 50, 20150) & vbCrLf &
+                              Line(27, ",", 0, 2202, 3, "NIFTY", 4, "27-Jan-2028", 5, 20000, 6, "CE", 11, "TTRL", 13, 1, 14, 20, 15, 350, 16, 2, 17, "",
+                                   21, "27-Dec-2027 09:16:30", 23, 1) & vbCrLf)
+        Assert.True(WaitFor(Function() PositionQty(ePosTable.eToday, "TTRL", "2,35002") IsNot Nothing))
         ' the margins' run computes the scenarios
         OnUI(Sub()
                  Forms.frmIntraday.txtSpanNFO.Text = DataFile("nsccl.spn")
                  Forms.frmIntraday.buttonLoad.PerformClick()
              End Sub)
         OnUI(Sub()
-                 Dim f As frmDeltaView = OpenDelta("NSE", "FO", "NIFTY", "", "TNFO")
+                 Dim f As frmDeltaView = OpenDelta("NSE", "FO", "NIFTY", "", "TTRL")
                  f.comboTable.SelectedItem = "Today"
                  Dim key = GetType(Control).GetMethod("OnKeyDown", nonPublic)
                  f.dgvDealers.CurrentCell = f.dgvDealers.Rows(0).Cells(0)
                  key.Invoke(f.dgvDealers, {New KeyEventArgs(Keys.Add)})
                  Assert.Equal("NIFTY", f.dgvPortfolio.Rows(0).Cells("Symbol").Value)
-                 ' TNFO holds NIFTY alone: the portfolio's scenario P&L is the dealer's
-                 Dim s1 As Double = CType(dealerHash("TNFO"), clsDealer).dSimScene(1)
+                 ' TTRL holds NIFTY alone: the portfolio's scenario P&L is the dealer's
+                 Dim s1 As Double = CType(dealerHash("TTRL"), clsDealer).dSimScene(1)
                  Assert.NotEqual(0.0, s1)
                  Assert.Equal(s1, CDbl(f.dgvPortfolio.Rows(0).Cells("Scene1").Value))
                  f.dgvPortfolio.CurrentCell = f.dgvPortfolio.Rows(0).Cells(0)
@@ -124,7 +125,7 @@ Public Class DeltaViewTests
                  GetType(Control).GetMethod("OnDoubleClick", nonPublic).Invoke(f.dgvPosition, {EventArgs.Empty})
                  With Forms.frmTradeTrail
                      Assert.Same(f.MdiParent, .MdiParent)
-                     Assert.Equal({2001L}, .DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CLng(r.Cells("TradeNo").Value)))
+                     Assert.Equal({2201L}, .DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CLng(r.Cells("TradeNo").Value)))
                      .Close()
                  End With
                  f.Close()
