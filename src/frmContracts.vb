@@ -51,7 +51,7 @@ Public Class frmContracts
             ' Expiry is a count of seconds from 1 Jan 1980, shown both raw and as a date; 86400
             ' gives 02 Jan 1980.
             Dim di_expiry As String = DateAdd("s", expiry, "01JAN1980")
-            Dim kExact As String = k / sx.PriceMultiplierBcast
+            Dim kExact As String = k / sx.PriceMultiplierContract
 
             lblSymbol.Text = contract
             lblOpt.Text = opt

@@ -36,6 +36,9 @@ Public Class frmStockWatch
             Next
             If comboExpiry.Items.Count > 0 Then comboExpiry.SelectedIndex = 0
             prevSym = comboSymbol.Text
+            ' The strikes, series and price that follow are rebuilt for the new symbol.
+            prevExp = ""
+            prevStr = ""
         Catch ex As Exception
         End Try
     End Sub

@@ -21,6 +21,11 @@ Public Class ViewerTests
                      .numClose.Value = 361.25
                      .buttonEdit.PerformClick()
                      Assert.Equal(36125L, sec.Close)
+                     ' a BSE currency option's strike, in rupees
+                     .ComboBox1.Text = "USDINR"
+                     .Button1.PerformClick()
+                     .DataGridView1.CurrentCell = .DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("Token").Value = 900002).Cells("Symbol")
+                     Assert.Equal("83.5", .lblSStrike.Text)
                      .Close()
                  End With
                  main.menuFutures.PerformClick()
@@ -48,7 +53,7 @@ Public Class ViewerTests
     End Sub
 
     <Fact>
-    Public Sub StockWatchShowsThePickedContractsPrice()
+    Public Sub StockWatchShowsEachPickedContractsPrice()
         Dim main As frmMDI = ProgramHost.Start()
         RunBOD()
         OnUI(Sub()
@@ -57,14 +62,16 @@ Public Class ViewerTests
                      Dim leave = GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                      .comboExchange.Text = "NSE"
                      leave.Invoke(.comboExchange, {EventArgs.Empty})
-                     .comboSymbol.Text = "RELIANCE"
-                     For Each c As ComboBox In {.comboSymbol, .comboExpiry, .comboStrike}
-                         leave.Invoke(c, {EventArgs.Empty})
+                     ' one symbol, then another: each with its first series listed and its price in rupees
+                     For Each symbol As String In {"RELIANCE", "TCS"}
+                         .comboSymbol.Text = symbol
+                         For Each c As ComboBox In {.comboSymbol, .comboExpiry, .comboStrike}
+                             leave.Invoke(c, {EventArgs.Empty})
+                         Next
+                         Dim sec As security = secHash("1," & symbol & "," & .comboOpt.Text)
+                         Assert.True(sec.Price > 0)
+                         Assert.Equal(CStr(sec.Price / 100), .lblLTP.Text)
                      Next
-                     ' the first series listed, with its price in rupees
-                     Dim sec As security = secHash("1,RELIANCE," & .comboOpt.Text)
-                     Assert.True(sec.Price > 0)
-                     Assert.Equal(CStr(sec.Price / 100), .lblLTP.Text)
                      .Close()
                  End With
              End Sub)
