@@ -114,13 +114,17 @@ Public Class clsDealer
     ''' <summary>
     ''' Fills dSimScene with the P&L of the dealer's net positions under each market move of
     ''' senerio, for one symbol and segment or, with "" or "(ALL)", for all, and each of its
-    ''' portfolios' dSimScene under the same moves.
+    ''' portfolios' dSimScene under the same moves. A portfolio's figures come from the net
+    ''' positions of its symbol, so they are computed once, for the net portfolio, and shared
+    ''' with the Prev and Today portfolios of that symbol.
     ''' </summary>
     Public Sub CalcScenerio(ByVal symbol As String, ByVal segment As String)
         clsPortfolio.CalcScenario(dealerid, symbol, segment, dSimScene)
-        For Each h As Hashtable In hPortfolio
-            For Each p As clsPortfolio In PortfolioList(h)
-                p.CalcScenario()
+        For Each p As clsPortfolio In PortfolioList(hPortfolio(ePosTable.eNet))
+            p.CalcScenario()
+            For Each t As ePosTable In {ePosTable.ePrev, ePosTable.eToday}
+                Dim q As clsPortfolio = Portfolio(t, p.Segment, p.Symbol)
+                If q IsNot Nothing Then p.dSimScene.CopyTo(q.dSimScene, 0)
             Next
         Next
     End Sub
