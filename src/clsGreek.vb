@@ -126,12 +126,11 @@ Public Class clsGreek
         End If
     End Sub
     ''' <summary>
-    ''' Does nothing until the security is subscribed. After that, secUnd must already be set
-    ''' because it is read without a check.
+    ''' Does nothing until the security is subscribed and has an underlying.
     ''' </summary>
     Public Sub Calculate()
         Dim e As System.EventArgs
-        If Not sec.isSubscribed Then Exit Sub
+        If Not sec.isSubscribed Or secUnd Is Nothing Then Exit Sub
         Dim secUndPrice As Double = Me.secUnd.Price
         Dim secPrice As Double = Me.sec.Price
         Dim secStrike As Double = Me.sec.Strike

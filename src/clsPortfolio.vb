@@ -331,13 +331,13 @@ Public Class clsPortfolio
                 If lpos.Security.Strike > 0 Then
                     'for sell position
                     If lpos.NetQty < 0 And blnLiveMargin Then
-                        dExposure += lpos.Security.greeks.Underlying.Price * lpos.NetQty
+                        dExposure += lpos.Security.greeks.Underlying.Price * Math.Abs(lpos.NetQty)
                     End If
                     dStrike += lpos.NetQty
                 Else
                     If blnLiveMargin Then
                         ' Futures add exposure on both sides, at the future's own price.
-                        dExposure += lpos.Security.Price * lpos.NetQty
+                        dExposure += lpos.Security.Price * Math.Abs(lpos.NetQty)
                     End If
                     dFuture += lpos.NetQty
                 End If
@@ -367,6 +367,8 @@ Public Class clsPortfolio
                 spandata.compdelta = Math.Min(lng, -1 * css)
             End If
             spandata.SpreadCharge = spandata.compdelta * spandata.SpreadCharge
+            ' The setter works out the exposure margin from the new exposure.
+            Exposure = dExposure
         End If
 
         If 0 And TableType = ePosTable.eNet Then

@@ -54,7 +54,7 @@ Public Class clsRMSAllow
         sBlocked = ""
     End Sub
 
-    Public Sub New(chk As Boolean, vAllow As Double, vBlock As Double)
+    Public Sub New(chk As Boolean, vAllow As String, vBlock As String)
         bCheck = chk
         sAllowed = vAllow
         sBlocked = vBlock

@@ -495,22 +495,22 @@ errHandler:
 
         ' Accepts "0", "c", "call" or anything starting with c for a call, and "1", "p", "put" or
         ' anything starting with p for a put; anything else returns 0.
+        ' Each is rewritten to "C" or "P" so the pricer's first-letter test and the arbitrage
+        ' check below see an uppercase letter.
         If CALLorPUT = "0" Then
-            lngCallPut = 0
+            lngCallPut = 0 : CALLorPUT = "C"
         ElseIf LCase(CALLorPUT) = "c" Then
-            lngCallPut = 0
+            lngCallPut = 0 : CALLorPUT = "C"
         ElseIf LCase(CALLorPUT) = "call" Then
-            lngCallPut = 0
+            lngCallPut = 0 : CALLorPUT = "C"
         ElseIf LCase(CALLorPUT) Like "c*" Then
-            ' Rewritten to "C" so the pricer's first-letter test and the arbitrage check below see
-            ' an uppercase letter.
             lngCallPut = 0 : CALLorPUT = "C"
         ElseIf CALLorPUT = "1" Then
-            lngCallPut = 1
+            lngCallPut = 1 : CALLorPUT = "P"
         ElseIf LCase(CALLorPUT) = "p" Then
-            lngCallPut = 1
+            lngCallPut = 1 : CALLorPUT = "P"
         ElseIf LCase(CALLorPUT) = "put" Then
-            lngCallPut = 1
+            lngCallPut = 1 : CALLorPUT = "P"
         ElseIf LCase(CALLorPUT) Like "p*" Then
             lngCallPut = 1 : CALLorPUT = "P"
         Else
@@ -564,7 +564,7 @@ errHandler:
         ' Doubles Guess until the price reaches the premium, e.g. 0.5, 1, 2, 4. The last guess
         ' that was too cheap becomes the lower bound.
         Do Until upperBoundGuess > 0
-            varTestPrice = ALL_GreeksPrice("BAS", CALLorPUT, UnadjustedPrice, StrikePrice, EndDate / 365, RiskFreeRate, DividendYield, Guess / 100)
+            varTestPrice = ALL_GreeksPrice("BAS", CALLorPUT, UnadjustedPrice, StrikePrice, EndDate / 365, RiskFreeRate, DividendYield, Guess / 100, AllowBelowIntrinsic)
             If varTestPrice < OptionPremium Then ' The guess is too small
                 intII = Guess
                 Guess = Guess * 2
@@ -580,7 +580,7 @@ errHandler:
         Do Until upperBoundGuess - intII <= Precision
             ' Bisection: each pass halves the bracket, so a width of 64 needs about 17 passes to
             ' get under 0.0005.
-            varTestPrice = ALL_GreeksPrice("BAS", CALLorPUT, UnadjustedPrice, StrikePrice, EndDate / 365, RiskFreeRate, DividendYield, Guess / 100)
+            varTestPrice = ALL_GreeksPrice("BAS", CALLorPUT, UnadjustedPrice, StrikePrice, EndDate / 365, RiskFreeRate, DividendYield, Guess / 100, AllowBelowIntrinsic)
             If varTestPrice < OptionPremium Then ' The guess is too small
                 intII = Guess
                 ' The price rises with volatility, so a price below the premium moves the lower
@@ -636,10 +636,10 @@ errHandler:
     Public Function IMktDirect(ByVal CALLorPUT As String, ByVal UnadjustedPrice As Double, ByVal StrikePrice As Double, ByVal StartDate As Double, ByVal EndDate As Double, ByVal OptionPremium As Double, ByVal ReqdIV As Double, ByVal RiskFreeRate As Double, Optional ByVal DividendYield As Double = 0, Optional ByVal WeekDaysOnlyMode As Boolean = False, Optional ByVal Precision As Double = 0.0005, Optional ByVal AllowBelowIntrinsic As Boolean = False) As Double
         ' One-step estimate of the spot that would give ReqdIV, using vega and delta at the
         ' current implied volatility. Returns 0 when ALL_Greeks fails.
-        Dim ImpVol As Double = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate, DividendYield, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
+        Dim ImpVol As Double = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate / 100, DividendYield / 100, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
         Dim optP, optT, optG, optR, optF, m_CallDelta As Double
         ' Rates and volatility are given in percent here, so they are divided by 100 for
-        ' ALL_Greeks.
+        ' IVol and ALL_Greeks.
         If ALL_Greeks("BAS", CALLorPUT, UnadjustedPrice, StrikePrice, EndDate / 365, RiskFreeRate / 100, DividendYield / 100, (ImpVol) / 100, optP, m_CallDelta, optT, optG, optF, optR) Then
 
             Dim IVDIFF2 As Double
@@ -765,7 +765,7 @@ errHandler:
             GoTo errHandler
         End If
 
-        ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate, DividendYield, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
+        ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate / 100, DividendYield / 100, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
         If ALL_Greeks("BAS", CALLorPUT, UnadjustedPrice, StrikePrice, EndDate / 365, RiskFreeRate / 100, DividendYield / 100, ImpVol / 100, optP, m_CallDelta, optT, optG, optV, optR) Then
             ' +1 for a call and -1 for a put, so the steps move spot in the direction that lowers
             ' implied volatility for the call.
@@ -776,25 +776,25 @@ errHandler:
                 ' a failed IVol counts as a volatility in these tests.
                 Do Until ReqdIV <= ImpVol Or UnadjustedPrice < 0 Or optV <= 0
                     UnadjustedPrice -= dblDirection * optV
-                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate, DividendYield, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
+                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate / 100, DividendYield / 100, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
                 Loop
                 ' Steps back by Precision until ImpVol is at least Precision below ReqdIV, or spot
                 ' turns negative.
                 Do Until ReqdIV - ImpVol >= Precision Or UnadjustedPrice < 0
                     UnadjustedPrice += dblDirection * Precision
-                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate, DividendYield, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
+                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate / 100, DividendYield / 100, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
                 Loop
             Else
                 ' The mirror case: coarse steps the other way until ImpVol falls to ReqdIV or
                 ' below.
                 Do Until ReqdIV >= ImpVol Or UnadjustedPrice < 0 Or optV <= 0
                     UnadjustedPrice += dblDirection * optV
-                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate, DividendYield, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
+                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate / 100, DividendYield / 100, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
                 Loop
                 ' Fine steps until ImpVol is no more than Precision below ReqdIV.
                 Do Until ReqdIV - ImpVol <= Precision Or UnadjustedPrice < 0
                     UnadjustedPrice -= dblDirection * Precision
-                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate, DividendYield, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
+                    ImpVol = IVol(CALLorPUT, UnadjustedPrice, StrikePrice, StartDate, EndDate, OptionPremium, RiskFreeRate / 100, DividendYield / 100, WeekDaysOnlyMode, Precision, AllowBelowIntrinsic)
                 Loop
             End If
             ' The spot is returned even if a loop stopped on a negative spot; 0 is returned when

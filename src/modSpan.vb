@@ -384,7 +384,7 @@ futopt:
 
                                                     'Handle Bad VIX
                                                     If SettleDate.Length = 8 Then
-                                                        SettleDate = SettleDate.Substring(6) & "-" & SettleDate.Substring(4, 2) & "-" & SettleDate.Substring(0, 4)
+                                                        SettleDate = SettleDate.Substring(0, 4) & "-" & SettleDate.Substring(4, 2) & "-" & SettleDate.Substring(6)
                                                         Expiry = DateDiff("s", "01JAN1980", SettleDate & " 14:30:00")
                                                     End If
                                                 End If
@@ -441,7 +441,7 @@ futopt:
                                                                 End Select
                                                             Next
                                                             SpanData.RiskArray = RiskArray
-                                                            Call updatespanfor(seg, Symbol, Expiry, Strike, Opt, SpanData)
+                                                            Call updatespanfor(curseg, Symbol, Expiry, Strike, Opt, SpanData)
                                                             ' Jumping to exitloop1 skips any opt children that
                                                             ' follow ra. The o, k, p, d and v elements must come
                                                             ' before ra, or they are not used for this contract.
@@ -462,7 +462,7 @@ futopt:
                                                     End Select
                                                 Next
                                                 SpanData.RiskArray = RiskArray
-                                                Call updatespanfor(seg, Symbol, Expiry, Strike, Opt, SpanData)
+                                                Call updatespanfor(curseg, Symbol, Expiry, Strike, Opt, SpanData)
                                                 ' Jumping to exitloop2 leaves the whole child loop
                                                 ' of this fut, series or phy element. Anything after
                                                 ' ra in that element is ignored.
@@ -836,9 +836,12 @@ exitloop2:
         'Span + Exposure
         If blnSpanBuzy = False Then
             blnSpanBuzy = True
-            CalculateSpanfor(seg)
-            CalculateExposurefor(seg)
-            blnSpanBuzy = False
+            Try
+                CalculateSpanfor(seg)
+                CalculateExposurefor(seg)
+            Finally
+                blnSpanBuzy = False
+            End Try
         End If
 
         Return ""
@@ -1179,10 +1182,10 @@ exitloop2:
                         ' test uses the seg argument, not the row's segment.
                         CurrentExposureCalc = CurrentExposureCalc + (CDbl(Math.Abs(r.Item("NetQty"))) * CDDivideConstant * 1.5) * underlyingprice
                     ElseIf (r.Item("Opt") Like ("C*") And _
-                            (r.Item("Strike") > (underlyingprice + ((underlyingprice * ITMExtraMarginPercent) / 100)))) Then
+                            (r.Item("Strike") < (underlyingprice - ((underlyingprice * ITMExtraMarginPercent) / 100)))) Then
                         CurrentExposureCalc = CurrentExposureCalc + (Math.Abs(r.Item("NetQty")) * ITMExtraMarginMultiplier * CDDivideConstant) * underlyingprice
                     ElseIf (r.Item("Opt") Like ("P*") And _
-                            (r.Item("Strike") < (underlyingprice - ((underlyingprice * ITMExtraMarginPercent) / 100)))) Then
+                            (r.Item("Strike") > (underlyingprice + ((underlyingprice * ITMExtraMarginPercent) / 100)))) Then
                         CurrentExposureCalc = CurrentExposureCalc + (Math.Abs(r.Item("NetQty")) * ITMExtraMarginMultiplier * CDDivideConstant) * underlyingprice
                     Else
                         CurrentExposureCalc = CurrentExposureCalc + (Math.Abs(r.Item("NetQty")) * CDDivideConstant) * underlyingprice
