@@ -73,7 +73,7 @@ Public Class frmIntraday
             op.InitialDirectory = System.IO.Path.GetDirectoryName(spanfilepath)
         End If
         If (op.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
-            If Dir(selectSpan) <> "" Then
+            If Dir(op.FileName) <> "" Then
                 selectSpan = op.FileName
             End If
         End If
@@ -530,7 +530,7 @@ Public Class frmIntraday
         If Me.chkBCM.CheckState = CheckState.Checked Then
             If Not System.IO.File.Exists(Me.txtContractBCM.Text) Then
                 Me.txtContractBCM.Focus()
-
+                Exit Sub
             End If
         End If
         If Me.chkBFO.CheckState = CheckState.Checked Then
@@ -581,24 +581,30 @@ Public Class frmIntraday
     End Sub
 
     Private Sub buttonLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonLoad.Click
+        ' A checked segment whose span path names a missing file gets focus and nothing is loaded;
+        ' an empty path loads no span file for that segment.
         If Me.chkNFO.CheckState = CheckState.Checked Then
-            If Not System.IO.File.Exists(Me.txtSpanNFO.Text) Then
+            If Not System.IO.File.Exists(Me.txtSpanNFO.Text) And Me.txtSpanNFO.Text <> "" Then
                 Me.txtSpanNFO.Focus()
+                Exit Sub
             End If
         End If
         If Me.chkNCD.CheckState = CheckState.Checked Then
-            If Not System.IO.File.Exists(Me.txtSpanNCD.Text) Then
+            If Not System.IO.File.Exists(Me.txtSpanNCD.Text) And Me.txtSpanNCD.Text <> "" Then
                 Me.txtSpanNCD.Focus()
+                Exit Sub
             End If
         End If
         If Me.chkBFO.CheckState = CheckState.Checked Then
-            If Not System.IO.File.Exists(Me.txtSpanBFO.Text) Then
+            If Not System.IO.File.Exists(Me.txtSpanBFO.Text) And Me.txtSpanBFO.Text <> "" Then
                 Me.txtSpanBFO.Focus()
+                Exit Sub
             End If
         End If
         If Me.chkBCD.CheckState = CheckState.Checked Then
-            If Not System.IO.File.Exists(Me.txtSpanBCD.Text) Then
+            If Not System.IO.File.Exists(Me.txtSpanBCD.Text) And Me.txtSpanBCD.Text <> "" Then
                 Me.txtSpanBCD.Focus()
+                Exit Sub
             End If
         End If
         buttonLoad.Enabled = False

@@ -194,7 +194,7 @@ Module modFeeder
                         thTcp.IsBackground = True
                         thTcp.Start()
                         If qrequest.Count > 0 Then
-                            While qrequest.Count > 0
+                            While qrequest.Count > 0 And sockTcp.Client.Connected
                                 If sockTcp.Client.Connected Then
                                     send(CStr(qrequest.Dequeue))
                                 End If

@@ -312,9 +312,11 @@ Public Class notisNFO
     ''' </summary>
     Private Sub loadTradeBCM(ByVal fullpath As String, ByRef affectedDealers As List(Of String))
         Dim fi As New System.IO.FileInfo(fullpath)
+        ' A shortened file was replaced, so it is reread from the start.
+        If fi.Length < bytesRead Then bytesRead = 0
         If fi.Length > bytesRead Then
+            Dim sr As System.IO.StreamReader = Nothing
             Try
-                Dim sr As System.IO.StreamReader
                 sr = New System.IO.StreamReader(fullpath)
                 sr.BaseStream.Seek(bytesRead, System.IO.SeekOrigin.Begin)
                 Dim strl As String = ""
@@ -464,6 +466,7 @@ Public Class notisNFO
                 frmMDI.StatusLableBCM.Text = "BCM : " & tradetime
             Catch ex As Exception
                 MsgBox(ex.Message, , "NOTIS BCM")
+                If sr IsNot Nothing Then sr.Close()
             End Try
         End If
     End Sub
@@ -842,11 +845,12 @@ Public Class notisNFO
                 prevlinestart = CInt(Me.linesRead)
             End If
         End If
-        ' Newest-first case: the walk starts at the last line and goes down to linesRead.
+        ' Newest-first case: new rows come in at the top, so the walk starts at the oldest row not
+        ' yet read and goes up to the first data line.
         If Not wanttogoforward Then
             wanttogoforward = False
-            prevlinestart = prevlineend
-            prevlineend = CInt(Me.linesRead)
+            prevlinestart = prevlineend - CInt(Me.linesRead) + IIf(dontread1startline, 1, 0)
+            prevlineend = IIf(dontread1startline, 1, 0)
             currentLine = -1
         End If
 
@@ -1383,8 +1387,8 @@ Public Class notisNFO
 
                             If Not wanttogoforward Then
                                 wanttogoforward = False
-                                prevlinestart = prevlineend
-                                prevlineend = CInt(Me.linesRead)
+                                prevlinestart = prevlineend - CInt(Me.linesRead) + IIf(dontread1startline, 1, 0)
+                                prevlineend = IIf(dontread1startline, 1, 0)
                                 currentLine = -1
                             End If
 
@@ -1486,7 +1490,7 @@ Public Class notisNFO
 
                         rowcount = rowcount + 1
                         strl = sr.ReadLine.Trim()
-                        If segment = eSegment.eNFO Then
+                        If segment = eSegment.eNFO Or segment = eSegment.eNCD Then
                             okayRead = LoadNFONCDRow(strl, posbuysell, affectedDealers, timeStr)
                         ElseIf segment = eSegment.eNCM Then
                             okayRead = LoadNCMRow(strl, posbuysell, affectedDealers, timeStr)
@@ -1553,8 +1557,8 @@ Public Class notisNFO
 
                             If Not wanttogoforward Then
                                 wanttogoforward = False
-                                prevlinestart = prevlineend
-                                prevlineend = CInt(Me.linesRead)
+                                prevlinestart = prevlineend - CInt(Me.linesRead)
+                                prevlineend = 0
                                 currentLine = -1
                             End If
 
@@ -1567,7 +1571,7 @@ Public Class notisNFO
 
                             For lineNO = frline To toline Step incr
                                 strl = file_contents(lineNO).Trim
-                                If Me.segment = eSegment.eNFO Then
+                                If Me.segment = eSegment.eNFO Or Me.segment = eSegment.eNCD Then
                                     opterror = LoadNFONCDRow(strl, posbuysell, affectedDealers, timeStr)
                                 ElseIf segment = eSegment.eNCM Then
                                     opterror = LoadNCMRow(strl, posbuysell, affectedDealers, timeStr)
@@ -1614,14 +1618,15 @@ Public Class notisNFO
     End Sub
 
     ''' <summary>
-    ''' Reads the in-house 34-column NFO file from bytesRead. Any other column count ends the pass
-    ''' with a message.
+    ''' Reads the in-house 34-column NFO file from bytesRead. Rows with any other column count are
+    ''' passed over with a message.
     ''' </summary>
     Private Sub loadTradeInhouse(ByVal fullpath As String, ByRef affectedDealers As List(Of String))
         Dim fi As New System.IO.FileInfo(fullpath)
+        If fi.Length < Me.bytesRead Then Me.bytesRead = 0
         If fi.Length > Me.bytesRead Then
+            Dim sr As System.IO.StreamReader = Nothing
             Try
-                Dim sr As System.IO.StreamReader
                 sr = New System.IO.StreamReader(fullpath)
                 sr.BaseStream.Seek(bytesRead, System.IO.SeekOrigin.Begin)
                 Dim strl As String = ""
@@ -1784,7 +1789,7 @@ Public Class notisNFO
                         End If
                     Else
                         MsgBox("NFO/NCD file csv columns = " & arr.Length & " Expected = 27")
-                        Exit Do
+                        Continue Do
                     End If
 
                 Loop
@@ -1801,6 +1806,7 @@ Public Class notisNFO
             Catch ex As Exception
                 MsgBox(ex.Message, , "NOTIS NFO/NCD")
                 oLog.Log(eLogCategory.eLogCategoryTradeFile, "NOTIS NFO/NCD Inhouse : " & ex.Message)
+                If sr IsNot Nothing Then sr.Close()
             End Try
         End If
     End Sub
@@ -1809,12 +1815,13 @@ Public Class notisNFO
     ''' over.
     ''' </summary>
     Private Sub loadTradeBCD(ByVal fullpath As String, ByRef affectedDealers As List(Of String))
+        Dim sr As System.IO.StreamReader = Nothing
         Try
             Dim fi As New System.IO.FileInfo(fullpath)
-
+            If fi.Length < bytesRead Then bytesRead = 0
             If fi.Length > bytesRead Then
                 AllDealers(False)
-                Dim sr As New System.IO.StreamReader(fullpath)
+                sr = New System.IO.StreamReader(fullpath)
                 sr.BaseStream.Seek(bytesRead, IO.SeekOrigin.Begin)
                 Do While Not sr.EndOfStream
 
@@ -1952,6 +1959,7 @@ Public Class notisNFO
         Catch ex As Exception
             MsgBox(ex.Message, , "NOTIS BCD")
             oLog.Log(eLogCategory.eLogCategoryTradeFile, "NOTIS BCD : " & ex.Message)
+            If sr IsNot Nothing Then sr.Close()
         End Try
 
     End Sub
@@ -1960,12 +1968,13 @@ Public Class notisNFO
     ''' or 34, client from 17 or 20, and name from 41 or 42.
     ''' </summary>
     Private Sub loadTradeBFO(ByVal fullpath As String, ByRef affectedDealers As List(Of String))
+        Dim sr As System.IO.StreamReader = Nothing
         Try
             Dim fi As New System.IO.FileInfo(fullpath)
-
+            If fi.Length < bytesRead Then bytesRead = 0
             If fi.Length > bytesRead Then
                 AllDealers(False)
-                Dim sr As New System.IO.StreamReader(fullpath)
+                sr = New System.IO.StreamReader(fullpath)
                 sr.BaseStream.Seek(bytesRead, IO.SeekOrigin.Begin)
                 Do While Not sr.EndOfStream
 
@@ -2095,6 +2104,7 @@ Public Class notisNFO
         Catch ex As Exception
             MsgBox(ex.Message, , "NOTIS BFO")
             oLog.Log(eLogCategory.eLogCategoryTradeFile, "NOTIS BFO : " & ex.Message)
+            If sr IsNot Nothing Then sr.Close()
         End Try
 
     End Sub

@@ -8,6 +8,15 @@ Public Class MarginTests
     Public Sub LoadSpanThenMarginReportShowsSpanExposureTotalAndPeak()
         StartIntraday()
         Dim main As frmMDI = ProgramHost.Start()
+        ' a span path to a missing file loads nothing
+        Dim missing As String = IO.Path.Combine(globApplicationPath, "nosuch.spn")
+        Messages.Clear()
+        OnUI(Sub()
+                 Forms.frmIntraday.txtSpanNFO.Text = missing
+                 Forms.frmIntraday.buttonLoad.PerformClick()
+             End Sub)
+        Assert.DoesNotContain(Messages, Function(m) m.Contains("Span File Load Complete"))
+        Assert.NotEqual(missing, spanfilefullpath(eSegment.eNFO))
         OnUI(Sub()
                  Forms.frmIntraday.txtSpanNFO.Text = DataFile("nsccl.spn")
                  Forms.frmIntraday.buttonLoad.PerformClick()
