@@ -154,14 +154,14 @@ Partial Module modBackofficeLoad
                     If IsDate(iqfeed(exptradedateI)) Then
                         exptradedate = CStr(iqfeed(exptradedateI))
                     End If
-                    ' Columns 12 and 13 are read only when column 12 is numeric. Otherwise both
-                    ' stay 0.
-                    If IsNumeric(CStr(iqfeed(oiQuantitySellI)).Trim()) Then
+                    ' Columns 12 and 13 are read only when both are numeric. Otherwise both stay 0,
+                    ' and so do columns 14 and 15 below.
+                    If IsNumeric(CStr(iqfeed(oiQuantitySellI)).Trim()) And IsNumeric(CStr(iqfeed(stpriceSellI)).Trim()) Then
                         oiQuantitySell = CStr(iqfeed(oiQuantitySellI)).Trim()
                         stpriceSell = CStr(iqfeed(stpriceSellI)).Trim()
                     End If
 
-                    If IsNumeric(CStr(iqfeed(contractOIClosetQuantityBuyIndex)).Trim()) Then
+                    If IsNumeric(CStr(iqfeed(contractOIClosetQuantityBuyIndex)).Trim()) And IsNumeric(CStr(iqfeed(contractOIClosetQuantitySellIndex)).Trim()) Then
                         contractOIClosestQuantityBuy = CStr(iqfeed(contractOIClosetQuantityBuyIndex)).Trim()
                         contractOIClosestQuantitySell = CStr(iqfeed(contractOIClosetQuantitySellIndex)).Trim()
                     End If
@@ -186,7 +186,7 @@ Partial Module modBackofficeLoad
                             End If
                             ' failedMatcheCode is a comma-terminated list, so each code is shown
                             ' only once per load.
-                            If InStr(failedMatcheCode, symbol & ",") <= 0 Then
+                            If InStr("," & failedMatcheCode, "," & symbol & ",") <= 0 Then
                                 failedMatcheCode = failedMatcheCode & symbol & ","
 
                                 oneLineLog = "BSE Symbol for Code " & expiry & " " & symbol & " Not Found!"
@@ -221,7 +221,7 @@ Partial Module modBackofficeLoad
                                     If Not (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
                                         Continue For
                                     End If
-                                    If InStr(failedMatcheCode, symbol & ",") <= 0 Then
+                                    If InStr("," & failedMatcheCode, "," & symbol & ",") <= 0 Then
                                         failedMatcheCode = failedMatcheCode & symbol & ","
 
                                         oneLineLog = "BSE Symbol for Code " & expiry & " " & symbol & " Not Found!"
@@ -292,7 +292,7 @@ skipit:
 
                                     If candidateRows.Count <= 0 Then
 
-                                        If InStr(failedMatcheCode, symbol & ",") <= 0 Then
+                                        If InStr("," & failedMatcheCode, "," & symbol & ",") <= 0 Then
                                             failedMatcheCode = failedMatcheCode & symbol & ","
 
                                             oneLineLog = "BSE Symbol for Code " & expiry & " " & symbol & " Not Found!"

@@ -107,8 +107,8 @@ Partial Module modBackofficeLoad
                         optType = arry(colSeriesStr).ToString.Trim
                     End If
 
-                    ' CLng and CDbl throw on blank or non-numeric text, which stops the whole load
-                    ' rather than just this row.
+                    ' A row with a blank or non-numeric quantity or value is skipped.
+                    If Not (IsNumeric(arry(colQty)) And IsNumeric(arry(colTradePriceOption)) And IsNumeric(arry(colDealPrice)) And IsNumeric(arry(colRemisiorStr))) Then Continue For
                     qty = CLng(arry(colQty).ToString.Trim)
                     tradePrice = CDbl(arry(colTradePriceOption).ToString.Trim)
                     dealPrice = CLng(arry(colDealPrice).ToString.Trim)
@@ -133,7 +133,7 @@ Partial Module modBackofficeLoad
                                 If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
                                     ' tmpstr2 lists symbols already reported, so each unknown code
                                     ' raises one message per file rather than one per row.
-                                    If InStr(tmpstr2, symbol + ",") <= 0 Then
+                                    If InStr("," & tmpstr2, "," & symbol & ",") <= 0 Then
                                         tmpstr2 += symbol + ","
                                         errorstr = "BSE Symbol for Code " & pcode & " " & symbol & " Not Found!"
                                         Console.WriteLine(errorstr)
@@ -173,7 +173,7 @@ Partial Module modBackofficeLoad
                                     symbol = CType(obj, security).Symbol
                                 Else
                                     If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                        If InStr(tmpstr2, symbol + ",") <= 0 Then
+                                        If InStr("," & tmpstr2, "," & symbol & ",") <= 0 Then
                                             tmpstr2 += symbol + ","
                                             errorstr = "BSE Symbol for Code " & pcode & " " & symbol & " Not Found!"
                                             Console.WriteLine(errorstr)
@@ -235,7 +235,7 @@ doneWithSec:
                                 seg2 = eSegment.eBCM
                                 rows = tableContracts.Select("Segment = " & seg2 & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
                                 If rows.Count <= 0 Then
-                                    If InStr(tmpstr2, symbol + ",") <= 0 Then
+                                    If InStr("," & tmpstr2, "," & symbol & ",") <= 0 Then
                                         tmpstr2 += symbol + ","
                                         errorstr = "BSE Symbol for Code " & pcode & " " & symbol & " Not Found!"
                                         Console.WriteLine(errorstr)

@@ -29,172 +29,174 @@ Partial Module modBackofficeLoad
         ncols = ws.UsedRange.Columns.Count
         Dim iToken As Long = 0, iExpiry As Long = 0, dStrike As Long = 0
         Dim sErrC As String = ""
-        For iRow = 1 To nrows
-            If iRow > nrows Then Exit For
-            Dim sScrips As Object = ws.Cells(iRow, sCol).value2
-            If sScrips IsNot Nothing Then
-                sScrips = Trim(UCase(sScrips))
-                If sScrips = "CAPITAL" _
-                Or sScrips Like "*DERIVATIVE*" Then
-                Else
-                    Continue For
-                End If
-                iToken = 0
-                Dim sScreenExpiry As String = ""
-                Dim iExpSrt As Long = 0, iStrike As Long = 0
-                Dim sOptType As String = ""
-                Dim sSym As String = "", sExchTok As String = ""
-                Dim iQty As Long = 0, dPrice As Double = 0, dMargin As Double = 0
-                Dim dVar As Long = 0, dExp As Long = 0, dSpec As Long = 0
-                Dim isCombined As Integer = 0
-
-                sSym = CStr(ws.Cells(iRow, vCol).value2).Trim
-                sExchTok = CStr(ws.Cells(iRow, iCol).value2).Trim
-                ' Quantity, price, var and margin cells must hold numbers, because an empty or
-                ' text cell raises a conversion error out of this sub.
-                iQty = CStr(ws.Cells(iRow, oCol).value2).Trim
-                dPrice = CStr(ws.Cells(iRow, rCol).value2).Trim
-                dVar = CStr(ws.Cells(iRow, uCol).value2).Trim
-                dMargin = CStr(ws.Cells(iRow, dCol).value2).Trim
-                Dim eSeg As eSegment
-                If sScrips = "CAPITAL" Then
-                    If IsNumeric(sExchTok) Then
-                        iToken = sExchTok
-                        eSeg = eSegment.eBCM
-
-                        ' Security keys take the form "<segment number>,<token>".
-                        Dim vSec As Object = secHash(eSeg & "," & CLng(sExchTok))
-                        If vSec IsNot Nothing Then
-                            Dim sSec As security = CType(vSec, security)
-                            sExchTok = sSec.Symbol
-                        Else
-                            If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                ' The message appears only during a BSE load, and for other loads
-                                ' the row is skipped silently.
-                                MsgBox("BSE Symbol for Code " & sExchTok & vbCrLf & "Not Found!", , "Can't Add")
-                            End If
-                            Continue For
-                        End If
+        Try
+            For iRow = 1 To nrows
+                If iRow > nrows Then Exit For
+                Dim sScrips As Object = ws.Cells(iRow, sCol).value2
+                If sScrips IsNot Nothing Then
+                    sScrips = Trim(UCase(sScrips))
+                    If sScrips = "CAPITAL" _
+                    Or sScrips Like "*DERIVATIVE*" Then
                     Else
-                        eSeg = eSegment.eNCM
+                        Continue For
                     End If
+                    iToken = 0
+                    Dim sScreenExpiry As String = ""
+                    Dim iExpSrt As Long = 0, iStrike As Long = 0
+                    Dim sOptType As String = ""
+                    Dim sSym As String = "", sExchTok As String = ""
+                    Dim iQty As Long = 0, dPrice As Double = 0, dMargin As Double = 0
+                    Dim dVar As Double = 0, dExp As Long = 0, dSpec As Long = 0
+                    Dim isCombined As Integer = 0
 
-                ElseIf sScrips Like "*DERIVATIVE*" Then
-                    If IsNumeric(sExchTok) Then
-                        iToken = sExchTok
-                        eSeg = eSegment.eBFO
-                        Dim vSec As Object = secHash(eSeg & "," & CLng(sExchTok))
-                        If vSec IsNot Nothing Then
-                            Dim sSec As security = CType(vSec, security)
-                            sExchTok = sSec.Symbol
-                        Else
-                            ' A derivative code missing from eBFO is retried as a BSE currency
-                            ' contract.
-                            vSec = secHash(eSegment.eBCD & "," & CLng(sExchTok))
+                    sSym = CStr(ws.Cells(iRow, vCol).value2).Trim
+                    sExchTok = CStr(ws.Cells(iRow, iCol).value2).Trim
+                    ' Quantity, price, var and margin cells must hold numbers, because an empty or
+                    ' text cell raises a conversion error out of this sub.
+                    iQty = CStr(ws.Cells(iRow, oCol).value2).Trim
+                    dPrice = CStr(ws.Cells(iRow, rCol).value2).Trim
+                    dVar = CStr(ws.Cells(iRow, uCol).value2).Trim
+                    dMargin = CStr(ws.Cells(iRow, dCol).value2).Trim
+                    Dim eSeg As eSegment
+                    If sScrips = "CAPITAL" Then
+                        If IsNumeric(sExchTok) Then
+                            iToken = sExchTok
+                            eSeg = eSegment.eBCM
+
+                            ' Security keys take the form "<segment number>,<token>".
+                            Dim vSec As Object = secHash(eSeg & "," & CLng(sExchTok))
                             If vSec IsNot Nothing Then
-                                sExchTok = CType(vSec, security).Symbol
+                                Dim sSec As security = CType(vSec, security)
+                                sExchTok = sSec.Symbol
                             Else
                                 If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
+                                    ' The message appears only during a BSE load, and for other loads
+                                    ' the row is skipped silently.
                                     MsgBox("BSE Symbol for Code " & sExchTok & vbCrLf & "Not Found!", , "Can't Add")
                                 End If
-
                                 Continue For
                             End If
-                        End If
-                    Else
-                        eSeg = eSegment.eNFO
-                    End If
-                    ' Currency symbols move eBFO to eBCD and eNFO to eNCD.
-                    If isCDSymbol(sExchTok) Then
-                        If eSeg = eSegment.eBFO Then
-                            eSeg = eSegment.eBCD
                         Else
-                            eSeg = eSegment.eNCD
+                            eSeg = eSegment.eNCM
                         End If
-                    End If
-                    ' Column 3 is read again with .value to get the displayed text "symbol expiry
-                    ' opttype strike". Missing trailing parts leave expiry, type and strike at
-                    ' zero or empty.
-                    sScreenExpiry = CStr(ws.Cells(iRow, yCol).value).Trim
-                    Dim a() As String = Split(sScreenExpiry, " ")
-                    If UBound(a) >= 0 Then
-                        sExchTok = a(0).Trim
-                    End If
-                    If UBound(a) >= 1 Then
-                        ' Expiry is stored as seconds since 01JAN1980 at 14:30:00 on the expiry
-                        ' date, the same epoch security uses for ScreenExpiry.
-                        iExpSrt = DateDiff("s", "01JAN1980", a(1).Trim & " 14:30:00")
-                    End If
-                    If UBound(a) >= 2 Then sOptType = a(2).Trim
-                    If UBound(a) >= 3 Then
-                        If eSeg = eSegment.eNCD Or eSeg = eSegment.eBCD Then
-                            ' Strike scaling matches security's price multiplier. A currency
-                            ' strike of 72.5 becomes 725,000,000, and 17500 becomes 1,750,000.
-                            iStrike = a(3).Trim * 10000000
-                        Else
-                            iStrike = a(3).Trim * 100
-                        End If
-                    End If
-                End If
-                If eSeg = eSegment.eNCM Then
-                    If seg = eSegment.eNCM Then
-                        ' The text must hold at least two space-separated words, and the second
-                        ' word is taken as the symbol.
-                        Dim sSplit() As String = Split(sExchTok)
-                        sExchTok = sSplit(1)
-                        If Count(tableContracts.Select("Segment = " & CInt(eSeg) & " AND Symbol = '" & sExchTok & "' AND Expiry <= 0 AND Strike <= 0")) <= 0 Then
-                            Continue For
-                        End If
-                    ElseIf seg = eSegment.eBCM Then
-                        ' For a BSE load, a symbol not found in NSE cash is mapped to the first
-                        ' BSE cash contract starting with its first word. The segment then
-                        ' switches to eBCM so the row passes the segment test.
-                        If iToken <= 0 Then
-                            If Count(tableContracts.Select("Segment = " & CInt(eSeg) & " AND Symbol = '" & sExchTok & "' AND Expiry <= 0 AND Strike <= 0")) <= 0 Then
-                                eSeg = eSegment.eBCM
-                                Dim aSym() As String = Split(sExchTok, " ")
-                                Dim cSMs() As DataRow = tableContracts.Select("Segment = " & CInt(eSeg) & " AND Symbol like '" & aSym(0) & "%' AND Expiry <= 0 AND Strike <= 0")
-                                If Count(cSMs) <= 0 Then
-                                    MsgBox("BSE Token for Symbol " & sExchTok & vbCrLf & "Not Found!", , "Can't Add")
-                                    Continue For
+
+                    ElseIf sScrips Like "*DERIVATIVE*" Then
+                        If IsNumeric(sExchTok) Then
+                            iToken = sExchTok
+                            eSeg = eSegment.eBFO
+                            Dim vSec As Object = secHash(eSeg & "," & CLng(sExchTok))
+                            If vSec IsNot Nothing Then
+                                Dim sSec As security = CType(vSec, security)
+                                sExchTok = sSec.Symbol
+                            Else
+                                ' A derivative code missing from eBFO is retried as a BSE currency
+                                ' contract.
+                                vSec = secHash(eSegment.eBCD & "," & CLng(sExchTok))
+                                If vSec IsNot Nothing Then
+                                    sExchTok = CType(vSec, security).Symbol
                                 Else
-                                    iToken = cSMs(0).Item("Token")
+                                    If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
+                                        MsgBox("BSE Symbol for Code " & sExchTok & vbCrLf & "Not Found!", , "Can't Add")
+                                    End If
+
+                                    Continue For
+                                End If
+                            End If
+                        Else
+                            eSeg = eSegment.eNFO
+                        End If
+                        ' Currency symbols move eBFO to eBCD and eNFO to eNCD.
+                        If isCDSymbol(sExchTok) Then
+                            If eSeg = eSegment.eBFO Then
+                                eSeg = eSegment.eBCD
+                            Else
+                                eSeg = eSegment.eNCD
+                            End If
+                        End If
+                        ' Column 3 is read again with .value to get the displayed text "symbol expiry
+                        ' opttype strike". Missing trailing parts leave expiry, type and strike at
+                        ' zero or empty.
+                        sScreenExpiry = CStr(ws.Cells(iRow, yCol).value).Trim
+                        Dim a() As String = Split(sScreenExpiry, " ")
+                        If UBound(a) >= 0 Then
+                            sExchTok = a(0).Trim
+                        End If
+                        If UBound(a) >= 1 Then
+                            ' Expiry is stored as seconds since 01JAN1980 at 14:30:00 on the expiry
+                            ' date, the same epoch security uses for ScreenExpiry.
+                            iExpSrt = DateDiff("s", "01JAN1980", a(1).Trim & " 14:30:00")
+                        End If
+                        If UBound(a) >= 2 Then sOptType = a(2).Trim
+                        If UBound(a) >= 3 Then
+                            If eSeg = eSegment.eNCD Or eSeg = eSegment.eBCD Then
+                                ' Strike scaling matches security's price multiplier. A currency
+                                ' strike of 72.5 becomes 725,000,000, and 17500 becomes 1,750,000.
+                                iStrike = a(3).Trim * 10000000
+                            Else
+                                iStrike = a(3).Trim * 100
+                            End If
+                        End If
+                    End If
+                    If eSeg = eSegment.eNCM Then
+                        If seg = eSegment.eNCM Then
+                            ' The text must hold at least two space-separated words, and the second
+                            ' word is taken as the symbol.
+                            Dim sSplit() As String = Split(sExchTok)
+                            sExchTok = sSplit(1)
+                            If Count(tableContracts.Select("Segment = " & CInt(eSeg) & " AND Symbol = '" & sExchTok & "' AND Expiry <= 0 AND Strike <= 0")) <= 0 Then
+                                Continue For
+                            End If
+                        ElseIf seg = eSegment.eBCM Then
+                            ' For a BSE load, a symbol not found in NSE cash is mapped to the first
+                            ' BSE cash contract starting with its first word. The segment then
+                            ' switches to eBCM so the row passes the segment test.
+                            If iToken <= 0 Then
+                                If Count(tableContracts.Select("Segment = " & CInt(eSeg) & " AND Symbol = '" & sExchTok & "' AND Expiry <= 0 AND Strike <= 0")) <= 0 Then
+                                    eSeg = eSegment.eBCM
+                                    Dim aSym() As String = Split(sExchTok, " ")
+                                    Dim cSMs() As DataRow = tableContracts.Select("Segment = " & CInt(eSeg) & " AND Symbol like '" & aSym(0) & "%' AND Expiry <= 0 AND Strike <= 0")
+                                    If Count(cSMs) <= 0 Then
+                                        MsgBox("BSE Token for Symbol " & sExchTok & vbCrLf & "Not Found!", , "Can't Add")
+                                        Continue For
+                                    Else
+                                        iToken = cSMs(0).Item("Token")
+                                    End If
                                 End If
                             End If
                         End If
                     End If
-                End If
-                ' Rows for other segments are parsed but dropped, so the same file can be loaded
-                ' once per segment.
-                If eSeg = seg Then
-                    Dim sErr As String = ""
-                    Dim ret As Integer = positionAdd(1, sSym, eSeg, iToken, sExchTok, iExpSrt, iStrike, sOptType, iQty, dPrice, dVar, dMargin, 0, sErr)
-                    If ret > 0 Then
-                        Dim oDlr As Object = dealerHash(sSym)
-                        If oDlr IsNot Nothing Then
-                            ' A dealer is appended once per added row, so the list can hold
-                            ' duplicates.
-                            affectedDealers.Add(CType(oDlr, clsDealer))
+                    ' Rows for other segments are parsed but dropped, so the same file can be loaded
+                    ' once per segment.
+                    If eSeg = seg Then
+                        Dim sErr As String = ""
+                        Dim ret As Integer = positionAdd(1, sSym, eSeg, iToken, sExchTok, iExpSrt, iStrike, sOptType, iQty, dPrice, dVar, dMargin, 0, sErr)
+                        If ret > 0 Then
+                            Dim oDlr As Object = dealerHash(sSym)
+                            If oDlr IsNot Nothing Then
+                                ' A dealer is appended once per added row, so the list can hold
+                                ' duplicates.
+                                affectedDealers.Add(CType(oDlr, clsDealer))
+                            End If
+                        ElseIf sErr <> "" Then
+                            sErrC &= sErr & vbCrLf
                         End If
-                    ElseIf sErr <> "" Then
-                        sErrC &= sErr & vbCrLf
                     End If
                 End If
-            End If
-            ' The status bar is refreshed every 500 rows.
-            If iRow Mod 500 = 0 Then
-                frmMDI.StatusLabelGneral.Text = iRow & " / " & nrows
-            End If
-        Next
-        frmMDI.StatusLabelGneral.Text = iRow & " / " & nrows
-
-        ' The workbook is closed unsaved and, where Excel is a COM object, that object is released
-        ' so the hidden Excel instance can exit.
-        exlsApp.ActiveWorkbook.Close(False)
-        exlsApp.Workbooks.Close()
-        exlsApp.Quit()
-        If System.Runtime.InteropServices.Marshal.IsComObject(exlsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(exlsApp)
-        exlsApp = Nothing
+                ' The status bar is refreshed every 500 rows.
+                If iRow Mod 500 = 0 Then
+                    frmMDI.StatusLabelGneral.Text = iRow & " / " & nrows
+                End If
+            Next
+            frmMDI.StatusLabelGneral.Text = iRow - 1 & " / " & nrows
+        Finally
+            ' The workbook is closed unsaved, also after a row's conversion error, and, where Excel is
+            ' a COM object, that object is released so the hidden Excel instance can exit.
+            exlsApp.ActiveWorkbook.Close(False)
+            exlsApp.Workbooks.Close()
+            exlsApp.Quit()
+            If System.Runtime.InteropServices.Marshal.IsComObject(exlsApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(exlsApp)
+            exlsApp = Nothing
+        End Try
         tEnd = Date.Now
         tElapse = tEnd.Subtract(tStart)
         Console.WriteLine("ExcelBackoffice Load " & seg & " Took : " & tElapse.Hours & ":" & tElapse.Minutes & ":" & tElapse.Seconds & ":" & tElapse.Milliseconds & ":[" & tElapse.Ticks & "]")

@@ -192,7 +192,7 @@ Partial Module modBackofficeLoad
                                 If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
                                     ' Each missing code is reported once per file, and only when a
                                     ' BSE segment is being loaded.
-                                    If InStr(errstr, symbol & ",") <= 0 Then
+                                    If InStr("," & errstr, "," & symbol & ",") <= 0 Then
                                         errstr += symbol & ","
                                         cline = "BSE Symbol for Code " & scrpid & " " & symbol & " Not Found!"
                                         Console.WriteLine(cline)
@@ -223,7 +223,7 @@ Partial Module modBackofficeLoad
                                     symbol = a.Symbol
                                 Else
                                     If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
-                                        If InStr(errstr, symbol & ",") <= 0 Then
+                                        If InStr("," & errstr, "," & symbol & ",") <= 0 Then
                                             errstr += symbol & ","
                                             cline = "BSE Symbol for Code " & scrpid & " " & symbol & " Not Found!"
                                             Console.WriteLine(cline)
@@ -287,7 +287,7 @@ Partial Module modBackofficeLoad
                                     sg = eSegment.eBCM
                                     dtrow = tableContracts.Select("Segment = " & sg & " AND Symbol = '" & Replace(symbol, "'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
                                     If dtrow.Count <= 0 Then
-                                        If InStr(errstr, symbol & ",") <= 0 Then
+                                        If InStr("," & errstr, "," & symbol & ",") <= 0 Then
                                             errstr += symbol & ","
                                             cline = "BSE Symbol for Code " & scrpid & " " & symbol & " Not Found!"
                                             Console.WriteLine(cline)

@@ -123,7 +123,7 @@ Partial Module modBackofficeLoad
                                 ' one raises a single message per load. The row is skipped either
                                 ' way.
                                 If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                    If (InStr(bseNseCombinedSymbol, symbol & ",") > 0) Then
+                                    If (InStr("," & bseNseCombinedSymbol, "," & symbol & ",") > 0) Then
                                         Continue For
                                     Else
                                         bseNseCombinedSymbol = bseNseCombinedSymbol & symbol & ","
@@ -159,7 +159,7 @@ Partial Module modBackofficeLoad
                                     symbol = CType(secobj2, security).Symbol
                                 Else
                                     If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                        If (InStr(bseNseCombinedSymbol, symbol & ",") > 0) Then
+                                        If (InStr("," & bseNseCombinedSymbol, "," & symbol & ",") > 0) Then
                                             Continue For
                                         Else
                                             bseNseCombinedSymbol = bseNseCombinedSymbol & symbol & ","
@@ -218,7 +218,7 @@ Partial Module modBackofficeLoad
                                     loadSegment = eSegment.eBCM
                                     rowa = tableContracts.Select("Segment = " & loadSegment & " AND Symbol = '" & symbol & "' AND Expiry <= 0 AND Strike <= 0")
                                     If (rowa.Count <= 0) Then
-                                        If InStr(bseNseCombinedSymbol, symbol & ",") > 0 Then
+                                        If InStr("," & bseNseCombinedSymbol, "," & symbol & ",") > 0 Then
                                             Continue For
                                         End If
                                         bseNseCombinedSymbol = bseNseCombinedSymbol & symbol & ","

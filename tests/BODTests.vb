@@ -77,5 +77,14 @@ Public Class BODTests
         IO.File.WriteAllLines(file, {"SrNo,ClientId,X,Exchange,X,Scrip,Expiry,NetQty,X,Price,X,X,X,X", "1,D9,X,NSE_CASH,X,RELIANCE,,-50,X,120.5,X,X,X,X"})
         OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
         Assert.Equal(6025.0, tableNetPos(ePosTable.ePrev).Rows.Find(New Object() {"D9", 1, 2885})("NetVal"))
+        ' rows with a quantity but no number beside it are passed over, not the whole file: the
+        ' 18-field layout whose dealer fills cells 4 and 5, and the 15-field one ("A" and "HO")
+        IO.File.WriteAllLines(file, {"1,X,X,X,D15,D15,X,RELIANCE,EQ,,,,10,,0,0,X,X", "2,X,X,X,D15,D15,X,RELIANCE,EQ,,,,0,0,4,X,X,X",
+                                     "3,X,X,X,D16,D16,X,TCS,EQ,,,,6,20400,0,0,X,X"})
+        OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
+        Assert.Equal(6L, NetQty("D16", "1,11536"))
+        IO.File.WriteAllLines(file, {"1,A,D17,HO,X,X,RELIANCE,EQ,,,,,25000,0,0", "2,A,D17,HO,X,X,TCS,EQ,,,,5,17000,0,0"})
+        OnUI(Sub() LoadExcelBackOffice(eSegment.eNCM, file, New List(Of clsDealer)))
+        Assert.Equal(5L, NetQty("D17", "1,11536"))
     End Sub
 End Class
