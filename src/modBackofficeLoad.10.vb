@@ -113,6 +113,7 @@ Partial Module modBackofficeLoad
         failedMatcheCode = ""
         oneLineLog = ""
         Lines = File.ReadAllLines(filename)
+        sr.Close()
         If Lines.Length > 0 Then
             count = Lines.Length
 
@@ -338,7 +339,6 @@ skipit:
             Next
         End If
 
-        sr.Close()
 
         Dim t1 As DateTime = Now()
         Dim time As TimeSpan = t1.Subtract(t0)

@@ -59,6 +59,7 @@ Partial Module modBackofficeLoad
         Dim obj As Object
 
         Dim lines() As String = System.IO.File.ReadAllLines(filename)
+        istream.Close()
         If (lines.Length > 0) Then
             Dim rowcountmax = lines.Length
             For rowcount As Integer = 0 To lines.Length - 1
@@ -276,7 +277,6 @@ doneWithSec:
             Next rowcount
         End If
 
-        istream.Close()
 
         Dim et As Date = Now
         Dim span As TimeSpan

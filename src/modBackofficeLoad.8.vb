@@ -78,6 +78,7 @@ Partial Module modBackofficeLoad
         Dim cline As String = ""
 
         Dim contents() As String = IO.File.ReadAllLines(filename)
+        sReader.Close()
 
         If contents.Length > 0 Then
 
@@ -323,7 +324,6 @@ Partial Module modBackofficeLoad
 
 
         End If
-        sReader.Close()
         t2 = Now
         Dim ss As TimeSpan = t2.Subtract(t1)
         Console.WriteLine("ExcelBackoffice Load " & seg & " Took : " & ss.Hours & ":" & ss.Minutes & ":" & ss.Seconds & ":" & ss.Milliseconds & ":[" & ss.Ticks & "]")

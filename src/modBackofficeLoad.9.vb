@@ -57,6 +57,7 @@ Partial Module modBackofficeLoad
         Dim maxline As Integer
         Dim x1 As Integer
         lines = IO.File.ReadAllLines(filename)
+        sr.Close()
         If lines.Length > 0 Then
             maxline = lines.Length
             For x1 = 0 To lines.Length - 1
@@ -255,7 +256,6 @@ Partial Module modBackofficeLoad
             Next
         End If
 
-        sr.Close()
         Dim LoadEnd As Date = Now
         Dim loadTime As TimeSpan = LoadEnd.Subtract(LoadStart)
         Console.WriteLine("ExcelBackoffice Load " & seg & " Took : " & loadTime.Hours & ":" & loadTime.Minutes & ":" & loadTime.Seconds & ":" & loadTime.Milliseconds & ":[" & loadTime.Ticks & "]")
