@@ -59,6 +59,7 @@ Partial Module modBackofficeLoad
 
 
         lines = System.IO.File.ReadAllLines(filename)
+        sr.Close()
 
 
         If lines.Length > 0 Then
@@ -166,7 +167,7 @@ Partial Module modBackofficeLoad
                                 ' the row is skipped either way. NotFound makes each code warn
                                 ' once per file.
                                 If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
-                                    If InStr(NotFound, (ScripName & ",")) <= 0 Then
+                                    If InStr("," & NotFound, "," & ScripName & ",") <= 0 Then
                                         NotFound = NotFound & ScripName & ","
                                         sMsg = "BSE Symbol for Code " & NSECode & " " & ScripName & " Not Found!"
                                         Console.WriteLine(sMsg)
@@ -202,7 +203,7 @@ Partial Module modBackofficeLoad
                                         ScripName = CType(secObj, security).Symbol
                                     Else
                                         If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
-                                            If InStr(NotFound, (ScripName & ",")) <= 0 Then
+                                            If InStr("," & NotFound, "," & ScripName & ",") <= 0 Then
                                                 NotFound = NotFound & ScripName & ","
                                                 sMsg = "BSE Symbol for Code " & NSECode & " " & ScripName & " Not Found!"
                                                 Console.WriteLine(sMsg)
@@ -274,7 +275,7 @@ Partial Module modBackofficeLoad
                                     ScripSegment = eSegment.eBCM
                                     dr = tableContracts.Select("Segment = " & ScripSegment & " AND Symbol = '" & Replace(ScripName, "'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
                                     If dr.Count <= 0 Then
-                                        If InStr(NotFound, (ScripName & ",")) <= 0 Then
+                                        If InStr("," & NotFound, "," & ScripName & ",") <= 0 Then
                                             NotFound = NotFound & ScripName & ","
                                             sMsg = "BSE Symbol for Code " & NSECode & " " & ScripName & " Not Found!"
                                             Console.WriteLine(sMsg)
@@ -321,7 +322,6 @@ Partial Module modBackofficeLoad
         End If
 
 
-        sr.Close()
 
         Dim t2a As Date = Now
         Dim ts2 As TimeSpan = t2a.Subtract(t)

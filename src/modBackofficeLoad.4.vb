@@ -39,6 +39,7 @@ Partial Module modBackofficeLoad
 
         Dim Fields() As String
         Dim lines() As String = System.IO.File.ReadAllLines(filename)
+        inData.Close()
         Dim lineCount As Integer = lines.Length
 
         For i As Integer = 0 To lineCount - 1
@@ -82,7 +83,7 @@ Partial Module modBackofficeLoad
                                 If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
                                     ' symNotFound is a comma-joined list, so each unresolved code
                                     ' is reported only once per load.
-                                    If InStr(symNotFound, sym & ",") <= 0 Then
+                                    If InStr("," & symNotFound, "," & sym & ",") <= 0 Then
                                         symNotFound &= sym & ","
                                         sErr = "BSE Symbol for Code " & secID & " " & sym & " Not Found!"
                                         Console.WriteLine(sErr)
@@ -114,7 +115,7 @@ Partial Module modBackofficeLoad
                                     sym = sec.Symbol
                                 Else
                                     If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
-                                        If InStr(symNotFound, sym & ",") <= 0 Then
+                                        If InStr("," & symNotFound, "," & sym & ",") <= 0 Then
                                             symNotFound &= sym & ","
                                             sErr = "BSE Symbol for Code " & secID & " " & sym & " Not Found!"
                                             Console.WriteLine(sErr)
@@ -196,7 +197,7 @@ Partial Module modBackofficeLoad
                                     Dim fields1() As String = Split(sym, " ")
                                     Dim rows1() As DataRow = tableContracts.Select("Segment = " & secSeg & " AND Symbol like '" & fields1(0).Replace("'", "''") & "%' AND Expiry <= 0 AND Strike <= 0")
                                     If rows1.Count <= 0 Then
-                                        If InStr(symNotFound, sym & ",") <= 0 Then
+                                        If InStr("," & symNotFound, "," & sym & ",") <= 0 Then
                                             symNotFound &= sym & ","
                                             sErr = "BSE Symbol for Code " & secID & " " & sym & " Not Found!"
                                             Console.WriteLine(sErr)

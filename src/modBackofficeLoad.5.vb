@@ -64,6 +64,7 @@ Partial Module modBackofficeLoad
 
         ' The whole file is read at once. currentrow is 1-based so the status shows "n / total".
         fields = System.IO.File.ReadAllLines(filename)
+        sr.Close()
         Dim lineCount As Integer = fields.Length
         For i = 0 To lineCount - 1
             currentrow = i + 1
@@ -129,7 +130,7 @@ Partial Module modBackofficeLoad
                             If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
                                 ' Each missing code is reported once per load. notFoundStr keeps
                                 ' them as a comma-separated list.
-                                If InStr(notFoundStr, code & ",") <= 0 Then
+                                If InStr("," & notFoundStr, "," & code & ",") <= 0 Then
                                     notFoundStr = notFoundStr & code & ","
                                     msg = "BSE Symbol for Code " & ul & " " & code & " Not Found!"
                                     Console.WriteLine(msg)
@@ -167,7 +168,7 @@ Partial Module modBackofficeLoad
                                 code = CType(sec, security).Symbol
                             Else
                                 If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                    If InStr(notFoundStr, code & ",") <= 0 Then
+                                    If InStr("," & notFoundStr, "," & code & ",") <= 0 Then
                                         notFoundStr = notFoundStr & code & ","
                                         msg = "BSE Symbol for Code " & ul & " " & code & " Not Found!"
                                         Console.WriteLine(msg)
@@ -213,10 +214,11 @@ Partial Module modBackofficeLoad
                             strike = CDbl(fields1(3).Trim()) * 100
                         End If
                     End If
-                ElseIf scripType Like "EXPENSES" And seg = eSegment.eNFO Then
+                ElseIf scripType Like "EXPENSES*" And seg = eSegment.eNFO Then
                     ' An expense line is booked as one unit bought and one sold on NIFTY at the
                     ' base expiry (52200 seconds). The file's buy and sell amounts are carried
                     ' through unchanged.
+                    currentSeg = eSegment.eNFO
                     code = "NIFTY"
                     expiry = DateDiff("s", "01JAN1980", "01JAN1980 14:30:00")
                     strike = 0
@@ -261,7 +263,7 @@ Partial Module modBackofficeLoad
                                 tmpstocks = Split(code, " ")
                                 rows = tableContracts.Select("Segment = " & currentSeg & " AND " & "Symbol like '" & tmpstocks(0) & "%' AND Expiry <= 0 AND Strike <= 0")
                                 If rows.Count <= 0 Then
-                                    If InStr(notFoundStr, code & ",") <= 0 Then
+                                    If InStr("," & notFoundStr, "," & code & ",") <= 0 Then
                                         notFoundStr = notFoundStr & code & ","
                                         msg = "BSE Symbol for Code " & ul & " " & code & " Not Found!"
                                         Console.WriteLine(msg)

@@ -133,7 +133,7 @@ Partial Module modBackofficeLoad
                                 If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
                                     ' strSymbolBlank is a comma-separated list, so each missing
                                     ' code is reported once per file.
-                                    If InStr(strSymbolBlank, strsymbol + ",") <= 0 Then
+                                    If InStr("," & strSymbolBlank, "," & strsymbol & ",") <= 0 Then
                                         strSymbolBlank = strSymbolBlank + strsymbol + ","
                                         strErrs = "BSE Symbol for Code " & Token & " " & strsymbol & " Not Found!"
                                         Console.WriteLine(strErrs)
@@ -160,7 +160,7 @@ Partial Module modBackofficeLoad
                                     strsymbol = eqsec.Symbol
                                 Else
                                     If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
-                                        If InStr(strSymbolBlank, strsymbol + ",") <= 0 Then
+                                        If InStr("," & strSymbolBlank, "," & strsymbol & ",") <= 0 Then
                                             strSymbolBlank = strSymbolBlank + strsymbol + ","
                                             strErrs = "BSE Symbol for Code " & Token & " " & strsymbol & " Not Found!"
                                             Console.WriteLine(strErrs)
@@ -238,7 +238,7 @@ Partial Module modBackofficeLoad
                                     Dim strs As String() = Split(strsymbol, " ")
                                     rows = tableContracts.Select("Segment = " & CStr(lineSeg) & " AND Symbol like '" & Replace(strs(0), "'", "''") & "%' AND Expiry <= 0 AND Strike <= 0")
                                     If rows.Count <= 0 Then
-                                        If InStr(strSymbolBlank, strsymbol + ",") <= 0 Then
+                                        If InStr("," & strSymbolBlank, "," & strsymbol & ",") <= 0 Then
                                             strSymbolBlank = strSymbolBlank + strsymbol + ","
                                             strErrs = "BSE Symbol for Code " & Token & " " & strsymbol & " Not Found!"
                                             Console.WriteLine(strErrs)
