@@ -81,6 +81,10 @@ Public Class clsPostSave
             Dim parent As XmlNode = doc.SelectSingleNode("//Forms")
             parent.AppendChild(node)
         Else
+            ' A record made by SaveFontColorMy has no position attributes yet.
+            For Each a As String In {"left", "top", "width", "height"}
+                If node.Attributes(a) Is Nothing Then node.Attributes.Append(doc.CreateAttribute(a))
+            Next
             node.Attributes("left").Value = form.Left.ToString
             node.Attributes("top").Value = form.Top.ToString
             node.Attributes("width").Value = form.Width.ToString
@@ -101,7 +105,9 @@ Public Class clsPostSave
             End If
         Next
 
-        If node IsNot Nothing Then
+        ' A record without a stored position, made by SaveFontColorMy or chksave, leaves the
+        ' window where it is.
+        If node IsNot Nothing AndAlso node.Attributes("left") IsNot Nothing AndAlso node.Attributes("left").Value <> "" Then
             form.Left = Convert.ToInt32(node.Attributes("left").Value)
             form.Top = Convert.ToInt32(node.Attributes("top").Value)
             form.Width = Convert.ToInt32(node.Attributes("width").Value)
@@ -135,8 +141,8 @@ Public Class clsPostSave
             lAttrib.Value = s
             node.Attributes.Append(nmAttrib)
             ' These empty position attributes give the record the full set that Save's update
-            ' branch writes by name. Load's Convert.ToInt32 throws on these empty values until
-            ' Save has filled them.
+            ' branch writes by name. Load passes over these empty values until Save has filled
+            ' them.
             node.Attributes.Append(doc.CreateAttribute("left"))
             node.Attributes.Append(doc.CreateAttribute("top"))
             node.Attributes.Append(doc.CreateAttribute("width"))

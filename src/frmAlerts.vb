@@ -35,13 +35,14 @@ Public Class frmAlerts
         ' grid columns, in this order.
         Dim alertString As String = time & "," & ruledealer & "," & ruleSymbol & "," & dealer & "," & Symbol & "," & type
         If IsNumeric(UsedValue) Then
-            ' Numeric values are rounded to four places, so 12.345678 shows as 12.3457.
-            alertString &= "," & Math.Round(CDbl(UsedValue), 4)
+            ' Numeric values, given and shown with a point, are rounded to four places, so
+            ' 12.345678 shows as 12.3457.
+            alertString &= "," & Math.Round(Val(UsedValue), 4).ToString(Globalization.CultureInfo.InvariantCulture)
         Else
             alertString &= "," & UsedValue
         End If
         If IsNumeric(RMSValue) Then
-            alertString &= "," & Math.Round(CDbl(RMSValue), 4)
+            alertString &= "," & Math.Round(Val(RMSValue), 4).ToString(Globalization.CultureInfo.InvariantCulture)
         Else
             alertString &= "," & RMSValue
         End If

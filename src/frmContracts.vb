@@ -68,6 +68,8 @@ Public Class frmContracts
     End Sub
 
     Private Sub buttonEdit_Click(sender As System.Object, e As System.EventArgs) Handles buttonEdit.Click
+        ' Nothing is picked before View, or when it matched no contract.
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         Dim key As String = DataGridView1.Item("Segment", DataGridView1.CurrentRow.Index).Value & "," & DataGridView1.Item("Token", DataGridView1.CurrentRow.Index).Value
         Dim sx As security = secHash.Item(key)
         If Not sx Is Nothing Then

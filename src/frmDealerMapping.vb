@@ -75,7 +75,9 @@ Public Class frmDealerMapping
         ' name once.
         If e.RowIndex >= 1 Then
             If e.Value = DataGridView1.Rows(e.RowIndex - 1).Cells(e.ColumnIndex).Value Then
-                e.Graphics.FillRectangle(New SolidBrush(e.CellStyle.BackColor), e.CellBounds)
+                Using brush As New SolidBrush(e.CellStyle.BackColor)
+                    e.Graphics.FillRectangle(brush, e.CellBounds)
+                End Using
                 e.PaintBackground(e.CellBounds, False)
                 e.Handled = True
             End If

@@ -182,8 +182,8 @@ Partial Public Class frmDeltaView
                         Dim gptotalMtm As Double = 0
                         Dim gptodayMtm As Double = 0
                         Dim gptotalMtmValue As Double = 0
-                        Dim gpnetDelta As Long = 0
-                        Dim gpnetDValue As Long = 0
+                        Dim gpnetDelta As Double = 0
+                        Dim gpnetDValue As Double = 0
                         Dim gpnetGamma As Double = 0
                         Dim gpnetTheta As Double = 0
                         Dim gpnetVega As Double = 0
@@ -193,8 +193,6 @@ Partial Public Class frmDeltaView
                             gptotalMtm += tdealer.SumMtm
                             gptodayMtm += tdealer.SumToday
                             gptotalMtmValue += tdealer.SumMtmValue
-                            ' gpnetDelta and gpnetDValue are Long, so each addition of a Double
-                            ' sum is rounded to a whole number before the total is shown.
                             gpnetDelta += tdealer.SumDelta
                             gpnetDValue += tdealer.SumDValue
                             gpnetGamma += tdealer.SumGamma
@@ -408,9 +406,10 @@ Partial Public Class frmDeltaView
         Dim CD As clsDealer
         For Each ND In dealerHash
             CD = ND.Value
-            ' When blnSkipNumericDealers is set, dealers with numeric ids are left out.
+            ' When blnSkipNumericDealers is set, dealers with numeric ids are left out, but for those
+            ' that roll up to the head office.
             If blnSkipNumericDealers Then
-                If IsNumeric(CD.id) Then Continue For
+                If IsNumeric(CD.id) And CD.MapDealer <> "(HO)" Then Continue For
             End If
 
             If Me.comboDealer.Text <> "" And Me.comboDealer.Text <> "(ALL)" Then

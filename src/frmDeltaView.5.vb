@@ -43,6 +43,7 @@ Partial Public Class frmDeltaView
                 .SelectedIndex = Math.Max(.Items.IndexOf(str), 0)
             Else
                 whrstrSegment = ""
+                Call comboSegment_SelectedIndexChanged(comboSegment, EventArgs.Empty)
             End If
         End With
 
@@ -462,9 +463,9 @@ Jump:
     End Sub
 
     Private Sub ShowDataPortfolio()
-        ' Acts only when the pane is collapsed. It loads the pane by calling the RowEnter handler
-        ' for the current row, so the grid must have a current cell or CurrentCell is Nothing.
-        If SplitContainer4.Panel2Collapsed = True Then
+        ' Acts only when the pane is collapsed and the grid has a current row. It loads the pane by
+        ' calling the RowEnter handler for that row.
+        If SplitContainer4.Panel2Collapsed = True And dgvDealers.CurrentCell IsNot Nothing Then
             SplitContainer4.Panel2Collapsed = False
             dgvDealers_RowEnter(dgvDealers, New DataGridViewCellEventArgs(dgvDealers.CurrentCell.ColumnIndex,
                                                                           dgvDealers.CurrentCell.RowIndex))
@@ -472,7 +473,7 @@ Jump:
     End Sub
 
     Private Sub ShowDataPosition()
-        If SplitContainer3.Panel2Collapsed = True Then
+        If SplitContainer3.Panel2Collapsed = True And dgvPortfolio.CurrentCell IsNot Nothing Then
             SplitContainer3.Panel2Collapsed = False
             dgvPortfolio_RowEnter(dgvPortfolio, New DataGridViewCellEventArgs(dgvPortfolio.CurrentCell.ColumnIndex,
                                                                               dgvPortfolio.CurrentCell.RowIndex))

@@ -292,12 +292,13 @@ Public Class frmRMSAdd
     End Sub
 
     Private Sub txtAllowed_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAllowed.TextChanged
-        ' A comma disables both Add and Edit. Lists must be pipe-delimited, for example "ABC|XYZ".
+        ' A comma in either list disables both Add and Edit. Lists must be pipe-delimited, for
+        ' example "ABC|XYZ".
         If InStr(Me.txtAllowed.Text, ",") > 0 Then
             MsgBox("Comma(,) not allowed here , use pipe(|) delimited list")
             buttonAdd.Enabled = False
             buttonEdit.Enabled = False
-        Else
+        ElseIf InStr(Me.txtBlocked.Text, ",") <= 0 Then
             buttonAdd.Enabled = True
             buttonEdit.Enabled = True
         End If
@@ -308,7 +309,7 @@ Public Class frmRMSAdd
             MsgBox("Comma(,) not allowed here , use pipe(|) delimited list")
             buttonAdd.Enabled = False
             buttonEdit.Enabled = False
-        Else
+        ElseIf InStr(Me.txtAllowed.Text, ",") <= 0 Then
             buttonAdd.Enabled = True
             buttonEdit.Enabled = True
         End If

@@ -165,9 +165,10 @@ Public Class frmSimulation
         View()
     End Sub
     Sub View()
-        ' The method exits without a message when Down exceeds Up, Diff is not positive, or To is
-        ' before From. The yyyyMMdd strings compare in date order and ignore the time of day.
-        If numMktDown.Value > numMktUp.Value Then Exit Sub
+        ' The method exits without a message when the range's low end, Down steps below zero, is
+        ' above its high end, Diff is not positive, or To is before From. The yyyyMMdd strings
+        ' compare in date order and ignore the time of day.
+        If -numMktDown.Value > numMktUp.Value Then Exit Sub
         If numMktDiff.Value <= 0 Then Exit Sub
         If Format(dtpTo.Value, "yyyyMMdd") < Format(dtpFrom.Value, "yyyyMMdd") Then Exit Sub
         Dim strSelection As String = ""

@@ -47,9 +47,9 @@ Public Class frmStockWatch
         Dim expi As Integer = 0
 
         If IsDate(comboExpiry.Text) Then
-            ' DateDiff returns seconds from the typed date to 01JAN1980, so 02JAN1980 gives
-            ' -86400.
-            expi = CInt(DateDiff("s", comboExpiry.Text, "01JAN1980"))
+            ' DateDiff returns seconds from 01JAN1980 to the typed date, so 02JAN1980 gives
+            ' 86400.
+            expi = CInt(DateDiff("s", "01JAN1980", comboExpiry.Text))
         ElseIf IsNumeric(comboExpiry.Text) Then
             expi = CInt(comboExpiry.Text)
         End If
@@ -66,6 +66,8 @@ Public Class frmStockWatch
         End If
         If comboStrike.Items.Count > 0 Then comboStrike.SelectedIndex = 0
         prevExp = comboExpiry.Text
+        ' The series and price that follow are rebuilt for the new expiry.
+        prevStr = ""
     End Sub
 
     Private Sub comboStrike_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles comboStrike.LostFocus
@@ -77,13 +79,17 @@ Public Class frmStockWatch
         End If
 
         Dim str As String = "Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'"
-        If Not comboExpiry.Text = "" Then str &= " and Expiry = " & comboExpiry.Text
+        ' An expiry typed as a date is taken in seconds from 01JAN1980, as in the expiry box.
+        If Not comboExpiry.Text = "" Then str &= " and Expiry = " & If(IsDate(comboExpiry.Text), DateDiff("s", "01JAN1980", comboExpiry.Text), Val(comboExpiry.Text))
 
         str &= " and Strike = " & strik
         comboOpt.Items.Clear()
-        For Each rw As DataRow In tableContracts.Select(str).CopyToDataTable.DefaultView.ToTable(True, "OptType").Rows
-            comboOpt.Items.Add(rw(0))
-        Next
+        ' CopyToDataTable throws on an empty match, so a strike that matches nothing lists none.
+        If tableContracts.Select(str).Length > 0 Then
+            For Each rw As DataRow In tableContracts.Select(str).CopyToDataTable.DefaultView.ToTable(True, "OptType").Rows
+                comboOpt.Items.Add(rw(0))
+            Next
+        End If
 
         If comboOpt.Items.Count > 0 Then comboOpt.SelectedIndex = 0
         prevStr = comboStrike.Text

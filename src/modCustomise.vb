@@ -5,9 +5,9 @@ Module modCustomise
         ' The dialog is seeded with the current colour, so Cancel returns cColor unchanged.
         Dim dlgColorPicker As New ColorDialog
         dlgColorPicker.Color = cColor
-        dlgColorPicker.ShowDialog()
         dlgColorPicker.AllowFullOpen = True
         dlgColorPicker.AnyColor = True
+        dlgColorPicker.ShowDialog()
         Return dlgColorPicker.Color
     End Function
 

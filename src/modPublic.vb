@@ -242,13 +242,17 @@ Public Module modPublic
         If p.Triggered(index) Then Exit Sub
         p.Triggered(index) = True
         Dim time As String = Format(Now, "HH:mm:ss")
+        ' The figures are written with a point, whatever the machine's decimal separator, so a
+        ' line keeps its eight comma-separated fields.
+        Dim usedText As String = Math.Round(used, 4).ToString(Globalization.CultureInfo.InvariantCulture)
+        Dim limitText As String = Math.Round(limit, 4).ToString(Globalization.CultureInfo.InvariantCulture)
         SyncLock rmsHash
             IO.File.AppendAllText(globApplicationPath & "\Alerts.txt", time & "," & p.RMS.id & "," & p.RMS.symbol & "," & p.id & "," & p.Symbol & "," & type & "," & _
-                                  Math.Round(used, 4) & "," & Math.Round(limit, 4) & vbCrLf)
+                                  usedText & "," & limitText & vbCrLf)
         End SyncLock
         OnUIThread(Sub()
                        For Each f As frmAlerts In Application.OpenForms.OfType(Of frmAlerts).ToList
-                           f.Alert(p.RMS.id, p.RMS.symbol, type, p.id, p.Symbol, used, limit, time)
+                           f.Alert(p.RMS.id, p.RMS.symbol, type, p.id, p.Symbol, usedText, limitText, time)
                        Next
                    End Sub)
     End Sub

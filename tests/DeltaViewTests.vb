@@ -64,6 +64,14 @@ Public Class DeltaViewTests
                  f.comboQty.SelectedItem = "ZERO"
                  Assert.Null(DealerRow(f, "DVOPEN"))
                  Assert.NotNull(DealerRow(f, "DVFLAT"))
+                 ' plus on empty grids opens nothing
+                 f = OpenDelta("NSE", "CM", "TCS", "", "DVFLAT")
+                 f.comboQty.SelectedItem = "OUT"
+                 Assert.Equal(0, f.dgvDealers.Rows.Count)
+                 Dim key = GetType(Control).GetMethod("OnKeyDown", nonPublic)
+                 key.Invoke(f.dgvDealers, {New KeyEventArgs(Keys.Add)})
+                 key.Invoke(f.dgvPortfolio, {New KeyEventArgs(Keys.Add)})
+                 Assert.True(f.SplitContainer4.Panel2Collapsed And f.SplitContainer3.Panel2Collapsed)
                  f.Close()
              End Sub)
     End Sub
@@ -129,6 +137,24 @@ Public Class DeltaViewTests
                      .Close()
                  End With
                  f.Close()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ScreenWhoseSavedRecordHoldsOnlyItsLookOpensWithItAndSavesItsPlaceAtClose()
+        RunBOD()
+        OnUI(Sub()
+                 If Forms.frmDeltaView.Visible Then Forms.frmDeltaView.Close()
+                 Dim sv As New clsPostSave
+                 For Each n As Xml.XmlNode In sv.doc.SelectNodes("//Form[@name='Delta Screen']").Cast(Of Xml.XmlNode).ToList
+                     n.ParentNode.RemoveChild(n)
+                 Next
+                 sv.SaveFontColorMy("Delta Screen", Drawing.Color.White, Drawing.Color.Black, Drawing.Color.Blue, Drawing.Color.Red, "Arial", 9, "Bold")
+                 Dim f As frmDeltaView = OpenDelta("NSE", "FO", "NIFTY", "", "(ALL)")
+                 Assert.True(f.dgvPosition.Font.Bold)
+                 Dim left As String = CStr(f.Left)
+                 f.Close()
+                 Assert.Equal(left, New clsPostSave().doc.SelectSingleNode("//Form[@name='Delta Screen']").Attributes("left").Value)
              End Sub)
     End Sub
 

@@ -19,6 +19,12 @@ Public Class LimitTests
                  Forms.frmRMSSettings.buttonAdd.PerformClick()
                  With Forms.frmRMSAdd
                      Assert.Same(main, .MdiParent)
+                     ' a comma in the allowed list keeps Add off while the blocked list is typed
+                     .txtAllowed.Text = "TCS,INFY"
+                     .txtBlocked.Text = "X"
+                     Assert.False(.buttonAdd.Enabled)
+                     .txtAllowed.Text = ""
+                     .txtBlocked.Text = ""
                      .chkMTM.Checked = True
                      .numMTMShort.Value = -500
                      .buttonAdd.PerformClick()
@@ -96,6 +102,15 @@ Public Class LimitTests
                      .comboDealer.Text = "AL1"
                      .buttonView.PerformClick()
                      Assert.Equal({"AL1"}, .DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Dealer").Value)).Distinct)
+                     ' a figure with decimals, where the decimal separator is a comma, keeps its cell
+                     Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                     Try
+                         .Alert("AL1", "TCS", "MTM", "AL1", "TCS", "-1234.56789", "-1000.5")
+                     Finally
+                         Threading.Thread.CurrentThread.CurrentCulture = culture
+                     End Try
+                     Assert.Equal({"MTM", "-1234.5679", "-1000.5"}, {"Type", "UsedValue", "SetValue"}.Select(Function(c) CStr(.DataGridView1.Rows(0).Cells(c).Value)))
                      .Close()
                  End With
              End Sub)

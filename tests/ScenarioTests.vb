@@ -60,6 +60,11 @@ Public Class ScenarioTests
                      Assert.Equal({-5.0, 0.0, 5.0}, .DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(x) CDbl(x.Cells(0).Value)))
                      Assert.Equal(Math.Round(10 * p * 1.05 - 26000, 0), CDbl(.DataGridView1.Rows(2).Cells(1).Value))
                      Assert.Equal(CDbl(.DataGridView1.Rows(2).Cells(1).Value), CDbl(.DataGridView1.Rows(2).Cells(2).Value))
+                     ' more steps down than up: -10% to +5%
+                     .numMktDown.Value = 2
+                     .buttonView.PerformClick()
+                     Assert.Equal({-10.0, -5.0, 0.0, 5.0}, .DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(x) CDbl(x.Cells(0).Value)))
+                     .numMktDown.Value = 1
                      ' with the option: no move today is the booked MTM, and the long call gains as the market rises
                      .comboSymbol.SelectedItem = "NIFTY"
                      .comboDealer.SelectedItem = "SIMO"

@@ -11,6 +11,8 @@ Public Class ViewerTests
         OnUI(Sub()
                  main.menuContracts.PerformClick()
                  With Forms.frmContracts
+                     ' Edit with no contract picked yet does nothing
+                     .buttonEdit.PerformClick()
                      .ComboBox1.Text = "NIFTY"
                      .Button1.PerformClick()
                      Assert.Equal({"NIFTY", "NIFTY", "NIFTY"}, Column(.DataGridView1, "Symbol"))
@@ -72,6 +74,18 @@ Public Class ViewerTests
                          Assert.True(sec.Price > 0)
                          Assert.Equal(CStr(sec.Price / 100), .lblLTP.Text)
                      Next
+                     ' an expiry typed as a date, then a strike that matches nothing, list no series
+                     .comboExpiry.Text = "27-Jan-2028"
+                     leave.Invoke(.comboExpiry, {EventArgs.Empty})
+                     leave.Invoke(.comboStrike, {EventArgs.Empty})
+                     Assert.Equal(0, .comboOpt.Items.Count)
+                     .comboExpiry.Text = "0"
+                     leave.Invoke(.comboExpiry, {EventArgs.Empty})
+                     leave.Invoke(.comboStrike, {EventArgs.Empty})
+                     Assert.Equal(1, .comboOpt.Items.Count)
+                     .comboStrike.Text = "5"
+                     leave.Invoke(.comboStrike, {EventArgs.Empty})
+                     Assert.Equal(0, .comboOpt.Items.Count)
                      .Close()
                  End With
              End Sub)
