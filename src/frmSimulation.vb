@@ -165,9 +165,9 @@ Public Class frmSimulation
         View()
     End Sub
     Sub View()
-        ' The method exits without a message when the range's low end, Down steps below zero, is
-        ' above its high end, Diff is not positive, or To is before From. The yyyyMMdd strings
-        ' compare in date order and ignore the time of day.
+        ' The method exits without a message when the lowest move (Down steps below zero) is above
+        ' the highest (Up steps above it), Diff is not positive, or To is before From. The
+        ' yyyyMMdd strings compare in date order and ignore the time of day.
         If -numMktDown.Value > numMktUp.Value Then Exit Sub
         If numMktDiff.Value <= 0 Then Exit Sub
         If Format(dtpTo.Value, "yyyyMMdd") < Format(dtpFrom.Value, "yyyyMMdd") Then Exit Sub
