@@ -194,9 +194,12 @@ Module modFeeder
                         thTcp.IsBackground = True
                         thTcp.Start()
                         If qrequest.Count > 0 Then
-                            While qrequest.Count > 0 And sockTcp.Client.Connected
+                            While qrequest.Count > 0
                                 If sockTcp.Client.Connected Then
                                     send(CStr(qrequest.Dequeue))
+                                Else
+                                    ' The rest wait in the queue for the next connect.
+                                    Exit While
                                 End If
 
                             End While
