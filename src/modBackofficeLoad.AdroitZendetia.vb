@@ -7,25 +7,23 @@ Partial Module modBackofficeLoad
     ''' </summary>
     Public Sub LoadBackOfficeCSV_ADROIT_CM(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim mystartTime As DateTime = Now
-        Dim csvFilename As String = filename
 
         Dim linevals As Object
         Dim sr As IO.StreamReader
         Dim rowstr As String = ""
         Dim pos_code As Integer = 0
-        Dim pos_contract_id As Integer = 1
-        Dim pos_expiry_date As Integer = 2
+        Dim pos_symbol As Integer = 1
+        Dim pos_series As Integer = 2
         Dim pos_cumulative_quantity As Integer = 3
         Dim pos_price As Integer = 4
 
         Dim dealer_code As String = ""
-        Dim expiry_date As String = ""
+        Dim symbol As String = ""
         Dim quantity As Long = 0
         Dim price As Double = 0
 
-        Dim strProductName As String = ""
-        Dim productname As String = ""
-        Dim serial_no As Long = 0
+        Dim series As String = ""
+        Dim token As Long = 0
         Dim value As Double = 0
         ' segment is fixed to eNCM, so rows are posted only when the caller passes seg = eNCM.
         Dim segment As eSegment = eSegment.eNCM
@@ -38,19 +36,18 @@ Partial Module modBackofficeLoad
             ' quotes, so a quoted value holding a comma also changes the count.
             If linevals.Length = 5 Then
 
-                serial_no = 0
-                strProductName = ""
+                token = 0
+                series = ""
                 dealer_code = ""
-                expiry_date = ""
+                symbol = ""
 
                 quantity = 0
                 value = 0
 
-                ' Columns as read are 0 dealer, 1 expiry_date, 2 product name, 3 signed quantity
-                ' and 4 price. The pos_ names do not follow this order.
+                ' Columns are 0 dealer, 1 symbol, 2 series, 3 signed quantity and 4 price.
                 dealer_code = CStr(linevals(pos_code)).Trim
-                expiry_date = CStr(linevals(pos_contract_id)).Trim
-                strProductName = CStr(linevals(pos_expiry_date)).Trim
+                symbol = CStr(linevals(pos_symbol)).Trim
+                series = CStr(linevals(pos_series)).Trim
                 quantity = CLng(CStr(linevals(pos_cumulative_quantity)).Trim)
                 price = CDbl(CStr(linevals(pos_price)).Trim)
                 ' For example, quantity -50 at price 120.5 gives value -6025.
@@ -74,7 +71,7 @@ Partial Module modBackofficeLoad
                             sellValue = Math.Abs(value)
                         End If
                         Dim strerr As String = ""
-                        Dim rv As Integer = modPublic.positionAdd(1, dealer_code, segment, serial_no, expiry_date, 0, 0, strProductName, buyQty, buyValue, sellQty, sellValue, 0, strerr)
+                        Dim rv As Integer = modPublic.positionAdd(ePosTable.ePrev, dealer_code, segment, token, symbol, 0, 0, series, buyQty, buyValue, sellQty, sellValue, 0, strerr)
                         ' Only a positive rv counts as success, and the dealer is added only if
                         ' dealerHash holds the code. A non-positive rv with an empty strerr goes
                         ' unreported.
@@ -108,33 +105,32 @@ Partial Module modBackofficeLoad
     ''' </summary>
     Public Sub LoadBackOfficeCSV_ADROIT_FO(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim mystartTime As DateTime = Now
-        Dim csvFilename As String = filename
         Dim linevals As Object
         Dim sr As IO.StreamReader
         Dim rowstr As String = ""
         Dim pos_code As Integer = 0
-        Dim pos_product As Integer = 2
+        Dim pos_symbol As Integer = 2
         Dim pos_expiry As Integer = 4
-        Dim pos_instrumenttype As Integer = 6
+        Dim pos_strike As Integer = 6
         Dim pos_optiontype As Integer = 5
-        Dim pos_strike As Integer = 8
-        Dim pos_quantity As Integer = 7
+        Dim pos_quantity As Integer = 8
+        Dim pos_price As Integer = 7
 
         Dim dealer_code As String = ""
         Dim expiry_date As String = ""
-        Dim instrumenttype As String = ""
-        Dim productname As String = ""
+        Dim symbol As String = ""
+        Dim optiontype As String = ""
         Dim quantity As Long = 0
         Dim price As Double = 0
 
-        Dim serial_no As Long = 0
+        Dim token As Long = 0
         Dim value As Double = 0
 
         ' segment is fixed to eNFO. The cash-segment skip never fires, the ×100 scaling is the
         ' branch taken, and rows post only when seg = eNFO.
         Dim segment As eSegment = eSegment.eNFO
-        Dim strike_date As Long = 0
-        Dim contract_value As Double = 0
+        Dim expiry As Long = 0
+        Dim strike As Double = 0
 
         Dim rv As Integer = 0
         Dim strerr As String = ""
@@ -145,46 +141,45 @@ Partial Module modBackofficeLoad
             linevals = Split(rowstr, ",")
             If linevals.Length = 10 Then
 
-                serial_no = 0
-                strike_date = 0
-                contract_value = 0
-                productname = ""
+                token = 0
+                expiry = 0
+                strike = 0
+                optiontype = ""
                 dealer_code = ""
-                instrumenttype = ""
+                symbol = ""
                 quantity = 0
                 value = 0
                 price = 0
 
-                ' Columns as read are 0 dealer, 2 instrumenttype, 4 expiry, 6 contract_value, 5
-                ' product name, 8 signed quantity and 7 price. The pos_ names do not match these
-                ' contents.
+                ' Columns are 0 dealer, 2 symbol, 4 expiry, 5 option type, 6 strike, 7 price and
+                ' 8 signed quantity.
                 dealer_code = CStr(linevals(pos_code)).Trim
-                instrumenttype = CStr(linevals(pos_product)).Trim
+                symbol = CStr(linevals(pos_symbol)).Trim
                 expiry_date = CStr(linevals(pos_expiry)).Trim
                 ' Seconds from 01JAN1980 00:00 to 14:30 on the expiry day, so an expiry of
                 ' 02JAN1980 gives 86400 + 52200 = 138600. Both strings are converted by VB date
                 ' parsing under the current culture, and text that does not parse throws.
-                strike_date = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
-                contract_value = CDbl(CStr(linevals(pos_instrumenttype)).Trim)
-                productname = CStr(linevals(pos_optiontype)).Trim
-                quantity = CLng(CStr(linevals(pos_strike)).Trim)
-                price = CDbl(CStr(linevals(pos_quantity)).Trim)
+                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                strike = CDbl(CStr(linevals(pos_strike)).Trim)
+                optiontype = CStr(linevals(pos_optiontype)).Trim
+                quantity = CLng(CStr(linevals(pos_quantity)).Trim)
+                price = CDbl(CStr(linevals(pos_price)).Trim)
                 value = quantity * price
 
                 If (segment = eSegment.eNCM Or segment = eSegment.eBCM) Then
                     Continue Do
                 End If
-                strike_date = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
                 If segment = eSegment.eNCD Or segment = eSegment.eBCD Then
-                    contract_value = contract_value * 10000000
+                    strike = strike * 10000000
                 Else
                     ' Scaling turns the value into a whole number before CLng, so 245.75 becomes
                     ' 24575. CLng rounds any fraction left over to the nearest even number.
-                    contract_value = contract_value * 100
+                    strike = strike * 100
                 End If
-                ' A zero or negative contract_value posts the row with an empty product name.
-                If contract_value <= 0 Then
-                    productname = ""
+                ' A zero or negative strike posts the row with an empty option type.
+                If strike <= 0 Then
+                    optiontype = ""
                 End If
                 'order style:
                 If (segment = seg) Then
@@ -202,8 +197,8 @@ Partial Module modBackofficeLoad
                         sellValue = sellQty * price
                     End If
                     strerr = ""
-                    ' serial_no is always 0 here.
-                    rv = modPublic.positionAdd(1, dealer_code, segment, serial_no, instrumenttype, strike_date, CLng(contract_value), productname, buyQty, buyValue, sellQty, sellValue, 0, strerr)
+                    ' token is always 0 here.
+                    rv = modPublic.positionAdd(ePosTable.ePrev, dealer_code, segment, token, symbol, expiry, CLng(strike), optiontype, buyQty, buyValue, sellQty, sellValue, 0, strerr)
                     If (rv > 0) Then
                         Dim d As Object
                         d = dealerHash(dealer_code)
@@ -229,30 +224,26 @@ Partial Module modBackofficeLoad
 #Region "ZENDETIA"
 
     ''' <summary>
-    ''' ZENDETIA cash layout: dealer in column 1 and column 0 ignored, expiry_date from column 2,
-    ''' quantity from 3 and price from 4. No product name is read, so strProductName is always
-    ''' passed empty.
+    ''' ZENDETIA cash layout: dealer in column 1 and column 0 ignored, symbol from column 2,
+    ''' quantity from 3 and price from 4. No series is read, so series is always passed empty.
     ''' </summary>
     Public Sub LoadBackOfficeCSV_ZENDETIA_CM(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim mystartTime As DateTime = Now
-        Dim csvFilename As String = filename
         Dim linevals As Object
         Dim sr As IO.StreamReader
         Dim rowstr As String = ""
         Dim pos_code As Integer = 1
-        Dim pos_contract_id As Integer = 2
-        Dim pos_expiry_date As Integer = 2
+        Dim pos_symbol As Integer = 2
         Dim pos_cumulative_quantity As Integer = 3
         Dim pos_price As Integer = 4
 
         Dim dealer_code As String = ""
-        Dim expiry_date As String = ""
+        Dim symbol As String = ""
         Dim quantity As Long = 0
         Dim price As Double = 0
 
-        Dim strProductName As String = ""
-        Dim productname As String = ""
-        Dim serial_no As Long = 0
+        Dim series As String = ""
+        Dim token As Long = 0
         Dim value As Double = 0
         ' As in the ADROIT cash loader, rows post only when seg = eNCM.
         Dim segment As eSegment = eSegment.eNCM
@@ -263,16 +254,16 @@ Partial Module modBackofficeLoad
             linevals = Split(rowstr, ",")
             If linevals.Length = 5 Then
 
-                serial_no = 0
-                strProductName = ""
+                token = 0
+                series = ""
                 dealer_code = ""
-                expiry_date = ""
+                symbol = ""
 
                 quantity = 0
                 value = 0
 
                 dealer_code = CStr(linevals(pos_code)).Trim
-                expiry_date = CStr(linevals(pos_contract_id)).Trim
+                symbol = CStr(linevals(pos_symbol)).Trim
                 ' A non-numeric quantity, such as a heading row, skips the row before CLng can
                 ' throw. The price column is not checked this way.
                 If (Not IsNumeric(CStr(linevals(pos_cumulative_quantity)).Trim)) Then Continue Do
@@ -296,7 +287,7 @@ Partial Module modBackofficeLoad
                             sellValue = Math.Abs(value)
                         End If
                         Dim strerr As String = ""
-                        Dim rv As Integer = modPublic.positionAdd(1, dealer_code, segment, serial_no, expiry_date, 0, 0, strProductName, buyQty, buyValue, sellQty, sellValue, 0, strerr)
+                        Dim rv As Integer = modPublic.positionAdd(ePosTable.ePrev, dealer_code, segment, token, symbol, 0, 0, series, buyQty, buyValue, sellQty, sellValue, 0, strerr)
                         If (rv > 0) Then
                             Dim d As Object
                             d = dealerHash(dealer_code)
@@ -323,31 +314,30 @@ Partial Module modBackofficeLoad
     ''' </summary>
     Public Sub LoadBackOfficeCSV_ZENDETIA_FO(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim mystartTime As DateTime = Now
-        Dim csvFilename As String = filename
         Dim linevals As Object
         Dim sr As IO.StreamReader
         Dim rowstr As String = ""
         Dim pos_code As Integer = 1
-        Dim pos_product As Integer = 4
+        Dim pos_symbol As Integer = 4
         Dim pos_expiry As Integer = 5
-        Dim pos_instrumenttype As Integer = 6
-        Dim pos_optiontype As Integer = 7
-        Dim pos_strike As Integer = 8
-        Dim pos_quantity As Integer = 9
+        Dim pos_optiontype As Integer = 6
+        Dim pos_strike As Integer = 7
+        Dim pos_quantity As Integer = 8
+        Dim pos_price As Integer = 9
 
         Dim dealer_code As String = ""
         Dim expiry_date As String = ""
-        Dim instrumenttype As String = ""
-        Dim productname As String = ""
+        Dim symbol As String = ""
+        Dim optiontype As String = ""
         Dim quantity As Long = 0
         Dim price As Double = 0
 
-        Dim serial_no As Long = 0
+        Dim token As Long = 0
         Dim value As Double = 0
 
         Dim segment As eSegment = eSegment.eNFO
-        Dim strike_date As Long = 0
-        Dim contract_value As Double = 0
+        Dim expiry As Long = 0
+        Dim strike As Double = 0
 
         Dim rv As Integer = 0
         Dim strerr As String = ""
@@ -358,42 +348,41 @@ Partial Module modBackofficeLoad
             linevals = Split(rowstr, ",")
             If linevals.Length = 10 Then
 
-                serial_no = 0
-                strike_date = 0
-                contract_value = 0
-                productname = ""
+                token = 0
+                expiry = 0
+                strike = 0
+                optiontype = ""
                 dealer_code = ""
-                instrumenttype = ""
+                symbol = ""
                 quantity = 0
                 value = 0
                 price = 0
 
-                ' Columns as read are 1 dealer, 4 instrumenttype, 5 expiry, 7 contract_value, 6
-                ' product name, 8 signed quantity and 9 price. Rows with a blank dealer are
-                ' skipped.
+                ' Columns are 1 dealer, 4 symbol, 5 expiry, 6 option type, 7 strike, 8 signed
+                ' quantity and 9 price. Rows with a blank dealer are skipped.
                 dealer_code = CStr(linevals(pos_code)).Trim
                 If dealer_code = "" Then Continue Do
-                instrumenttype = CStr(linevals(pos_product)).Trim
+                symbol = CStr(linevals(pos_symbol)).Trim
                 expiry_date = CStr(linevals(pos_expiry)).Trim
                 ' Uses the same 14:30 expiry-second rule as the ADROIT derivatives loader.
-                strike_date = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
-                contract_value = CDbl(CStr(linevals(pos_optiontype)).Trim)
-                productname = CStr(linevals(pos_instrumenttype)).Trim
-                quantity = CLng(CStr(linevals(pos_strike)).Trim)
-                price = CDbl(CStr(linevals(pos_quantity)).Trim)
+                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                strike = CDbl(CStr(linevals(pos_strike)).Trim)
+                optiontype = CStr(linevals(pos_optiontype)).Trim
+                quantity = CLng(CStr(linevals(pos_quantity)).Trim)
+                price = CDbl(CStr(linevals(pos_price)).Trim)
                 value = quantity * price
 
                 If (segment = eSegment.eNCM Or segment = eSegment.eBCM) Then
                     Continue Do
                 End If
-                strike_date = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
                 If segment = eSegment.eNCD Or segment = eSegment.eBCD Then
-                    contract_value = contract_value * 10000000
+                    strike = strike * 10000000
                 Else
-                    contract_value = contract_value * 100
+                    strike = strike * 100
                 End If
-                If contract_value <= 0 Then
-                    productname = ""
+                If strike <= 0 Then
+                    optiontype = ""
                 End If
                 'order style:
                 If (segment = seg) Then
@@ -409,7 +398,7 @@ Partial Module modBackofficeLoad
                         sellValue = sellQty * price
                     End If
                     strerr = ""
-                    rv = modPublic.positionAdd(1, dealer_code, segment, serial_no, instrumenttype, strike_date, CLng(contract_value), productname, buyQty, buyValue, sellQty, sellValue, 0, strerr)
+                    rv = modPublic.positionAdd(ePosTable.ePrev, dealer_code, segment, token, symbol, expiry, CLng(strike), optiontype, buyQty, buyValue, sellQty, sellValue, 0, strerr)
                     If (rv > 0) Then
                         Dim d As Object
                         d = dealerHash(dealer_code)
