@@ -10,8 +10,7 @@ Partial Module modBackofficeLoad
     Public Sub LoadBackOfficeCSV_HARDIK_890(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
 
         Dim nowTime As DateTime = Now
-        Dim fn As String = filename
-        Dim i As Integer, j As Integer
+        Dim i As Integer
 
         Dim clientCodeIndex As Integer = 0
         Dim scripIndex As Integer = 5
@@ -23,14 +22,11 @@ Partial Module modBackofficeLoad
         Dim sellAmtIndex As Integer = 20
         Dim codeIndex As Integer = 7
         Dim contractIndex As Integer = 7
-        Dim segIndex As Integer = 6
-        Dim scripnameIndex As Integer = 2
 
-        Dim ul As Long = 0
+        Dim token As Long = 0
         Dim expiry As Long = 0
         Dim strike As Double = 0.0
         Dim buyRate As Double = 0.0
-        Dim sellRate As Double = 0.0
         Dim addPrevious As Boolean = True
 
         Dim prevQty As Long = 0
@@ -38,11 +34,9 @@ Partial Module modBackofficeLoad
 
         Dim currentSeg As eSegment
 
-        Dim tmpS As Object
+        Dim rowFields As Object
         Dim scripType As Object
 
-        Dim sr As StreamReader
-        sr = New StreamReader(filename)
         Dim line As String = ""
         Dim notFoundStr As String = ""
         Dim msg As String = ""
@@ -51,28 +45,27 @@ Partial Module modBackofficeLoad
         Dim renamed As New Hashtable
 
         Dim clientCode As String
-        Dim ucl As String
-        Dim fields() As String
+        Dim contractText As String
+        Dim lines() As String
         Dim optiontype As String
         Dim buyQty As Long
-        Dim buyPrice As Double
+        Dim buyValue As Double
         Dim sellQty As Long
-        Dim sellPrice As Double
+        Dim sellValue As Double
         Dim code As String
 
         Dim fields1() As String
 
         ' The whole file is read at once. currentrow is 1-based so the status shows "n / total".
-        fields = System.IO.File.ReadAllLines(filename)
-        sr.Close()
-        Dim lineCount As Integer = fields.Length
+        lines = System.IO.File.ReadAllLines(filename)
+        Dim lineCount As Integer = lines.Length
         For i = 0 To lineCount - 1
             currentrow = i + 1
-            line = fields(i)
-            tmpS = Split(line, ",")
+            line = lines(i)
+            rowFields = Split(line, ",")
             ' Rows with fewer than 16 fields are skipped without any report.
-            If tmpS.Length >= 16 Then
-                scripType = tmpS(scripIndex)
+            If rowFields.Length >= 16 Then
+                scripType = rowFields(scripIndex)
                 scripType = Trim(UCase(scripType))
                 ' Only CAPITAL rows, rows containing DERIVATIVE and rows starting with EXPENSES
                 ' are processed.
@@ -81,45 +74,38 @@ Partial Module modBackofficeLoad
                 End If
 
                 ' These are reset on every row so values from an earlier row cannot carry over.
-                ul = 0
-                ucl = ""
+                token = 0
+                contractText = ""
                 expiry = 0
                 strike = 0.0
                 optiontype = ""
                 clientCode = ""
                 code = ""
                 buyQty = 0
-                buyPrice = 0.0
-                sellPrice = 0.0
+                buyValue = 0.0
+                sellValue = 0.0
                 sellQty = 0
                 prevPrice = 0.0
                 prevQty = 0
 
-                clientCode = tmpS(clientCodeIndex).Trim
-                code = tmpS(codeIndex).Trim
+                clientCode = rowFields(clientCodeIndex).Trim
+                code = rowFields(codeIndex).Trim
 
                 ' The text is converted implicitly. An empty or non-numeric field throws and stops
                 ' the load.
-                buyQty = tmpS(buyQtyIndex).Trim
-                buyPrice = tmpS(buyAmtIndex).Trim
-                sellQty = tmpS(sellQtyIndex).Trim
-                sellPrice = tmpS(sellAmtIndex).Trim
+                buyQty = rowFields(buyQtyIndex).Trim
+                buyValue = rowFields(buyAmtIndex).Trim
+                sellQty = rowFields(sellQtyIndex).Trim
+                sellValue = rowFields(sellAmtIndex).Trim
 
                 If addPrevious Then
-                    prevQty = tmpS(prevQtyIndex).Trim
-                    prevPrice = tmpS(prevPriceIndex).Trim
-                End If
-
-                If clientCode = "ARB32" Then
-                    clientCode = clientCode
-                End If
-                If clientCode = "4921" And code = "BEL" Then
-                    clientCode = clientCode
+                    prevQty = rowFields(prevQtyIndex).Trim
+                    prevPrice = rowFields(prevPriceIndex).Trim
                 End If
 
                 If scripType = "CAPITAL" And seg = eSegment.eNCM Then
                     If (IsNumeric(code)) Then
-                        ul = CLng(code)
+                        token = CLng(code)
                         currentSeg = eSegment.eBCM
                         ' Securities are keyed as "segment,token". A numeric code that has no
                         ' entry skips the row.
@@ -132,7 +118,7 @@ Partial Module modBackofficeLoad
                                 ' them as a comma-separated list.
                                 If InStr("," & notFoundStr, "," & code & ",") <= 0 Then
                                     notFoundStr = notFoundStr & code & ","
-                                    msg = "BSE Symbol for Code " & ul & " " & code & " Not Found!"
+                                    msg = "BSE Symbol for Code " & token & " " & code & " Not Found!"
                                     Console.WriteLine(msg)
                                     MsgBox(msg, MsgBoxStyle.OkOnly, "Can't Add")
                                 End If
@@ -156,21 +142,21 @@ Partial Module modBackofficeLoad
                     End If
                 ElseIf scripType Like "*DERIVATIVE*" And seg = eSegment.eNFO Then
                     If (IsNumeric(code)) Then
-                        ul = CLng(code)
+                        token = CLng(code)
                         currentSeg = eSegment.eBFO
 
                         Dim sec As Object = secHash(currentSeg & "," & CLng(code))
                         If sec IsNot Nothing Then
                             code = CType(sec, security).Symbol
                         Else
-                            sec = secHash(6 & "," & CLng(code))
+                            sec = secHash(eSegment.eBCD & "," & CLng(code))
                             If sec IsNot Nothing Then
                                 code = CType(sec, security).Symbol
                             Else
                                 If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
                                     If InStr("," & notFoundStr, "," & code & ",") <= 0 Then
                                         notFoundStr = notFoundStr & code & ","
-                                        msg = "BSE Symbol for Code " & ul & " " & code & " Not Found!"
+                                        msg = "BSE Symbol for Code " & token & " " & code & " Not Found!"
                                         Console.WriteLine(msg)
                                         MsgBox(msg, MsgBoxStyle.OkOnly, "Can't Add")
                                     End If
@@ -192,8 +178,8 @@ Partial Module modBackofficeLoad
                         End If
                     End If
 
-                    ucl = tmpS(contractIndex).Trim
-                    fields1 = Split(ucl, " ")
+                    contractText = rowFields(contractIndex).Trim
+                    fields1 = Split(contractText, " ")
                     If UBound(fields1) >= 0 Then
                         code = fields1(0)
                     End If
@@ -255,7 +241,7 @@ Partial Module modBackofficeLoad
                         ' When loading BSE cash without a numeric token, an exact NSE match is
                         ' tried first. Then a BSE prefix match on the first word is tried, and the
                         ' token is taken from the first matching row.
-                        If ul <= 0 Then
+                        If token <= 0 Then
                             Dim rows() As DataRow = tableContracts.Select("Segment = " & currentSeg & " AND Symbol = '" & code & "' AND Expiry <= 0 AND Strike <= 0")
                             If rows.Count <= 0 Then
                                 currentSeg = eSegment.eBCM
@@ -265,13 +251,13 @@ Partial Module modBackofficeLoad
                                 If rows.Count <= 0 Then
                                     If InStr("," & notFoundStr, "," & code & ",") <= 0 Then
                                         notFoundStr = notFoundStr & code & ","
-                                        msg = "BSE Symbol for Code " & ul & " " & code & " Not Found!"
+                                        msg = "BSE Symbol for Code " & token & " " & code & " Not Found!"
                                         Console.WriteLine(msg)
                                         MsgBox(msg, MsgBoxStyle.OkOnly, "Can't Add")
                                     End If
                                     Continue For
                                 Else
-                                    ul = rows(0)("Token")
+                                    token = rows(0)("Token")
                                 End If
                             End If
                         End If
@@ -283,23 +269,22 @@ Partial Module modBackofficeLoad
                 ' cash.
                 If currentSeg = seg Then
                     ' The previous-day quantity is folded into today's side at the previous price.
-                    ' Example: prevQty 100 at 50 adds 100 to buyQty and 5000 to buyPrice; prevQty
-                    ' -40 at 25 adds 40 to sellQty and 1000 to sellPrice. buyPrice and sellPrice
-                    ' therefore hold amounts, not rates.
+                    ' Example: prevQty 100 at 50 adds 100 to buyQty and 5000 to buyValue; prevQty
+                    ' -40 at 25 adds 40 to sellQty and 1000 to sellValue.
                     If (addPrevious) Then
                         If prevQty > 0 Then
                             buyQty = buyQty + prevQty
-                            buyPrice = buyPrice + (prevQty * prevPrice)
+                            buyValue = buyValue + (prevQty * prevPrice)
                         ElseIf prevQty < 0 Then
                             sellQty = sellQty + Math.Abs(prevQty)
-                            sellPrice = sellPrice + (Math.Abs(prevQty) * prevPrice)
+                            sellValue = sellValue + (Math.Abs(prevQty) * prevPrice)
                         End If
                     End If
                     ' Applies a mapping learnt from an earlier failed add in this same load.
                     If renamed.Contains(code) Then ' changedsymbol
                         code = CType(renamed(code), String)
                     End If
-                    Dim pa As Integer = positionAdd(1, clientCode, currentSeg, ul, code, expiry, strike, optiontype, buyQty, buyPrice, sellQty, sellPrice, buyRate, msg)
+                    Dim pa As Integer = positionAdd(ePosTable.ePrev, clientCode, currentSeg, token, code, expiry, strike, optiontype, buyQty, buyValue, sellQty, sellValue, buyRate, msg)
                     ' The dealer is appended once per accepted row, so the list can hold repeats.
                     ' Unknown client codes add nothing.
                     If pa > 0 Then
@@ -331,7 +316,7 @@ Partial Module modBackofficeLoad
                                 End If
                             End If
                             If tmpstr <> code Then
-                                Dim pa2 As Integer = positionAdd(1, clientCode, currentSeg, ul, code, expiry, strike, optiontype, buyQty, buyPrice, sellQty, sellPrice, buyRate, msg)
+                                Dim pa2 As Integer = positionAdd(ePosTable.ePrev, clientCode, currentSeg, token, code, expiry, strike, optiontype, buyQty, buyValue, sellQty, sellValue, buyRate, msg)
                                 If pa2 > 0 Then
                                     Dim dealerObj2 As Object = dealerHash(clientCode)
                                     If dealerObj2 IsNot Nothing Then

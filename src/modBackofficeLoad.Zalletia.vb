@@ -11,35 +11,29 @@ Partial Module modBackofficeLoad
     Public Sub LoadBackOfficeCSV_ZALLETIA(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim dtStartTime As Date = Now()
 
-
-        Dim fileEODTrade As String = filename
-
         Dim iDealerPos As Integer = 0, iSeg As Integer = 1, iCloseQtyPos As Integer = 8, iClosePricePos As Integer = 9, _
             iBuyQtyPos As Integer = 10, iBuyValuePos As Integer = 12, iSellQtyPos As Integer = 13, iSellValuePos As Integer = 15, _
             iScripCodePos As Integer = 2
-        Dim iStartPos As Integer = 2, iNetQtyPos As Integer = 6, iSecIDPos As Integer = 2
+        Dim iStartPos As Integer = 2
 
-        Dim qtynegsq As Long, qtypossq As Long, valuenegsq As Double, valuepossq As Double
+        Dim sellQty As Long, buyQty As Long, sellValue As Double, buyValue As Double
         Dim dealerStr As String, sym As String, symDetail As String, putCall As String
         Dim secSeg As eSegment
 
         Dim secID As Long = 0, expiry As Long = 0, strikePrice As Double = 0, openTotalPrice As Double = 0, closeTotalPrice As Double = 0
         Dim closeQty As Long = 0, closePrice As Double = 0
 
-        Dim inData As System.IO.StreamReader
-        inData = New System.IO.StreamReader(filename)
         Dim line As String = ""
         Dim symNotFound As String = ""
         Dim sErr As String = ""
         Dim lineNum As Integer = 0
         Dim symChanged As String = ""
-        Dim co As New Hashtable
+        Dim renamed As New Hashtable
         Dim newSym As String
 
 
         Dim Fields() As String
         Dim lines() As String = System.IO.File.ReadAllLines(filename)
-        inData.Close()
         Dim lineCount As Integer = lines.Length
 
         For i As Integer = 0 To lineCount - 1
@@ -54,21 +48,18 @@ Partial Module modBackofficeLoad
                     ' Otherwise a row without expiry, strike or option type would inherit the
                     ' previous row's values.
                     secID = 0 : symDetail = "" : expiry = 0 : strikePrice = 0 : putCall = "" : dealerStr = "" : sym = ""
-                    qtypossq = 0 : valuepossq = 0 : valuenegsq = 0 : qtynegsq = 0 : closePrice = 0 : closeQty = 0
+                    buyQty = 0 : buyValue = 0 : sellValue = 0 : sellQty = 0 : closePrice = 0 : closeQty = 0
 
                     dealerStr = CStr(f(iDealerPos)).Trim
                     sym = CStr(f(iScripCodePos)).Trim
                     ' CLng and CDbl throw on empty or non-numeric text. Nothing here catches the
                     ' error, so one bad row ends the load.
-                    qtypossq = CLng(CStr(f(iBuyQtyPos)).Trim)
-                    valuepossq = CDbl(CStr(f(iBuyValuePos)).Trim)
-                    qtynegsq = CLng(CStr(f(iSellQtyPos)).Trim)
-                    valuenegsq = CDbl(CStr(f(iSellValuePos)).Trim)
+                    buyQty = CLng(CStr(f(iBuyQtyPos)).Trim)
+                    buyValue = CDbl(CStr(f(iBuyValuePos)).Trim)
+                    sellQty = CLng(CStr(f(iSellQtyPos)).Trim)
+                    sellValue = CDbl(CStr(f(iSellValuePos)).Trim)
                     closeQty = CLng(CStr(f(iCloseQtyPos)).Trim)
                     closePrice = CDbl(CStr(f(iClosePricePos)).Trim)
-                    If dealerStr = "4921" And sym = "BEL" Then
-                        dealerStr = dealerStr
-                    End If
 
                     ' Capital rows are handled only for eNCM and derivative rows only for eNFO.
                     ' Any other combination is skipped.
@@ -215,27 +206,24 @@ Partial Module modBackofficeLoad
                     ' Only rows that resolved to the requested segment are posted. Currency
                     ' derivatives and BSE-coded rows are dropped unless seg is that segment.
                     If secSeg = seg Then
-                        If secSeg = eSegment.eNFO Then
-                            openTotalPrice = openTotalPrice
-                        End If
                         ' Closing quantity is folded into one side at the close price. For
                         ' example, closeQty -50 at 20 adds 50 to sell quantity and 1000 to sell
                         ' value.
                         If closeQty > 0 Then
-                            qtypossq += closeQty
-                            valuepossq += (closeQty * closePrice)
+                            buyQty += closeQty
+                            buyValue += (closeQty * closePrice)
                         ElseIf closeQty < 0 Then
-                            qtynegsq += Math.Abs(closeQty)
-                            valuenegsq += (Math.Abs(closeQty) * closePrice)
+                            sellQty += Math.Abs(closeQty)
+                            sellValue += (Math.Abs(closeQty) * closePrice)
                         End If
                         ' Substitutions learned from earlier failed posts are applied here, so a
                         ' repeated symbol posts on the first attempt.
-                        If co.Contains(sym) Then
-                            sym = co(sym)
+                        If renamed.Contains(sym) Then
+                            sym = renamed(sym)
                         End If
 
 
-                        Dim nRes As Integer = positionAdd(1, dealerStr, secSeg, secID, sym, expiry, strikePrice, putCall, qtypossq, valuepossq, qtynegsq, valuenegsq, openTotalPrice, sErr)
+                        Dim nRes As Integer = positionAdd(ePosTable.ePrev, dealerStr, secSeg, secID, sym, expiry, strikePrice, putCall, buyQty, buyValue, sellQty, sellValue, openTotalPrice, sErr)
                         If nRes > 0 Then
                             Dim newDealer As clsDealer = modFeeder.dealerHash(dealerStr)
                             If Not newDealer Is Nothing Then
@@ -244,18 +232,18 @@ Partial Module modBackofficeLoad
                         Else
                             ' If posting fails, symbols of 8 or more characters are retried
                             ' against the first contract whose symbol starts with them. The
-                            ' mapping is kept in co, so later rows are renamed before their first
-                            ' post.
+                            ' mapping is kept in renamed, so later rows are renamed before their
+                            ' first post.
                             newSym = sym
                             If sym.Length >= 8 Then
-                                If co.Contains(sym) Then
-                                    sym = co(sym)
+                                If renamed.Contains(sym) Then
+                                    sym = renamed(sym)
                                 Else
                                     Dim rowSM() As DataRow = tableContracts.Select("Segment = " & secSeg & " and Strike <= 0 AND Symbol like '" & sym.Replace("'", "''") & "%'")
                                     If rowSM.Length > 0 Then
                                         If sym <> rowSM(0)("Symbol") Then
-                                            If Not co.Contains(sym) Then
-                                                co.Add(sym, rowSM(0)("Symbol"))
+                                            If Not renamed.Contains(sym) Then
+                                                renamed.Add(sym, rowSM(0)("Symbol"))
                                             End If
                                             ' This collects renamed symbols separated by "|" and
                                             ' prints them once the loop ends.
@@ -267,7 +255,7 @@ Partial Module modBackofficeLoad
                                     End If
                                 End If
                                 If newSym <> sym Then
-                                    Dim nRes1 As Integer = positionAdd(1, dealerStr, secSeg, secID, sym, expiry, strikePrice, putCall, qtypossq, valuepossq, qtynegsq, valuenegsq, openTotalPrice, sErr)
+                                    Dim nRes1 As Integer = positionAdd(ePosTable.ePrev, dealerStr, secSeg, secID, sym, expiry, strikePrice, putCall, buyQty, buyValue, sellQty, sellValue, openTotalPrice, sErr)
                                     If nRes1 > 0 Then
                                         Dim newDealer As clsDealer = modFeeder.dealerHash(dealerStr)
                                         If Not newDealer Is Nothing Then
