@@ -11,23 +11,22 @@ Partial Module modBackofficeLoad
 
         timeBegin = Now
         Dim strLine As String
-        Dim strSplit As String
 
-        Dim colExpiryDate As Integer
-        Dim colSymbol As Integer
-        Dim colOptType As Integer
-        Dim colStrike As Integer
-        Dim colBSymbol As Integer
-        Dim colBRate As Integer
-        Dim colSSymbol As Integer
-        Dim colSRate As Integer
-        Dim colBCM_BUY_QTY As Integer
-        Dim colBCM_BUY_AMT As Integer
-        Dim colBCM_SELL_QTY As Integer
-        Dim colCloseRate As Integer
-        Dim strClientID As String
+        Dim colPartyCode As Integer
+        Dim colSegment As Integer
+        Dim colAdjPrice As Integer
+        Dim colAdjQty As Integer
+        Dim colBuyQty As Integer
+        Dim colBuyAmt As Integer
+        Dim colSellQty As Integer
+        Dim colSellAmt As Integer
+        Dim colDescription As Integer
+        Dim colRate As Integer
+        Dim colBSERate As Integer
+        Dim colScrip As Integer
+        Dim strDescription As String
         Dim strPartyCode As String
-        Dim excelLines As Object
+        Dim rowFields As Object
         Dim Token As Long = 0
         Dim lineSeg As eSegment
 
@@ -38,28 +37,28 @@ Partial Module modBackofficeLoad
         Dim strOptType As String
         Dim strsymbol As String
         Dim dblRate As Double
-        Dim newSellQty As Long
         Dim newBuyQty As Long
-        Dim newSellAmt As Double
+        Dim newSellQty As Long
         Dim newBuyAmt As Double
+        Dim newSellAmt As Double
         Dim strMsg As String = ""
         Dim strResult As String()
         Dim dblBSERate As Double
 
         newExpDt = 0
 
-        colExpiryDate = 3
-        colSymbol = 5
-        colStrike = 8
-        colOptType = 9
-        colBSymbol = 10
-        colBRate = 12
-        colSSymbol = 13
-        colSRate = 15
-        colCloseRate = 16
-        colBCM_BUY_QTY = 0
-        colBCM_BUY_AMT = 6
-        colBCM_SELL_QTY = 2
+        colPartyCode = 3
+        colSegment = 5
+        colAdjQty = 8
+        colAdjPrice = 9
+        colBuyQty = 10
+        colBuyAmt = 12
+        colSellQty = 13
+        colSellAmt = 15
+        colScrip = 16
+        colDescription = 0
+        colRate = 6
+        colBSERate = 2
 
         Dim adjNotional As Long = 0
         Dim valueNotional As Double = 0
@@ -67,19 +66,16 @@ Partial Module modBackofficeLoad
         dblBSERate = 0
         dblRate = 0
 
-        Dim strFile As String = filename
-
         Dim streamReader As New IO.StreamReader(filename)
         Dim strSymbolBlank As String = ""
         Dim strErrs As String = ""
         Do While streamReader.EndOfStream <> True
             strLine = streamReader.ReadLine
 
-            strSplit = strLine
-            excelLines = Split(strSplit, ",")
+            rowFields = Split(strLine, ",")
             ' The highest field index read is 16, so shorter rows are skipped.
-            If excelLines.Length >= 17 Then
-                Dim segStatus As Object = excelLines(colSymbol)
+            If rowFields.Length >= 17 Then
+                Dim segStatus As Object = rowFields(colSegment)
                 segStatus = Trim(UCase(segStatus))
 
                 ' Column 5 holds the segment marker. Only CAPITAL rows or rows containing
@@ -88,36 +84,36 @@ Partial Module modBackofficeLoad
                     ' Reset every field so a skipped or partial row cannot carry values from the
                     ' previous row.
                     Token = 0
-                    strClientID = ""
+                    strDescription = ""
                     newExpDt = 0
                     dblStrike = 0
                     strOptType = ""
                     strPartyCode = ""
                     strsymbol = ""
-                    newSellQty = 0
-                    newSellAmt = 0
-                    newBuyAmt = 0
                     newBuyQty = 0
+                    newBuyAmt = 0
+                    newSellAmt = 0
+                    newSellQty = 0
                     adjNotional = 0
                     valueNotional = 0
 
                     ' Column 3 holds the party code and column 16 the scrip code or symbol.
-                    strPartyCode = CStr(excelLines(colExpiryDate)).Trim
-                    strsymbol = CStr(excelLines(colCloseRate)).Trim
+                    strPartyCode = CStr(rowFields(colPartyCode)).Trim
+                    strsymbol = CStr(rowFields(colScrip)).Trim
                     ' Any non-numeric value in these numeric fields throws and ends the whole
                     ' load.
-                    adjNotional = CLng(CStr(excelLines(colStrike)).Trim)
+                    adjNotional = CLng(CStr(rowFields(colAdjQty)).Trim)
 
                     ' Column 8 is an adjustment quantity and column 9 its price, e.g. 50 * 120.5 =
                     ' 6025.
-                    valueNotional = (adjNotional) * CDbl(CStr(excelLines(colOptType)).Trim)
+                    valueNotional = (adjNotional) * CDbl(CStr(rowFields(colAdjPrice)).Trim)
 
-                    newSellQty = CLng(CStr(excelLines(colBSymbol)).Trim)
-                    newSellAmt = CDbl(CStr(excelLines(colBRate)).Trim)
-                    newBuyQty = CLng(CStr(excelLines(colSSymbol)).Trim)
-                    newBuyAmt = CDbl(CStr(excelLines(colSRate)).Trim)
-                    dblBSERate = CDbl(CStr(excelLines(colBCM_SELL_QTY)).Trim)
-                    dblRate = CDbl(CStr(excelLines(colBCM_BUY_AMT)).Trim)
+                    newBuyQty = CLng(CStr(rowFields(colBuyQty)).Trim)
+                    newBuyAmt = CDbl(CStr(rowFields(colBuyAmt)).Trim)
+                    newSellQty = CLng(CStr(rowFields(colSellQty)).Trim)
+                    newSellAmt = CDbl(CStr(rowFields(colSellAmt)).Trim)
+                    dblBSERate = CDbl(CStr(rowFields(colBSERate)).Trim)
+                    dblRate = CDbl(CStr(rowFields(colRate)).Trim)
                     ' A numeric code is a BSE token, looked up in secHash under the key
                     ' "segment,token". Text is taken as an NSE symbol.
                     If segStatus = "CAPITAL" Then
@@ -184,11 +180,11 @@ Partial Module modBackofficeLoad
                         End If
                         ' Column 0 is a space-separated description. Part 1 is the expiry, part 2
                         ' the option type and part 3 the strike.
-                        strClientID = CStr(excelLines(colBCM_BUY_QTY)).Trim
-                        strResult = Split(strClientID, " ")
+                        strDescription = CStr(rowFields(colDescription)).Trim
+                        strResult = Split(strDescription, " ")
                         If UBound(strResult) >= 1 Then
                             If lineSeg = eSegment.eNCD Then
-                                bseExpDt = CDate(CDate("01JAN1980").Date)
+                                bseExpDt = CDate("01JAN1980")
                                 dtExpDt = CDate(CStr(strResult(1)).Trim)
                                 ' Expiry is stored as seconds from 01 Jan 1980 to 14:30 on the
                                 ' expiry day, e.g. 02JAN1980 gives 86400 + 52200 = 138600.
@@ -257,21 +253,21 @@ Partial Module modBackofficeLoad
                     If lineSeg = seg Then
                         ' The column 2 rate replaces a non-positive column 6 rate only while a net
                         ' quantity is open.
-                        If dblRate <= 0 AndAlso newSellQty - newBuyQty <> 0 Then
+                        If dblRate <= 0 AndAlso newBuyQty - newSellQty <> 0 Then
                             dblRate = dblBSERate
                         End If
-                        ' A positive adjustment adds to the sell side. A negative one is negated
-                        ' onto the buy side, e.g. -10 at 100 adds 10 qty and 1000 amount.
+                        ' A positive adjustment adds to the buy side. A negative one is negated
+                        ' onto the sell side, e.g. -10 at 100 adds 10 qty and 1000 amount.
                         If adjNotional > 0 Then
-                            newSellQty = newSellQty + adjNotional
-                            newSellAmt = newSellAmt + valueNotional
+                            newBuyQty = newBuyQty + adjNotional
+                            newBuyAmt = newBuyAmt + valueNotional
                         ElseIf adjNotional < 0 Then
-                            newBuyQty = newBuyQty - adjNotional
-                            newBuyAmt = newBuyAmt - valueNotional
+                            newSellQty = newSellQty - adjNotional
+                            newSellAmt = newSellAmt - valueNotional
                         End If
                         ' Cleared so only this call's error is collected.
                         strErrs = ""
-                        Dim r As Integer = positionAdd(1, strPartyCode, lineSeg, CLng(Token), strsymbol, newExpDt, dblStrike, strOptType, newSellQty, newSellAmt, newBuyQty, newBuyAmt, dblRate, strErrs)
+                        Dim r As Integer = positionAdd(ePosTable.ePrev, strPartyCode, lineSeg, CLng(Token), strsymbol, newExpDt, dblStrike, strOptType, newBuyQty, newBuyAmt, newSellQty, newSellAmt, dblRate, strErrs)
                         If r > 0 Then
                             Dim dealer As Object = dealerHash.Item(strPartyCode)
                             If dealer IsNot Nothing Then affectedDealers.Add(dealer)
