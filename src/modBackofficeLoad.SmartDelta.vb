@@ -7,30 +7,24 @@ Partial Module modBackofficeLoad
     ''' </summary>
     Public Sub LoadBackOfficeCSV_SMARTDELTA(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim t As Date = Now
-        Dim fn As String = filename
-        Dim GrossExposureColIndex As Integer = 1
-        Dim ScripNameColIndex As Integer = 3
-        Dim InstTypeColIndex As Integer = 5
+        Dim DealerColIndex As Integer = 1
+        Dim ExchSegmentColIndex As Integer = 3
+        Dim ScripNameColIndex As Integer = 5
         Dim ExpiryColIndex As Integer = 6
-        Dim ProfitGrossColIndex As Integer = 6
-        Dim NetQtyColIndex As Integer = 6
-        Dim Pricecolindex As Integer = 6
-        Dim StrikecolIndex As Integer = 7
-        Dim OptTypeColIndex As Integer = 9
         Dim NetQtyCol As Integer = 7
         Dim PriceCol As Integer = 9
         Dim j As Integer
-        Dim ScripName, MainStr As String
+        Dim ScripName As String
         Dim Expiry, strExp As String
         Dim optType As String
         Dim strike As Long
-        Dim expU As Long
+        Dim expirySecs As Long
         Dim blQty As Long
         Dim blPrice As Double
         Dim slQty As Long
-        Dim NSECode As Long
-        Dim br As Double
-        Dim GrossExposure As String
+        Dim scripCode As Long
+        Dim strikePrice As Double
+        Dim dealerCode As String
         Dim sMsg As String
         Dim avgPrice As Double
         Dim NotFound As String
@@ -43,23 +37,20 @@ Partial Module modBackofficeLoad
         Dim total As Integer
         Dim lines() As String
         Dim line As String
-        Dim sr As IO.StreamReader
         Dim fields As Object
         Dim drf() As DataRow
         Dim dr() As DataRow
         Dim de As Object
-        NSECode = 0
-        expU = 0
-        br = 0
+        scripCode = 0
+        expirySecs = 0
+        strikePrice = 0
         strike = 0
-        sr = New IO.StreamReader(filename)
         line = ""
         NotFound = ""
         sMsg = ""
 
 
         lines = System.IO.File.ReadAllLines(filename)
-        sr.Close()
 
 
         If lines.Length > 0 Then
@@ -75,28 +66,27 @@ Partial Module modBackofficeLoad
                 ' skipped silently.
                 If fields.Length = 14 Or fields.Length = 16 Or fields.Length = 20 Then
 
-                    NSECode = 0
-                    MainStr = ""
+                    scripCode = 0
                     Expiry = ""
                     strExp = ""
-                    expU = 0
-                    br = 0
+                    expirySecs = 0
+                    strikePrice = 0
                     strike = 0
                     optType = ""
-                    GrossExposure = ""
+                    dealerCode = ""
                     ScripName = ""
                     blQty = 0
                     blPrice = 0
                     avgPrice = 0
                     slQty = 0
 
-                    ExchSegment = CStr(fields(ScripNameColIndex)).Trim
+                    ExchSegment = CStr(fields(ExchSegmentColIndex)).Trim
                     If Not (ExchSegment = "NSE_CASH" Or ExchSegment = "NSE_FNO") Then
                         Continue For
                     End If
                     If ExchSegment = "NSE_CASH" Or ExchSegment = "NSE_FNO" Then
-                        GrossExposure = CStr(fields(GrossExposureColIndex)).Trim
-                        ScripName = CStr(fields(InstTypeColIndex)).Trim
+                        dealerCode = CStr(fields(DealerColIndex)).Trim
+                        ScripName = CStr(fields(ScripNameColIndex)).Trim
                         strExp = CStr(fields(ExpiryColIndex)).Trim
 
                         If strExp <> "" Then
@@ -115,9 +105,9 @@ Partial Module modBackofficeLoad
                             If SplitArray.Length > 1 Then
                                 optType = SplitArray(1).Trim
                                 If IsNumeric(SplitArray(2).Trim) Then
-                                    br = SplitArray(2).Trim
+                                    strikePrice = SplitArray(2).Trim
                                 Else
-                                    br = 0
+                                    strikePrice = 0
                                 End If
                             End If
                         Else
@@ -153,7 +143,7 @@ Partial Module modBackofficeLoad
                     ' and any other text is taken as an NSE cash symbol.
                     If strExp = "" Then
                         If IsNumeric(ScripName) Then
-                            NSECode = CLng(ScripName)
+                            scripCode = CLng(ScripName)
                             ScripSegment = eSegment.eBCM
 
                             ' secHash keys are the segment number, a comma, then the code.
@@ -169,7 +159,7 @@ Partial Module modBackofficeLoad
                                 If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
                                     If InStr("," & NotFound, "," & ScripName & ",") <= 0 Then
                                         NotFound = NotFound & ScripName & ","
-                                        sMsg = "BSE Symbol for Code " & NSECode & " " & ScripName & " Not Found!"
+                                        sMsg = "BSE Symbol for Code " & scripCode & " " & ScripName & " Not Found!"
                                         Console.WriteLine(sMsg)
                                         MsgBox(sMsg, MsgBoxStyle.OkOnly, "Can't Add")
                                     End If
@@ -185,7 +175,7 @@ Partial Module modBackofficeLoad
                         If Expiry <> "" Then
 
                             If IsNumeric(ScripName) Then
-                                NSECode = CLng(ScripName)
+                                scripCode = CLng(ScripName)
                                 ' Numeric derivative codes try BSE F&O first and then the NSE cash
                                 ' table for the symbol. The segment stays eBFO.
                                 ScripSegment = eSegment.eBFO
@@ -205,7 +195,7 @@ Partial Module modBackofficeLoad
                                         If seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO Then
                                             If InStr("," & NotFound, "," & ScripName & ",") <= 0 Then
                                                 NotFound = NotFound & ScripName & ","
-                                                sMsg = "BSE Symbol for Code " & NSECode & " " & ScripName & " Not Found!"
+                                                sMsg = "BSE Symbol for Code " & scripCode & " " & ScripName & " Not Found!"
                                                 Console.WriteLine(sMsg)
                                                 MsgBox(sMsg, MsgBoxStyle.OkOnly, "Can't Add")
                                             End If
@@ -232,9 +222,8 @@ Partial Module modBackofficeLoad
                             ' For example, 02/01/1980 gives 138600. The dd/MM/yyyy text is parsed
                             ' under the current culture. Rows at or before the base date are
                             ' skipped.
-                            expU = DateDiff("s", "01JAN1980", Expiry & " 14:30:00")
-                            If expU <= 0 Then
-                                expU = expU
+                            expirySecs = DateDiff("s", "01JAN1980", Expiry & " 14:30:00")
+                            If expirySecs <= 0 Then
                                 Continue For
                             End If
 
@@ -242,9 +231,9 @@ Partial Module modBackofficeLoad
                             ' Currency strikes are scaled by 10,000,000 and others by 100. For
                             ' example, 82.25 becomes 822500000 and 21500 becomes 2150000.
                             If ScripSegment = eSegment.eNCD Or ScripSegment = eSegment.eBCD Then
-                                strike = br * 10000000
+                                strike = strikePrice * 10000000
                             Else
-                                strike = br * 100
+                                strike = strikePrice * 100
                             End If
                         Else
                             Continue For
@@ -266,7 +255,7 @@ Partial Module modBackofficeLoad
                             End If
 
                         ElseIf seg = eSegment.eBCM Then
-                            If NSECode <= 0 Then
+                            If scripCode <= 0 Then
                                 ' A symbol found in NSE cash keeps segment eNCM and code 0, so it
                                 ' is not added when loading eBCM. Only a BSE cash match supplies
                                 ' the Token and lets the row through.
@@ -277,13 +266,13 @@ Partial Module modBackofficeLoad
                                     If dr.Count <= 0 Then
                                         If InStr("," & NotFound, "," & ScripName & ",") <= 0 Then
                                             NotFound = NotFound & ScripName & ","
-                                            sMsg = "BSE Symbol for Code " & NSECode & " " & ScripName & " Not Found!"
+                                            sMsg = "BSE Symbol for Code " & scripCode & " " & ScripName & " Not Found!"
                                             Console.WriteLine(sMsg)
                                             MsgBox(sMsg, MsgBoxStyle.OkOnly, "Can't Add")
                                         End If
                                         Continue For
                                     End If
-                                    NSECode = dr(0).Item("Token")
+                                    scripCode = dr(0).Item("Token")
                                 End If
                             End If
                         End If
@@ -291,12 +280,12 @@ Partial Module modBackofficeLoad
 
                     If ScripSegment = seg Then
 
-                        Dim ret As Integer = positionAdd(1, GrossExposure, ScripSegment, NSECode, ScripName, expU, strike, optType, blQty, blQty * blPrice, slQty, slQty * avgPrice, 0, "")
+                        Dim ret As Integer = positionAdd(ePosTable.ePrev, dealerCode, ScripSegment, scripCode, ScripName, expirySecs, strike, optType, blQty, blQty * blPrice, slQty, slQty * avgPrice, 0, "")
 
                         If ret > 0 Then
                             ' The dealer key is column 1; an unknown dealer still gets the
                             ' position but is not listed.
-                            de = dealerHash(GrossExposure)
+                            de = dealerHash(dealerCode)
 
                             If Not de Is Nothing Then
                                 affectedDealers.Add(de)

@@ -23,7 +23,7 @@ Partial Module modBackofficeLoad
         Dim sg As eSegment
         Dim strike As Double
         Dim lngStrike As Long
-        Dim optType As String
+        Dim expiryText As String
         Dim buyQty As Long
         Dim buyPrice As Double
         Dim sellQty As Long
@@ -33,36 +33,29 @@ Partial Module modBackofficeLoad
         Dim fields() As String
 
         t1 = Now
-        Dim wshView As String = filename
 
         'Load the Headers
-        Dim sdlg, sdst, syml, sdSB As Integer, dglstp As Integer
-        Dim slot, symgl, sbtcd As Integer, sbtc, igls, sqty, wts, apr, spr As Integer
-        ' These are zero-based column indexes into the split row, and several of them share column
-        ' 3.
-        sdlg = 1
-        sdst = 2
-        syml = 3
-        sdSB = 3
-        dglstp = 3
-        slot = 3
-        symgl = 3
-        sbtcd = 16
-        sbtc = 4
-        igls = 6
-        sqty = 7
-        wts = 9
-        apr = 10
-        spr = 12
+        Dim dealerCol, mktSegCol, instrumentCol As Integer
+        Dim netQtyCol, netPriceCol, buyQtyCol, buyPriceCol, sellQtyCol, sellPriceCol As Integer
+        ' These are zero-based column indexes into the split row.
+        dealerCol = 1
+        mktSegCol = 2
+        instrumentCol = 3
+        netQtyCol = 4
+        netPriceCol = 6
+        buyQtyCol = 7
+        buyPriceCol = 9
+        sellQtyCol = 10
+        sellPriceCol = 12
 
         'Variables        
         Dim scrpid As Long
-        Dim insname, user_type As String
-        Dim ldate As Long
+        Dim optType As String
+        Dim expiry As Long
         Dim Lngrw_Cnt As Integer
 
         scrpid = 0
-        ldate = 0
+        expiry = 0
         strike = 0
         lngStrike = 0
         buyQty = 0
@@ -72,13 +65,11 @@ Partial Module modBackofficeLoad
         netQty = 0
         netPrice = 0
 
-        Dim sReader As New StreamReader(filename)
         Dim rowVal As String = ""
         Dim errstr As String = ""
         Dim cline As String = ""
 
         Dim contents() As String = IO.File.ReadAllLines(filename)
-        sReader.Close()
 
         If contents.Length > 0 Then
 
@@ -92,13 +83,12 @@ Partial Module modBackofficeLoad
                 If fields.Length = 20 Then
                     ' Reset per row so values from the previous row never carry over.
                     scrpid = 0
-                    user_type = ""
-                    optType = ""
+                    expiryText = ""
                     scName = ""
-                    ldate = 0
+                    expiry = 0
                     strike = 0
                     lngStrike = 0
-                    insname = ""
+                    optType = ""
                     dealercode = ""
                     symbol = ""
                     buyQty = 0
@@ -106,14 +96,14 @@ Partial Module modBackofficeLoad
                     sellPrice = 0
                     sellQty = 0
 
-                    MktSeg = fields(sdst).Trim
+                    MktSeg = fields(mktSegCol).Trim
                     If MktSeg <> "NSE_CASH" And MktSeg <> "BSE_CASH" And MktSeg <> "NSE_FNO" Then
                         Continue For
                     End If
 
-                    dealercode = fields(sdlg).Trim
+                    dealercode = fields(dealerCol).Trim
                     'Exchange Code
-                    instrumentName = fields(syml).Trim
+                    instrumentName = fields(instrumentCol).Trim
 
                     ' This splits on single spaces, so a doubled space makes an empty token. That
                     ' changes the token count and can send the row to the skip branch.
@@ -126,34 +116,34 @@ Partial Module modBackofficeLoad
                     ElseIf iNames.Length = 3 Then
                         symbol = iNames(1)
                         scName = symbol
-                        optType = iNames(2)
+                        expiryText = iNames(2)
                     ElseIf iNames.Length = 5 Then
                         symbol = iNames(2)
                         scName = symbol
-                        optType = iNames(3)
+                        expiryText = iNames(3)
                         strike = iNames(4)
-                        insname = iNames(1)
+                        optType = iNames(1)
                     Else
                         Continue For
                     End If
 
                     ' When the quantity column is numeric, the price column must also hold a
                     ' number, or the conversion throws.
-                    If IsNumeric(fields(sqty).Trim) Then
-                        buyQty = fields(sqty).Trim
-                        buyPrice = fields(wts).Trim
+                    If IsNumeric(fields(buyQtyCol).Trim) Then
+                        buyQty = fields(buyQtyCol).Trim
+                        buyPrice = fields(buyPriceCol).Trim
 
                     End If
 
-                    If IsNumeric(fields(apr).Trim) Then
-                        sellQty = fields(apr).Trim
-                        sellPrice = fields(spr).Trim
+                    If IsNumeric(fields(sellQtyCol).Trim) Then
+                        sellQty = fields(sellQtyCol).Trim
+                        sellPrice = fields(sellPriceCol).Trim
 
                     End If
                     ' The net columns are converted without a check, so a non-numeric value throws
                     ' and stops the load.
-                    netQty = fields(sbtc).Trim
-                    netPrice = fields(igls).Trim
+                    netQty = fields(netQtyCol).Trim
+                    netPrice = fields(netPriceCol).Trim
 
                     ' The net column is folded into one leg. A negative net is negated into the
                     ' sell quantity and price, and a positive net goes to the buy side.
@@ -166,16 +156,16 @@ Partial Module modBackofficeLoad
                     End If
                     ' A row with neither a numeric buy quantity nor a numeric sell quantity is
                     ' booked as NIFTY, with today as the expiry so the date check below passes. It
-                    ' gets one lot on each side and the absolute value of column apr + 5 as the
-                    ' buy price.
-                    If Not IsNumeric(fields(sqty).Trim) And Not IsNumeric(fields(apr).Trim) Then
+                    ' gets one lot on each side and the absolute value of the column five after the
+                    ' sell quantity as the buy price.
+                    If Not IsNumeric(fields(buyQtyCol).Trim) And Not IsNumeric(fields(sellQtyCol).Trim) Then
                         'This is running OUR id without qty
                         symbol = "NIFTY"
                         scName = symbol
-                        optType = Today
+                        expiryText = Today
                         buyQty = 1
                         sellQty = 1
-                        buyPrice = fields(apr + 5)
+                        buyPrice = fields(sellQtyCol + 5)
                         buyPrice = Math.Abs(buyPrice)
                         sellPrice = 0
                     End If
@@ -206,7 +196,7 @@ Partial Module modBackofficeLoad
                         Else
                             sg = eSegment.eNCM
                         End If
-                    ElseIf optType = "" Then
+                    ElseIf expiryText = "" Then
                         Continue For
                     Else
                         'FNO
@@ -249,14 +239,13 @@ Partial Module modBackofficeLoad
                         End If
 
                         'Expiry
-                        If Not IsDate(optType) Then
+                        If Not IsDate(expiryText) Then
                             Continue For
                         End If
                         ' Expiry is stored as seconds from 01JAN1980 to 14:30 on the expiry day.
                         ' For example, 02JAN1980 gives 86400 + 52200 = 138600.
-                        ldate = DateDiff("s", "01JAN1980", optType & " 14:30:00")
-                        If ldate <= 0 Then
-                            ldate = ldate 'Should not reach here 
+                        expiry = DateDiff("s", "01JAN1980", expiryText & " 14:30:00")
+                        If expiry <= 0 Then
                             Continue For
                         End If
                         If sg = eSegment.eNCD Or sg = eSegment.eBCD Then
@@ -271,10 +260,10 @@ Partial Module modBackofficeLoad
                         If seg = eSegment.eNCM Then
                             ' An NSE cash row is kept only if the contract table has its best
                             ' series with no expiry and no strike.
-                            insname = modPublic.getBestSeries(eSegment.eNCM, symbol, "")
+                            optType = modPublic.getBestSeries(eSegment.eNCM, symbol, "")
                             ' Quotes are doubled to keep the symbol a valid DataTable.Select
                             ' literal.
-                            dtrow = tableContracts.Select("Segment = " & sg & " AND Symbol = '" & Replace(symbol, "'", "''") & "' AND OptType = '" & Replace(insname, "'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
+                            dtrow = tableContracts.Select("Segment = " & sg & " AND Symbol = '" & Replace(symbol, "'", "''") & "' AND OptType = '" & Replace(optType, "'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
                             If dtrow.Count > 0 Then
                             Else
                                 Continue For
@@ -302,7 +291,7 @@ Partial Module modBackofficeLoad
                         End If
                     End If
                     If sg = seg Then
-                        If modPublic.positionAdd(1, dealercode, sg, scrpid, symbol, ldate, lngStrike, insname, buyQty, buyPrice, sellQty, sellPrice, 0, "") > 0 Then
+                        If modPublic.positionAdd(ePosTable.ePrev, dealercode, sg, scrpid, symbol, expiry, lngStrike, optType, buyQty, buyPrice, sellQty, sellPrice, 0, "") > 0 Then
                             Dim d As clsDealer = dealerHash.Item(dealercode)
                             If d IsNot Nothing Then
                                 affectedDealers.Add(d)
