@@ -1,14 +1,8 @@
 Option Strict Off
 Option Explicit On
 
-Imports VB = Microsoft.VisualBasic
-Imports System.Data.SqlClient
-Imports Microsoft.Office.Interop
-Imports Microsoft.Office
-
-
 Partial Module modBackofficeLoad
-    
+
     ''' <summary>
     ''' Loads one segment's rows from a comma-separated back-office file. Rows that resolve to
     ''' another segment are skipped, so each segment needs its own call. Each accepted row appends
@@ -17,110 +11,102 @@ Partial Module modBackofficeLoad
     Sub LoadBackOfficeCSV_BELNEREL(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim st As Date = Now
 
-        Dim excelfile = filename
-
 
         Dim colDealer As Integer = 2
-        Dim colMax As Integer = 5
         Dim colSymbol As Integer = 6
         Dim colSeriesStr As Integer = 7
         Dim colExpiry As Integer = 8
         Dim colStrike As Integer = 9
         Dim colOptType As Integer = 10
-        Dim colQty As Integer = 11
-        Dim colTradePriceOption As Integer = 12
-        Dim colDealPrice As Integer = 13
-        Dim colRemisiorStr As Integer = 14
-        Dim pcode As Long = 0
+        Dim colBuyQty As Integer = 11
+        Dim colBuyValue As Integer = 12
+        Dim colSellQty As Integer = 13
+        Dim colSellValue As Integer = 14
+        Dim token As Long = 0
         Dim exptime As Long = 0
         Dim strike As Double = 0.0
-        Dim qty2 As Long = 0
-        Dim istream As System.IO.StreamReader
-        istream = New IO.StreamReader(filename)
+        Dim strikeValue As Long = 0
 
-        Dim arry As Object
-        Dim tmpstr As String
-        tmpstr = ""
-        Dim tmpstr2 As String
-        tmpstr2 = ""
+        Dim fields As Object
+        Dim line As String
+        line = ""
+        Dim notFoundCodes As String
+        notFoundCodes = ""
         Dim errorstr As String = ""
-        Dim symbolstr As String
         Dim symbol As String
         Dim seriesStr As String
         Dim expiry As String
         Dim optType As String
         Dim dealer As String
-        Dim qty As Long
-        Dim tradePrice As Double
-        Dim dealPrice As Long
-        Dim remisior As Double
+        Dim buyQty As Long
+        Dim buyValue As Double
+        Dim sellQty As Long
+        Dim sellValue As Double
         Dim seg2 As eSegment
         Dim sec As security
         Dim obj As Object
 
         Dim lines() As String = System.IO.File.ReadAllLines(filename)
-        istream.Close()
         If (lines.Length > 0) Then
             Dim rowcountmax = lines.Length
             For rowcount As Integer = 0 To lines.Length - 1
-                tmpstr = lines(rowcount)
-                arry = Split(tmpstr, ",")
+                line = lines(rowcount)
+                fields = Split(line, ",")
 
                 ' Only rows with exactly 15 fields are read. A quoted comma or a short row changes
                 ' the count, and that row is skipped without any report.
-                If arry.Length = 15 Then
+                If fields.Length = 15 Then
 
-                    pcode = 0
-                    symbolstr = ""
+                    token = 0
                     expiry = ""
                     seriesStr = ""
                     exptime = 0
                     strike = 0.0
-                    qty2 = 0
+                    strikeValue = 0
                     optType = ""
                     dealer = ""
                     symbol = ""
-                    qty = 0
-                    tradePrice = 0.0
-                    remisior = 0
-                    dealPrice = 0
+                    buyQty = 0
+                    buyValue = 0.0
+                    sellValue = 0
+                    sellQty = 0
 
-                    dealer = arry(colDealer).ToString.Trim
+                    dealer = fields(colDealer).ToString.Trim
                     If (dealer = "") Then
                         Continue For
                     End If
-                    symbol = arry(colSymbol).ToString.Trim
-                    seriesStr = arry(colSeriesStr).ToString.Trim
-                    expiry = arry(colExpiry).ToString.Trim
-                    optType = arry(colOptType).ToString.Trim
+                    symbol = fields(colSymbol).ToString.Trim
+                    seriesStr = fields(colSeriesStr).ToString.Trim
+                    expiry = fields(colExpiry).ToString.Trim
+                    optType = fields(colOptType).ToString.Trim
 
 
                     ' Not binds tighter than And here. The strike is parsed only when there is an
                     ' expiry and no series. Otherwise the series column is taken as the option
                     ' type.
                     If Not expiry = "" And seriesStr = "" Then
-                        If IsNumeric(arry(colStrike).ToString.Trim) Then
-                            strike = CDbl(arry(colStrike).ToString.Trim)
+                        If IsNumeric(fields(colStrike).ToString.Trim) Then
+                            strike = CDbl(fields(colStrike).ToString.Trim)
                         Else
                             strike = 0.0
                         End If
                     Else
-                        optType = arry(colSeriesStr).ToString.Trim
+                        optType = fields(colSeriesStr).ToString.Trim
                     End If
 
                     ' A row with a blank or non-numeric quantity or value is skipped.
-                    If Not (IsNumeric(arry(colQty)) And IsNumeric(arry(colTradePriceOption)) And IsNumeric(arry(colDealPrice)) And IsNumeric(arry(colRemisiorStr))) Then Continue For
-                    qty = CLng(arry(colQty).ToString.Trim)
-                    tradePrice = CDbl(arry(colTradePriceOption).ToString.Trim)
-                    dealPrice = CLng(arry(colDealPrice).ToString.Trim)
-                    remisior = CDbl(arry(colRemisiorStr).ToString.Trim)
+                    If Not (IsNumeric(fields(colBuyQty)) And IsNumeric(fields(colBuyValue)) And IsNumeric(fields(colSellQty)) And IsNumeric(fields(colSellValue))) Then Continue For
+                    buyQty = CLng(fields(colBuyQty).ToString.Trim)
+                    buyValue = CDbl(fields(colBuyValue).ToString.Trim)
+                    sellQty = CLng(fields(colSellQty).ToString.Trim)
+                    sellValue = CDbl(fields(colSellValue).ToString.Trim)
 
 
                     ' A series value marks a cash row. A numeric symbol is a BSE scrip code looked
                     ' up in the BSE cash segment, and any other symbol is treated as NSE cash.
                     If seriesStr <> "" Then
                         If IsNumeric(symbol) Then
-                            pcode = CLng(symbol)
+                            token = CLng(symbol)
 
                             seg2 = eSegment.eBCM
 
@@ -132,11 +118,11 @@ Partial Module modBackofficeLoad
                                 GoTo doneWithSec
                             Else
                                 If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                    ' tmpstr2 lists symbols already reported, so each unknown code
-                                    ' raises one message per file rather than one per row.
-                                    If InStr("," & tmpstr2, "," & symbol & ",") <= 0 Then
-                                        tmpstr2 += symbol + ","
-                                        errorstr = "BSE Symbol for Code " & pcode & " " & symbol & " Not Found!"
+                                    ' notFoundCodes lists symbols already reported, so each unknown
+                                    ' code raises one message per file rather than one per row.
+                                    If InStr("," & notFoundCodes, "," & symbol & ",") <= 0 Then
+                                        notFoundCodes += symbol + ","
+                                        errorstr = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
                                         Console.WriteLine(errorstr)
 
                                         MsgBox(errorstr, , "Can't Add")
@@ -156,7 +142,7 @@ Partial Module modBackofficeLoad
                         End If
 
                         If IsNumeric(symbol) Then
-                            pcode = CLng(symbol)
+                            token = CLng(symbol)
                             seg2 = eSegment.eBFO
 
                             obj = secHash(seg2 & "," & CLng(symbol))
@@ -174,9 +160,9 @@ Partial Module modBackofficeLoad
                                     symbol = CType(obj, security).Symbol
                                 Else
                                     If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                        If InStr("," & tmpstr2, "," & symbol & ",") <= 0 Then
-                                            tmpstr2 += symbol + ","
-                                            errorstr = "BSE Symbol for Code " & pcode & " " & symbol & " Not Found!"
+                                        If InStr("," & notFoundCodes, "," & symbol & ",") <= 0 Then
+                                            notFoundCodes += symbol + ","
+                                            errorstr = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
                                             Console.WriteLine(errorstr)
 
                                             MsgBox(errorstr, , "Can't Add")
@@ -203,16 +189,15 @@ Partial Module modBackofficeLoad
                         ' before that base are skipped.
                         exptime = DateDiff("s", "01JAN1980", (expiry & " 14:30:00"))
                         If exptime <= 0 Then
-                            exptime = exptime
                             Continue For
                         End If
 
-                        ' qty2 carries the strike as an integer. Currency is scaled by 10^7 (82.5
+                        ' The strike is carried as an integer. Currency is scaled by 10^7 (82.5
                         ' gives 825000000) and everything else by 100 (1500.5 gives 150050).
                         If seg2 = eSegment.eNCD Or seg2 = eSegment.eBCD Then
-                            qty2 = strike * 10000000.0
+                            strikeValue = strike * 10000000.0
                         Else
-                            qty2 = strike * 100
+                            strikeValue = strike * 100
                         End If
                     End If
 
@@ -229,16 +214,16 @@ doneWithSec:
                             If rows.Count <= 0 Then
                                 Continue For
                             End If
-                        ElseIf (seg = eSegment.eBCM AndAlso pcode <= 0) Then
+                        ElseIf (seg = eSegment.eBCM AndAlso token <= 0) Then
                             Dim rows() As DataRow
                             rows = tableContracts.Select("Segment = " & seg2 & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
                             If rows.Count <= 0 Then
                                 seg2 = eSegment.eBCM
                                 rows = tableContracts.Select("Segment = " & seg2 & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
                                 If rows.Count <= 0 Then
-                                    If InStr("," & tmpstr2, "," & symbol & ",") <= 0 Then
-                                        tmpstr2 += symbol + ","
-                                        errorstr = "BSE Symbol for Code " & pcode & " " & symbol & " Not Found!"
+                                    If InStr("," & notFoundCodes, "," & symbol & ",") <= 0 Then
+                                        notFoundCodes += symbol + ","
+                                        errorstr = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
                                         Console.WriteLine(errorstr)
 
                                         MsgBox(errorstr, , "Can't Add")
@@ -246,7 +231,7 @@ doneWithSec:
                                     Continue For
                                 Else
 
-                                    pcode = rows(0).Item("Token")
+                                    token = rows(0).Item("Token")
                                 End If
                             End If
                         End If
@@ -256,7 +241,7 @@ doneWithSec:
                     ' The same dealer is appended once for each accepted row, so affectedDealers
                     ' may hold duplicates.
                     If seg2 = seg Then
-                        If positionAdd(1, dealer, seg2, pcode, symbol, exptime, qty2, optType, qty, tradePrice, dealPrice, remisior, 0, "") > 0 Then
+                        If positionAdd(ePosTable.ePrev, dealer, seg2, token, symbol, exptime, strikeValue, optType, buyQty, buyValue, sellQty, sellValue, 0, "") > 0 Then
                             obj = dealerHash(dealer)
                             If Not obj Is Nothing Then
                                 affectedDealers.Add(obj)

@@ -9,170 +9,142 @@ Partial Module modBackofficeLoad
     Public Sub LoadBackOfficeCSV_PRB(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim t0 As DateTime = Now()
 
-        Dim filenameI As String
-        filenameI = filename
+        Dim dealerCodeI As Integer
+        dealerCodeI = 4
 
-        Dim segCodeI As Integer
-        segCodeI = 4
+        Dim symbolI As Integer
+        symbolI = 7
 
-        Dim expiryI As Integer
-        expiryI = 6
+        Dim seriesI As Integer
+        seriesI = 8
 
-        Dim premiumI As Integer
-        premiumI = 7
+        Dim expiryDateI As Integer
+        expiryDateI = 9
 
-        Dim newcloseI As Integer
-        newcloseI = 8
-
-        Dim exptradedateI As Integer
-        exptradedateI = 9
-
-        Dim contractOIClosestrIndex As Integer
-        contractOIClosestrIndex = 10
+        Dim strikeI As Integer
+        strikeI = 10
 
         Dim optTypeI As Integer
         optTypeI = 11
 
-        Dim oiQuantityBuyI As Integer
-        oiQuantityBuyI = 4
+        Dim buyQtyI As Integer
+        buyQtyI = 12
 
-        Dim stpriceBuyI As Integer
-        stpriceBuyI = 6
+        Dim buyValueI As Integer
+        buyValueI = 13
 
-        Dim oiQuantitySellI As Integer
-        oiQuantitySellI = 12
+        Dim sellQtyI As Integer
+        sellQtyI = 14
 
-        Dim stpriceSellI As Integer
-        stpriceSellI = 13
+        Dim sellValueI As Integer
+        sellValueI = 15
 
-        Dim contractOIClosetQuantityBuyIndex As Integer
-        contractOIClosetQuantityBuyIndex = 14
-
-        Dim contractOIClosetQuantitySellIndex As Integer
-        contractOIClosetQuantitySellIndex = 15
+        Dim strikeValue As Long
 
 
-        Dim dealerI As Integer
-        dealerI = 16
-
-        Dim newclosestExpiryS As Long
-
-
-        Dim exptradedate As String
-        Dim exptradedateS As Long
+        Dim expiryDate As String
+        Dim expiry As Long
 
 
         Dim segCode As eSegment
         Dim symbol As String
 
-        Dim expiry As Long
+        Dim token As Long
         Dim strike As Double
-        Dim oiQuantitySell As Long
-        Dim stpriceSell As Double
-        Dim lastDoneQty As Long
-        Dim lastDonePrice As Double
+        Dim buyQty As Long
+        Dim buyValue As Double
 
         Dim Line As String
         Dim Lines() As String
-        Dim iqfeed As Object
+        Dim fields As Object
 
         Dim dealercode As String
-        Dim strExpiry As String
         Dim optType As String
 
-        Dim securitySymbol As String
         Dim bseSecurityObj As Object
         Dim bseSecurity As security
         Dim bfoSecurityObj As Object
         Dim bfoSecurity As security
-        Dim dealerOrderCode As String
+        Dim series As String
         Dim count As Integer
 
-        Dim failedMatcheCode As String
+        Dim notFoundCodes As String
         Dim oneLineLog As String
 
         Dim linenum As Integer
-        Dim sr As StreamReader
 
-        Dim contractOIClosestQuantityBuy As Long
-        Dim contractOIClosestQuantitySell As Double
+        Dim sellQty As Long
+        Dim sellValue As Double
 
+        token = 0
         expiry = 0
-        exptradedateS = 0
         strike = 0
-        newclosestExpiryS = 0
-        oiQuantitySell = 0
-        contractOIClosestQuantityBuy = 0
-        stpriceSell = 0
-        contractOIClosestQuantitySell = 0
-        lastDoneQty = 0
-        lastDonePrice = 0
+        strikeValue = 0
+        buyQty = 0
+        sellQty = 0
+        buyValue = 0
+        sellValue = 0
 
-        sr = New StreamReader(filename)
         Line = ""
-        failedMatcheCode = ""
+        notFoundCodes = ""
         oneLineLog = ""
         Lines = File.ReadAllLines(filename)
-        sr.Close()
         If Lines.Length > 0 Then
             count = Lines.Length
 
             For linenum = 0 To Lines.Length - 1
                 Line = Lines(linenum)
-                iqfeed = Split(Line, ",")
+                fields = Split(Line, ",")
 
                 ' Only rows with exactly 18 comma-separated fields are used. Headers, short rows
                 ' and rows with commas inside quotes are skipped silently.
-                If iqfeed.Length = 18 Then
+                If fields.Length = 18 Then
                     ' Reset per row so values from the previous row cannot carry into this one.
+                    token = 0
+                    expiryDate = ""
+                    series = ""
                     expiry = 0
-                    strExpiry = ""
-                    exptradedate = ""
-                    dealerOrderCode = ""
-                    exptradedateS = 0
                     strike = 0
-                    newclosestExpiryS = 0
+                    strikeValue = 0
                     optType = ""
                     dealercode = ""
                     symbol = ""
-                    oiQuantitySell = 0
-                    stpriceSell = 0
-                    contractOIClosestQuantitySell = 0
-                    contractOIClosestQuantityBuy = 0
+                    buyQty = 0
+                    buyValue = 0
+                    sellValue = 0
+                    sellQty = 0
 
-                    securitySymbol = CStr(iqfeed(expiryI)).Trim()
-                    dealercode = CStr(iqfeed(segCodeI)).Trim()
-                    securitySymbol = Trim(iqfeed(expiryI))
-                    symbol = Trim(iqfeed(premiumI))
-                    optType = Trim(iqfeed(optTypeI))
-                    dealerOrderCode = Trim(iqfeed(newcloseI))
+                    dealercode = CStr(fields(dealerCodeI)).Trim()
+                    symbol = Trim(fields(symbolI))
+                    optType = Trim(fields(optTypeI))
+                    series = Trim(fields(seriesI))
 
-                    If IsNumeric(iqfeed(contractOIClosestrIndex)) Then
+                    If IsNumeric(fields(strikeI)) Then
                         ' Column 10 is the strike. A non-numeric value leaves it at 0.
-                        strike = iqfeed(contractOIClosestrIndex)
+                        strike = fields(strikeI)
                     End If
 
-                    If IsDate(iqfeed(exptradedateI)) Then
-                        exptradedate = CStr(iqfeed(exptradedateI))
+                    If IsDate(fields(expiryDateI)) Then
+                        expiryDate = CStr(fields(expiryDateI))
                     End If
                     ' Columns 12 and 13 are read only when both are numeric. Otherwise both stay 0,
                     ' and so do columns 14 and 15 below.
-                    If IsNumeric(CStr(iqfeed(oiQuantitySellI)).Trim()) And IsNumeric(CStr(iqfeed(stpriceSellI)).Trim()) Then
-                        oiQuantitySell = CStr(iqfeed(oiQuantitySellI)).Trim()
-                        stpriceSell = CStr(iqfeed(stpriceSellI)).Trim()
+                    If IsNumeric(CStr(fields(buyQtyI)).Trim()) And IsNumeric(CStr(fields(buyValueI)).Trim()) Then
+                        buyQty = CStr(fields(buyQtyI)).Trim()
+                        buyValue = CStr(fields(buyValueI)).Trim()
                     End If
 
-                    If IsNumeric(CStr(iqfeed(contractOIClosetQuantityBuyIndex)).Trim()) And IsNumeric(CStr(iqfeed(contractOIClosetQuantitySellIndex)).Trim()) Then
-                        contractOIClosestQuantityBuy = CStr(iqfeed(contractOIClosetQuantityBuyIndex)).Trim()
-                        contractOIClosestQuantitySell = CStr(iqfeed(contractOIClosetQuantitySellIndex)).Trim()
+                    If IsNumeric(CStr(fields(sellQtyI)).Trim()) And IsNumeric(CStr(fields(sellValueI)).Trim()) Then
+                        sellQty = CStr(fields(sellQtyI)).Trim()
+                        sellValue = CStr(fields(sellValueI)).Trim()
                     End If
 
                     ' A non-empty column 8 marks a cash row. An empty one marks a derivatives row.
-                    If dealerOrderCode <> "" Then
+                    If series <> "" Then
                         ' A numeric column 7 is a BSE code. It is looked up in secHash under the
                         ' key "segment,code".
                         If IsNumeric(symbol) Then
-                            expiry = symbol
+                            token = symbol
                             segCode = eSegment.eBCM
                             bseSecurityObj = secHash(segCode & "," & CLng(symbol))
                             If Not bseSecurityObj Is Nothing Then
@@ -185,12 +157,12 @@ Partial Module modBackofficeLoad
                             If Not (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
                                 Continue For
                             End If
-                            ' failedMatcheCode is a comma-terminated list, so each code is shown
+                            ' notFoundCodes is a comma-terminated list, so each code is shown
                             ' only once per load.
-                            If InStr("," & failedMatcheCode, "," & symbol & ",") <= 0 Then
-                                failedMatcheCode = failedMatcheCode & symbol & ","
+                            If InStr("," & notFoundCodes, "," & symbol & ",") <= 0 Then
+                                notFoundCodes = notFoundCodes & symbol & ","
 
-                                oneLineLog = "BSE Symbol for Code " & expiry & " " & symbol & " Not Found!"
+                                oneLineLog = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
 
                                 Console.WriteLine(oneLineLog)
                                 MsgBox(oneLineLog, , "Can't Add")
@@ -201,12 +173,12 @@ Partial Module modBackofficeLoad
 
                     Else
                         ' Derivatives rows need a date in column 9.
-                        If exptradedate = "" Then
+                        If expiryDate = "" Then
                             Continue For
                         End If
 
                         If IsNumeric(symbol) Then
-                            expiry = symbol
+                            token = symbol
                             segCode = eSegment.eBFO
                             bfoSecurityObj = secHash(segCode & "," & CLng(symbol))
                             If Not bfoSecurityObj Is Nothing Then
@@ -222,10 +194,10 @@ Partial Module modBackofficeLoad
                                     If Not (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
                                         Continue For
                                     End If
-                                    If InStr("," & failedMatcheCode, "," & symbol & ",") <= 0 Then
-                                        failedMatcheCode = failedMatcheCode & symbol & ","
+                                    If InStr("," & notFoundCodes, "," & symbol & ",") <= 0 Then
+                                        notFoundCodes = notFoundCodes & symbol & ","
 
-                                        oneLineLog = "BSE Symbol for Code " & expiry & " " & symbol & " Not Found!"
+                                        oneLineLog = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
 
                                         Console.WriteLine(oneLineLog)
                                         MsgBox(oneLineLog, , "Can't Add")
@@ -247,22 +219,22 @@ Partial Module modBackofficeLoad
 
                         End If
 
-                        If Not IsDate(exptradedate) Then
+                        If Not IsDate(expiryDate) Then
                             Continue For
                         End If
                         ' The expiry becomes seconds since 1 Jan 1980 at 14:30 local time. For
                         ' example, 02JAN1980 gives 86400 + 52200 = 138600.
-                        exptradedateS = DateDiff("s", "01JAN1980", exptradedate & " 14:30:00")
-                        If exptradedateS <= 0 Then
+                        expiry = DateDiff("s", "01JAN1980", expiryDate & " 14:30:00")
+                        If expiry <= 0 Then
                             Continue For
                         Else
                             If segCode = eSegment.eNCD Or segCode = eSegment.eBCD Then
                                 ' Currency strikes are scaled by 10^7, so 82.5 becomes 825000000.
                                 ' Others are scaled by 100, so 1500.25 becomes 150025. CLng rounds
                                 ' to the nearest whole number.
-                                newclosestExpiryS = CLng(strike * CDbl(10 ^ 7))
+                                strikeValue = CLng(strike * CDbl(10 ^ 7))
                             Else
-                                newclosestExpiryS = CLng(strike * CDbl(10 ^ 2))
+                                strikeValue = CLng(strike * CDbl(10 ^ 2))
                             End If
                         End If
                     End If
@@ -282,9 +254,9 @@ skipit:
                                 Continue For
                             End If
                         ElseIf seg = eSegment.eBCM Then
-                            ' expiry is 0 here only when column 7 was not numeric. Such a symbol
+                            ' token is 0 here only when column 7 was not numeric. Such a symbol
                             ' is tried as eNCM first, then as eBCM.
-                            If expiry <= 0 Then
+                            If token <= 0 Then
                                 Dim candidateRows() As DataRow
                                 candidateRows = tableContracts.Select("Segment = " & segCode & " AND Symbol = '" & Replace(symbol, "'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
                                 If candidateRows.Count <= 0 Then
@@ -293,10 +265,10 @@ skipit:
 
                                     If candidateRows.Count <= 0 Then
 
-                                        If InStr("," & failedMatcheCode, "," & symbol & ",") <= 0 Then
-                                            failedMatcheCode = failedMatcheCode & symbol & ","
+                                        If InStr("," & notFoundCodes, "," & symbol & ",") <= 0 Then
+                                            notFoundCodes = notFoundCodes & symbol & ","
 
-                                            oneLineLog = "BSE Symbol for Code " & expiry & " " & symbol & " Not Found!"
+                                            oneLineLog = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
 
                                             Console.WriteLine(oneLineLog)
                                             MsgBox(oneLineLog, , "Can't Add")
@@ -304,9 +276,9 @@ skipit:
                                         Continue For
 
                                     End If
-                                    ' The token of the first matching contract is used as the
-                                    ' expiry value passed to positionAdd.
-                                    expiry = candidateRows(0)("Token")
+                                    ' The token of the first matching contract is passed to
+                                    ' positionAdd.
+                                    token = candidateRows(0)("Token")
                                 End If
                             End If
                         End If
@@ -318,8 +290,8 @@ skipit:
                     If segCode = seg Then
                         Dim dealerObj As Object
                         Dim status As Integer
-                        status = positionAdd(1, dealercode, segCode, expiry, symbol, exptradedateS, newclosestExpiryS, optType, oiQuantitySell, stpriceSell, contractOIClosestQuantityBuy, _
-                        contractOIClosestQuantitySell, 0, "")
+                        status = positionAdd(ePosTable.ePrev, dealercode, segCode, token, symbol, expiry, strikeValue, optType, buyQty, buyValue, sellQty, _
+                        sellValue, 0, "")
                         ' The dealer is collected only when positionAdd returns a positive status
                         ' and the dealer code is in dealerHash.
                         If status > 0 Then

@@ -6,13 +6,11 @@ Partial Module modBackofficeLoad
     ''' </summary>
     Public Sub LoadBackOfficeCSV_SURAT_TALMENO(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim LoadStart As Date = Now
-        Dim filecsv As String = filename
 
         Dim contractNotFound As String
 
         ' These are zero-based indexes into the row after a plain split on commas.
         Dim DealerCodeColNo As Integer = 3
-        Dim ScripNameColNo As Integer = 6
         Dim SymbolColNo As Integer = 7
         Dim SeriesColNo As Integer = 8
         Dim ExpColNo As Integer = 9
@@ -23,7 +21,7 @@ Partial Module modBackofficeLoad
         Dim SellQtyColNo As Integer = 14
         Dim SellRateColNo As Integer = 15
 
-        Dim ni, series, optiontype, symbol, times, dealercode As String
+        Dim series, optiontype, symbol, expiryText, dealercode As String
         Dim expiry As Long
         Dim strike As Double
         Dim strikeValue, token As Long
@@ -47,17 +45,15 @@ Partial Module modBackofficeLoad
         Dim rows() As DataRow
         Dim rowa() As DataRow
         Dim loadSegment As eSegment
-        Dim bseNseCombinedSymbol As String
+        Dim notFoundCodes As String
 
-        Dim sr As New System.IO.StreamReader(filename)
         fileRow = ""
-        bseNseCombinedSymbol = ""
+        notFoundCodes = ""
         contractNotFound = ""
         Dim lines As String()
         Dim maxline As Integer
         Dim x1 As Integer
         lines = IO.File.ReadAllLines(filename)
-        sr.Close()
         If lines.Length > 0 Then
             maxline = lines.Length
             For x1 = 0 To lines.Length - 1
@@ -67,8 +63,7 @@ Partial Module modBackofficeLoad
                 ' are skipped, but the progress counter at the end still advances.
                 If (fileCols.Length = 18 Or fileCols.Length = 16) Then
                     token = 0
-                    ni = ""
-                    times = ""
+                    expiryText = ""
                     series = ""
                     expiry = 0
                     strike = 0.0
@@ -84,13 +79,13 @@ Partial Module modBackofficeLoad
                     dealercode = fileCols(DealerCodeColNo).ToString.Trim
                     symbol = fileCols(SymbolColNo).ToString.Trim
                     series = fileCols(SeriesColNo).ToString.Trim
-                    times = fileCols(ExpColNo).ToString.Trim
+                    expiryText = fileCols(ExpColNo).ToString.Trim
                     optiontype = fileCols(OptTypeColNo).ToString.Trim
 
                     ' An expiry with no series marks a derivative row, so the strike is read.
                     ' Otherwise the series text becomes the option type, which the NSE cash lookup
                     ' then matches against OptType.
-                    If (times <> "" And series = "") Then
+                    If (expiryText <> "" And series = "") Then
 
                         If (IsNumeric(fileCols(StrikeColNo).ToString.Trim)) Then
                             strike = fileCols(StrikeColNo).ToString.Trim
@@ -120,14 +115,14 @@ Partial Module modBackofficeLoad
                                 symbol = sec.Symbol
                             Else
                                 ' An unknown code is reported only when a BSE segment is being
-                                ' loaded. bseNseCombinedSymbol keeps the reported codes so each
+                                ' loaded. notFoundCodes keeps the reported codes so each
                                 ' one raises a single message per load. The row is skipped either
                                 ' way.
                                 If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                    If (InStr("," & bseNseCombinedSymbol, "," & symbol & ",") > 0) Then
+                                    If (InStr("," & notFoundCodes, "," & symbol & ",") > 0) Then
                                         Continue For
                                     Else
-                                        bseNseCombinedSymbol = bseNseCombinedSymbol & symbol & ","
+                                        notFoundCodes = notFoundCodes & symbol & ","
                                         contractNotFound = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
                                         Console.WriteLine(contractNotFound)
                                         MsgBox(contractNotFound, , "Can't Add")
@@ -143,7 +138,7 @@ Partial Module modBackofficeLoad
                     Else
                         ' Derivative rows without an expiry cannot be matched, so they are
                         ' dropped.
-                        If (times = "") Then Continue For
+                        If (expiryText = "") Then Continue For
                         If (IsNumeric(symbol)) Then
                             token = CLng(symbol)
                             loadSegment = eSegment.eBFO
@@ -153,17 +148,17 @@ Partial Module modBackofficeLoad
                                 sec2 = secobj2
                                 symbol = sec2.Symbol
                             Else
-                                ' If there is no eBFO entry, a second secHash key with segment
-                                ' value 6 is tried before the code is treated as unknown.
-                                secobj2 = secHash.Item(6 & "," & CLng(symbol))
+                                ' If there is no eBFO entry, the eBCD key is tried before the code
+                                ' is treated as unknown.
+                                secobj2 = secHash.Item(eSegment.eBCD & "," & CLng(symbol))
                                 If (Not secobj2 Is Nothing) Then
                                     symbol = CType(secobj2, security).Symbol
                                 Else
                                     If (seg = eSegment.eBCD Or seg = eSegment.eBCM Or seg = eSegment.eBFO) Then
-                                        If (InStr("," & bseNseCombinedSymbol, "," & symbol & ",") > 0) Then
+                                        If (InStr("," & notFoundCodes, "," & symbol & ",") > 0) Then
                                             Continue For
                                         Else
-                                            bseNseCombinedSymbol = bseNseCombinedSymbol & symbol & ","
+                                            notFoundCodes = notFoundCodes & symbol & ","
                                             contractNotFound = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
                                             Console.WriteLine(contractNotFound)
                                             MsgBox(contractNotFound, , "Can't Add")
@@ -188,9 +183,8 @@ Partial Module modBackofficeLoad
                         ' The expiry is counted in seconds from 01JAN1980 to 14:30 on the expiry
                         ' date. For example, 02JAN1980 gives 86400 + 52200 = 138600. Dates before
                         ' the epoch give zero or less and are skipped.
-                        expiry = DateDiff("s", "01JAN1980", times & " 14:30:00")
+                        expiry = DateDiff("s", "01JAN1980", expiryText & " 14:30:00")
                         If (expiry <= 0) Then
-                            expiry = expiry
                             Continue For
                         Else
                             If (loadSegment = eSegment.eNCD Or loadSegment = eSegment.eBCD) Then
@@ -219,10 +213,10 @@ Partial Module modBackofficeLoad
                                     loadSegment = eSegment.eBCM
                                     rowa = tableContracts.Select("Segment = " & loadSegment & " AND Symbol = '" & symbol & "' AND Expiry <= 0 AND Strike <= 0")
                                     If (rowa.Count <= 0) Then
-                                        If InStr("," & bseNseCombinedSymbol, "," & symbol & ",") > 0 Then
+                                        If InStr("," & notFoundCodes, "," & symbol & ",") > 0 Then
                                             Continue For
                                         End If
-                                        bseNseCombinedSymbol = bseNseCombinedSymbol & symbol & ","
+                                        notFoundCodes = notFoundCodes & symbol & ","
                                         contractNotFound = "BSE Symbol for Code " & token & " " & symbol & " Not Found!"
                                         Console.WriteLine(contractNotFound)
                                         MsgBox(contractNotFound, , "Can't Add")
@@ -237,7 +231,7 @@ Partial Module modBackofficeLoad
                     ' Rows whose resolved segment differs from seg are skipped without any
                     ' message.
                     If (loadSegment = seg) Then
-                        If (positionAdd(1, dealercode, loadSegment, token, symbol, expiry, strikeValue, optiontype, buyQty, buyQty * buyRate, sellQty, sellQty * sellRate, 0.0, "") > 0) Then
+                        If (positionAdd(ePosTable.ePrev, dealercode, loadSegment, token, symbol, expiry, strikeValue, optiontype, buyQty, buyQty * buyRate, sellQty, sellQty * sellRate, 0.0, "") > 0) Then
                             affectedDealer = dealerHash.Item(dealercode)
                             If (Not affectedDealer Is Nothing) Then
                                 affectedDealers.Add(affectedDealer)
