@@ -9,30 +9,27 @@ Partial Module modBackofficeLoad
     ''' </summary>
     Public Sub LoadExcelBackOfficeZalletia(ByVal seg As eSegment, ByVal filename As String, ByRef affectedDealers As List(Of clsDealer))
         Dim tStart As Date = Now, tEnd As Date, tElapse As TimeSpan, iRow As Integer = 0
-        Dim fName As String = filename
         Dim exlsApp As New Excel.ApplicationClass
         exlsApp.Visible = False
         exlsApp.ScreenUpdating = False
         exlsApp.DisplayAlerts = False
-        exlsApp.Workbooks.Open(fName)
+        exlsApp.Workbooks.Open(filename)
         Dim ws As Excel.Worksheet = exlsApp.Sheets(1)
         Dim ncols, nrows As Integer
-        Dim vCol As Integer = 1
-        Dim sCol As Integer = 2
-        Dim oCol As Integer = 11
-        Dim rCol As Integer = 13
-        Dim uCol As Integer = 14
-        Dim dCol As Integer = 16
-        Dim iCol As Integer = 3
-        Dim yCol As Integer = 3
+        Dim dealerCol As Integer = 1
+        Dim segCol As Integer = 2
+        Dim buyQtyCol As Integer = 11
+        Dim buyValueCol As Integer = 13
+        Dim sellQtyCol As Integer = 14
+        Dim sellValueCol As Integer = 16
+        Dim scripCol As Integer = 3
         nrows = ws.UsedRange.Rows.Count
         ncols = ws.UsedRange.Columns.Count
-        Dim iToken As Long = 0, iExpiry As Long = 0, dStrike As Long = 0
+        Dim iToken As Long = 0
         Dim sErrC As String = ""
         Try
             For iRow = 1 To nrows
-                If iRow > nrows Then Exit For
-                Dim sScrips As Object = ws.Cells(iRow, sCol).value2
+                Dim sScrips As Object = ws.Cells(iRow, segCol).value2
                 If sScrips IsNot Nothing Then
                     sScrips = Trim(UCase(sScrips))
                     If sScrips = "CAPITAL" _
@@ -44,19 +41,18 @@ Partial Module modBackofficeLoad
                     Dim sScreenExpiry As String = ""
                     Dim iExpSrt As Long = 0, iStrike As Long = 0
                     Dim sOptType As String = ""
-                    Dim sSym As String = "", sExchTok As String = ""
-                    Dim iQty As Long = 0, dPrice As Double = 0, dMargin As Double = 0
-                    Dim dVar As Double = 0, dExp As Long = 0, dSpec As Long = 0
-                    Dim isCombined As Integer = 0
+                    Dim sDealer As String = "", sExchTok As String = ""
+                    Dim buyQty As Long = 0, buyValue As Double = 0, sellValue As Double = 0
+                    Dim sellQty As Double = 0
 
-                    sSym = CStr(ws.Cells(iRow, vCol).value2).Trim
-                    sExchTok = CStr(ws.Cells(iRow, iCol).value2).Trim
-                    ' Quantity, price, var and margin cells must hold numbers, because an empty or
-                    ' text cell raises a conversion error out of this sub.
-                    iQty = CStr(ws.Cells(iRow, oCol).value2).Trim
-                    dPrice = CStr(ws.Cells(iRow, rCol).value2).Trim
-                    dVar = CStr(ws.Cells(iRow, uCol).value2).Trim
-                    dMargin = CStr(ws.Cells(iRow, dCol).value2).Trim
+                    sDealer = CStr(ws.Cells(iRow, dealerCol).value2).Trim
+                    sExchTok = CStr(ws.Cells(iRow, scripCol).value2).Trim
+                    ' The quantity and value cells must hold numbers, because an empty or text
+                    ' cell raises a conversion error out of this sub.
+                    buyQty = CStr(ws.Cells(iRow, buyQtyCol).value2).Trim
+                    buyValue = CStr(ws.Cells(iRow, buyValueCol).value2).Trim
+                    sellQty = CStr(ws.Cells(iRow, sellQtyCol).value2).Trim
+                    sellValue = CStr(ws.Cells(iRow, sellValueCol).value2).Trim
                     Dim eSeg As eSegment
                     If sScrips = "CAPITAL" Then
                         If IsNumeric(sExchTok) Then
@@ -116,7 +112,7 @@ Partial Module modBackofficeLoad
                         ' Column 3 is read again with .value to get the displayed text "symbol expiry
                         ' opttype strike". Missing trailing parts leave expiry, type and strike at
                         ' zero or empty.
-                        sScreenExpiry = CStr(ws.Cells(iRow, yCol).value).Trim
+                        sScreenExpiry = CStr(ws.Cells(iRow, scripCol).value).Trim
                         Dim a() As String = Split(sScreenExpiry, " ")
                         If UBound(a) >= 0 Then
                             sExchTok = a(0).Trim
@@ -169,9 +165,9 @@ Partial Module modBackofficeLoad
                     ' once per segment.
                     If eSeg = seg Then
                         Dim sErr As String = ""
-                        Dim ret As Integer = positionAdd(1, sSym, eSeg, iToken, sExchTok, iExpSrt, iStrike, sOptType, iQty, dPrice, dVar, dMargin, 0, sErr)
+                        Dim ret As Integer = positionAdd(ePosTable.ePrev, sDealer, eSeg, iToken, sExchTok, iExpSrt, iStrike, sOptType, buyQty, buyValue, sellQty, sellValue, 0, sErr)
                         If ret > 0 Then
-                            Dim oDlr As Object = dealerHash(sSym)
+                            Dim oDlr As Object = dealerHash(sDealer)
                             If oDlr IsNot Nothing Then
                                 ' A dealer is appended once per added row, so the list can hold
                                 ' duplicates.
@@ -212,7 +208,7 @@ Partial Module modBackofficeLoad
         ' to the CSV loader, and every other extension goes to Excel.
         If Not File.Exists(filename) Then Exit Sub
         Dim fExt As String = System.IO.Path.GetExtension(filename)
-        If LCase(fExt) = LCase(".csv") Or LCase(fExt) = LCase(".txt") Then
+        If LCase(fExt) = ".csv" Or LCase(fExt) = ".txt" Then
             LoadBackOfficeCSV(seg, filename, affectedDealers)
         Else
             LoadExcelBackOfficeZalletia(seg, filename, affectedDealers)

@@ -80,29 +80,26 @@ Partial Module modBackofficeLoad
                 End If
 
             ElseIf stringsplit.Length = 14 Then
-                Dim srnoColNoX, clientNameNoX As Integer
-                Dim srnoValX, clientNameValX As Object
-                srnoColNoX = 1
-                clientNameNoX = 3
-                srnoValX = stringsplit(srnoColNoX)
-                srnoValX = Trim(UCase(srnoValX))
-                clientNameValX = stringsplit(clientNameNoX)
-                clientNameValX = Trim(UCase(clientNameValX))
-                If srnoValX = "CLIENTID" Then
+                Dim clientIdColNoX As Integer
+                Dim clientIdValX As Object
+                clientIdColNoX = 1
+                clientIdValX = stringsplit(clientIdColNoX)
+                clientIdValX = Trim(UCase(clientIdValX))
+                If clientIdValX = "CLIENTID" Then
                     LoadBackOfficeCSV_SMARTDELTA(seg, filename, affectedDealers)
                 Else
                     MsgBox("Column Not Matching " & vbNewLine & firstline, MsgBoxStyle.OkOnly, filename)
                 End If
             ElseIf stringsplit.Length = 20 Then
-                Dim boservernameNo, pHOColNo As Integer
-                Dim clientIdVal, pHOVal As Object
-                boservernameNo = 1
-                pHOColNo = 3
-                clientIdVal = stringsplit(boservernameNo)
+                Dim clientIdColNo, scripNameColNo As Integer
+                Dim clientIdVal, scripNameVal As Object
+                clientIdColNo = 1
+                scripNameColNo = 3
+                clientIdVal = stringsplit(clientIdColNo)
                 clientIdVal = Trim(UCase(clientIdVal))
-                pHOVal = stringsplit(pHOColNo)
-                pHOVal = Trim(UCase(pHOVal))
-                If clientIdVal = "CLIENTID" And (pHOVal = "SCRIPNAME" Or pHOVal = "SCRIPTNAME") Then
+                scripNameVal = stringsplit(scripNameColNo)
+                scripNameVal = Trim(UCase(scripNameVal))
+                If clientIdVal = "CLIENTID" And (scripNameVal = "SCRIPNAME" Or scripNameVal = "SCRIPTNAME") Then
                     LoadBackOfficeCSV_SMARTDELTAv2(seg, filename, affectedDealers)
                 Else
                     MsgBox("Column Not Matching " & vbNewLine & firstline, MsgBoxStyle.OkOnly, filename)
@@ -204,10 +201,10 @@ Partial Module modBackofficeLoad
                     End If
                 End If
             ElseIf stringsplit.Length = 5 Then
-                Dim exchCol As Integer
+                Dim seriesCol As Integer
                 Dim exchVal As Object
-                exchCol = 2
-                exchVal = stringsplit(exchCol)
+                seriesCol = 2
+                exchVal = stringsplit(seriesCol)
                 exchVal = Trim(UCase(exchVal))
                 ' "EQ" in cell 2 is tested before cell 0, so that layout wins when both match.
                 If exchVal = "EQ" Then
