@@ -236,9 +236,9 @@ Public Class frmBOD
         Me.txtBhavcopyBCD.Text = selectBhavcopy(eSegment.eBCD)
     End Sub
     ''' <summary>
-    ''' Each checked segment loads its contract file and then intraday_contracts.txt. That name has
-    ''' no folder, so it resolves against the current working directory. The three Fill calls run
-    ''' once after all segments, even when none is checked.
+    ''' Each checked segment loads its contract file and then intraday_contracts.txt from the
+    ''' program's folder. The three Fill calls run once after all segments, even when none is
+    ''' checked.
     ''' </summary>
     Private Sub loadselectedcontracts()
         If Me.chkNCM.CheckState = CheckState.Checked Then
@@ -328,37 +328,37 @@ Public Class frmBOD
         End If
     End Sub
     ''' <summary>
-    ''' All segments share one dumtraders list. Margins are calculated right after positions load
-    ''' for NFO, NCD, BFO and BCD; NCM and BCM only load positions.
+    ''' All segments share one affectedDealers list. Margins are calculated right after positions
+    ''' load for NFO, NCD, BFO and BCD; NCM and BCM only load positions.
     ''' </summary>
     Private Sub loadselectedbackoffice()
-        Dim dumtraders As New List(Of clsDealer)
+        Dim affectedDealers As New List(Of clsDealer)
         If Me.chkNCM.CheckState = CheckState.Checked Then
             Me.txtBackofficeNCM.Focus()
-            LoadExcelBackOffice(eSegment.eNCM, Me.txtBackofficeNCM.Text, dumtraders)
+            LoadExcelBackOffice(eSegment.eNCM, Me.txtBackofficeNCM.Text, affectedDealers)
         End If
         If Me.chkNFO.CheckState = CheckState.Checked Then
             Me.txtBackofficeNFO.Focus()
-            LoadExcelBackOffice(eSegment.eNFO, Me.txtBackofficeNFO.Text, dumtraders)
+            LoadExcelBackOffice(eSegment.eNFO, Me.txtBackofficeNFO.Text, affectedDealers)
             CalculateMarginfor(eSegment.eNFO)
         End If
         If Me.chkNCD.CheckState = CheckState.Checked Then
             Me.txtBackofficeNCD.Focus()
-            LoadExcelBackOffice(eSegment.eNCD, Me.txtBackofficeNCD.Text, dumtraders)
+            LoadExcelBackOffice(eSegment.eNCD, Me.txtBackofficeNCD.Text, affectedDealers)
             CalculateMarginfor(eSegment.eNCD)
         End If
         If Me.chkBCM.CheckState = CheckState.Checked Then
             Me.txtBackofficeBCM.Focus()
-            LoadExcelBackOffice(eSegment.eBCM, Me.txtBackofficeBCM.Text, dumtraders)
+            LoadExcelBackOffice(eSegment.eBCM, Me.txtBackofficeBCM.Text, affectedDealers)
         End If
         If Me.chkBFO.CheckState = CheckState.Checked Then
             Me.txtBackofficeBFO.Focus()
-            LoadExcelBackOffice(eSegment.eBFO, Me.txtBackofficeBFO.Text, dumtraders)
+            LoadExcelBackOffice(eSegment.eBFO, Me.txtBackofficeBFO.Text, affectedDealers)
             CalculateMarginfor(eSegment.eBFO)
         End If
         If Me.chkBCD.CheckState = CheckState.Checked Then
             Me.txtBackofficeBCD.Focus()
-            LoadExcelBackOffice(eSegment.eBCD, Me.txtBackofficeBCD.Text, dumtraders)
+            LoadExcelBackOffice(eSegment.eBCD, Me.txtBackofficeBCD.Text, affectedDealers)
             CalculateMarginfor(eSegment.eBCD)
         End If
     End Sub
@@ -473,13 +473,13 @@ Public Class frmBOD
         If Me.chkBFO.CheckState = CheckState.Checked Then If System.IO.File.Exists(txtContractBFO.Text) Then doneBODSeg(eSegment.eBFO) = True
         If Me.chkNCD.CheckState = CheckState.Checked Then If System.IO.File.Exists(txtContractNCD.Text) Then doneBODSeg(eSegment.eNCD) = True
         If Me.chkBCD.CheckState = CheckState.Checked Then If System.IO.File.Exists(txtContractBCD.Text) Then doneBODSeg(eSegment.eBCD) = True
-        Dim dumtrd As Object
-        Dim dumdealr As clsDealer
+        Dim entry As Object
+        Dim dealer As clsDealer
         ' Every dealer in dealerHash is enabled, whichever segments were loaded. Each entry's
         ' value is a clsDealer.
-        For Each dumtrd In dealerHash
-            dumdealr = dumtrd.value
-            dumdealr.Enable = True
+        For Each entry In dealerHash
+            dealer = entry.value
+            dealer.Enable = True
         Next
 
         frmMDI.StatusLabelGneral.Text = "BOD Dealers Done"
@@ -532,8 +532,7 @@ Public Class frmBOD
             arr = Split(ln, ",")
             ' Lines without exactly three fields are skipped. A path containing a comma splits
             ' into more fields, so it is never restored.
-            If arr.Length <> 3 Then
-            Else
+            If arr.Length = 3 Then
                 Dim segm As String = arr(0).Trim
                 ' The segment and type fields are strings matched against enum values, so they
                 ' must hold the numbers saveBODPaths writes. Types not listed under a segment are
@@ -732,7 +731,6 @@ Public Class frmBOD
     Private Sub buttonAEL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonAEL.Click
 
         Dim strdefaultFilenamePath As String
-        Dim datefile As Date = DateAdd("d", -1, Now)
         strdefaultFilenamePath = ""
         Dim openFiledialog1 As New OpenFileDialog
         openFiledialog1.Multiselect = False
