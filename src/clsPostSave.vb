@@ -26,17 +26,17 @@ Public Class clsPostSave
             xmldecl = doc.CreateXmlDeclaration("1.0", "ISO-8859-1", "no")
             
             Dim parentNode As XmlElement
-            Dim rooElement As XmlElement = doc.CreateElement("Config")
+            Dim rootElement As XmlElement = doc.CreateElement("Config")
             ' Save, chksave and SaveFontColorMy all append under the Forms element, so the
             ' skeleton has to contain it.
             parentNode = doc.CreateElement("Forms")
 
 
-            rooElement.AppendChild(parentNode)
+            rootElement.AppendChild(parentNode)
             ' The declaration must be appended before the root, since XML allows it only as the
             ' first node.
             doc.AppendChild(xmldecl)
-            doc.AppendChild(rooElement)
+            doc.AppendChild(rootElement)
             doc.Save(Configfile)
         Catch ex As Exception
         End Try

@@ -321,14 +321,14 @@ Public Class frmRMSAdd
 
         ' ToTable with distinct set to True gives each dealer once, however many symbols it has
         ' rules for.
-        Dim tempddd As System.Data.DataTable = tableRMS.DefaultView.ToTable(True, "Dealer")
+        Dim distinctRows As System.Data.DataTable = tableRMS.DefaultView.ToTable(True, "Dealer")
         Dim dr As DataRow
-        For Each dr In tempddd.Rows
+        For Each dr In distinctRows.Rows
             comboDealer.Items.Add(dr(0))
         Next
 
-        tempddd = tableRMS.DefaultView.ToTable(True, "Symbol")
-        For Each dr In tempddd.Rows
+        distinctRows = tableRMS.DefaultView.ToTable(True, "Symbol")
+        For Each dr In distinctRows.Rows
             comboSymbol.Items.Add(dr(0))
         Next
 
