@@ -7,14 +7,11 @@ Public Class frmContracts
             str = str & "Symbol = '" & Replace(ComboBox1.Text, "'", "''") & "'"
         End If
         Me.DataGridView1.DataSource = Nothing
-        Dim dr2() As DataRow
-        Dim cnt As Integer
-        dr2 = tableContracts.Select(str, "Symbol,Expiry,Strike,OptType")
-        cnt = dr2.Count
+        Dim rows() As DataRow = tableContracts.Select(str, "Symbol,Expiry,Strike,OptType")
         ' CopyToDataTable throws on an empty row array, so the grid stays unbound when nothing
         ' matches.
-        If cnt > 0 Then
-            Me.DataGridView1.DataSource = tableContracts.Select(str, "Symbol,Expiry,Strike,OptType").CopyToDataTable()
+        If rows.Count > 0 Then
+            Me.DataGridView1.DataSource = rows.CopyToDataTable()
         End If
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
@@ -50,7 +47,7 @@ Public Class frmContracts
             Dim k As Double = DataGridView1.Item("Strike", e.RowIndex).Value
             ' Expiry is a count of seconds from 1 Jan 1980, shown both raw and as a date; 86400
             ' gives 02 Jan 1980.
-            Dim di_expiry As String = DateAdd("s", expiry, "01JAN1980")
+            Dim di_expiry As String = DateAdd("s", expiry, EPOCH_DATE)
             Dim kExact As String = k / sx.PriceMultiplierContract
 
             lblSymbol.Text = contract

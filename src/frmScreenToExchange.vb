@@ -10,7 +10,7 @@ Public Class frmScreenToExchange
 
     Private Sub frmScreenToExchange_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        dtpStartDate.Value = CDate("01JAN1980")
+        dtpStartDate.Value = CDate(EPOCH_DATE)
     End Sub
 
     Private Sub butSecondsToDate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSecondsToDate.Click

@@ -182,7 +182,7 @@ Public Class frmSimulation
         Else
             If strSelection <> "" Then strSelection = strSelection & " AND "
             ' When no single dealer is chosen, rows for "(HO)" are left out.
-            strSelection = strSelection & "Dealer <> '" & "(HO)" & "'"
+            strSelection = strSelection & "Dealer <> '" & defaultMapid & "'"
         End If
 
         If comboSymbol.Text <> "" And comboSymbol.Text <> "(ALL)" Then
@@ -212,7 +212,7 @@ Public Class frmSimulation
         ' The View button stays disabled while the grid is computed.
         buttonView.Enabled = False
         Console.WriteLine("View " & buttonView.Enabled)
-        Dim OpenTodayMTM As Double = 0, TotalTodayMTM As Double = 0
+        Dim TotalTodayMTM As Double = 0
         dtSim.Rows.Clear()
         dtSim.Columns.Clear()
         dtSim.Columns.Add("Market", GetType(Double))
@@ -288,12 +288,12 @@ Public Class frmSimulation
                 If zNetUnd.Count > 0 Then
                     For Each row In zNetUnd
                         If row.SumNetQty <> 0 Then
-                            Dim lngBuySellPrice As Double
+                            Dim avgPrice As Double
                             ' Average price is MTMVal / NetQty. NetQty 100 and MTMVal 50,000 give
                             ' 500, and at +2% the term is 510 * 100 = 51,000 before NetVal is
                             ' added. This total is the same for every date column.
-                            lngBuySellPrice = row.SumMtmValue / row.SumNetQty
-                            tempTotalUnder = tempTotalUnder + (lngBuySellPrice + lngBuySellPrice * UnderLyingPricepercent / 100) * row.SumNetQty + row.SumNetValue
+                            avgPrice = row.SumMtmValue / row.SumNetQty
+                            tempTotalUnder = tempTotalUnder + (avgPrice + avgPrice * UnderLyingPricepercent / 100) * row.SumNetQty + row.SumNetValue
                         Else
                             'Do Nothing
                         End If
@@ -306,7 +306,7 @@ Public Class frmSimulation
                     If zNetOpt.Count > 0 Then
                         For Each row In zNetOpt
                             If row.SumNetQty <> 0 Then
-                                Dim expdatestr As Date
+                                Dim expiryDate As Date
                                 Dim sec As security
                                 Dim dblvolatility As Double
                                 Dim dblUnderValue As Double
@@ -325,12 +325,12 @@ Public Class frmSimulation
                                     dblUnderValue = dblUnderValue + dblUnderValue * UnderLyingPricepercent / 100
                                     ' Expiry is held as seconds since 1 Jan 1980. Formatting and
                                     ' reparsing drops the time of day.
-                                    expdatestr = CDate(Format(DateAdd("s", row.grpby.expiry, "01JAN1980"), "ddMMMyyyy"))
-                                    Dim DateDifned As Double = DateDiff("d", dtSim.Columns.Item(ccnt).Caption, expdatestr)
-                                    If dblUnderValue <= 0 Then Console.WriteLine("underlying price zero " & sec.greeks.Underlying.Symbol & "," & DateAdd("s", sec.greeks.Underlying.Expiry, "01JAN1980"))
+                                    expiryDate = CDate(Format(DateAdd("s", row.grpby.expiry, EPOCH_DATE), "ddMMMyyyy"))
+                                    Dim daysToExpiry As Double = DateDiff("d", dtSim.Columns.Item(ccnt).Caption, expiryDate)
+                                    If dblUnderValue <= 0 Then Console.WriteLine("underlying price zero " & sec.greeks.Underlying.Symbol & "," & DateAdd("s", sec.greeks.Underlying.Expiry, EPOCH_DATE))
                                     ' Time to expiry is days / 365, and volatility is passed as a
                                     ' fraction rather than a percent.
-                                    dblOptionValue = ALL_GreeksPrice("BAS", row.grpby.opt, dblUnderValue, row.grpby.strike, (DateDifned / 365), 0, 0, dblvolatility / 100, False)
+                                    dblOptionValue = ALL_GreeksPrice("BAS", row.grpby.opt, dblUnderValue, row.grpby.strike, (daysToExpiry / 365), 0, 0, dblvolatility / 100, False)
 
                                     ' Each open option adds its NetVal plus NetQty times the model
                                     ' price for the shifted underlying on the column date.

@@ -1,8 +1,5 @@
 Public Class frmStockWatch
 
-    Dim numexpiry As Integer = 0
-    Dim numstrike As Integer = 0
-
     Dim prevExg As String = ""
     Dim prevSym As String = ""
     Dim prevExp As String = ""
@@ -14,7 +11,7 @@ Public Class frmStockWatch
             comboSymbol.Items.Clear()
             ' CopyToDataTable throws when no row matches; the empty Catch then leaves the symbol
             ' list cleared and prevExg unchanged.
-            For Each rw As DataRow In tableContracts.Select("Segment = 1 and Expiry <= 0").CopyToDataTable.DefaultView.ToTable(True, "Symbol").Rows
+            For Each rw As DataRow In tableContracts.Select("Segment = " & eSegment.eNCM & " and Expiry <= 0").CopyToDataTable.DefaultView.ToTable(True, "Symbol").Rows
                 comboSymbol.Items.Add(rw(0))
             Next
             ' Preselecting the first item gives the next box a value before it is visited.
@@ -31,7 +28,7 @@ Public Class frmStockWatch
             ' rebuild, so leaving the box unchanged keeps the user's later picks.
             If comboExchange.Text = prevExg And comboSymbol.Text = prevSym Then Exit Sub
             comboExpiry.Items.Clear()
-            For Each rw As DataRow In tableContracts.Select("Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'").CopyToDataTable.DefaultView.ToTable(True, "Expiry").Rows
+            For Each rw As DataRow In tableContracts.Select("Segment = " & eSegment.eNCM & " and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'").CopyToDataTable.DefaultView.ToTable(True, "Expiry").Rows
                 comboExpiry.Items.Add(rw(0))
             Next
             If comboExpiry.Items.Count > 0 Then comboExpiry.SelectedIndex = 0
@@ -49,7 +46,7 @@ Public Class frmStockWatch
         If IsDate(comboExpiry.Text) Then
             ' DateDiff returns seconds from 01JAN1980 to the typed date, so 02JAN1980 gives
             ' 86400.
-            expi = CInt(DateDiff("s", "01JAN1980", comboExpiry.Text))
+            expi = CInt(DateDiff("s", EPOCH_DATE, comboExpiry.Text))
         ElseIf IsNumeric(comboExpiry.Text) Then
             expi = CInt(comboExpiry.Text)
         End If
@@ -58,9 +55,9 @@ Public Class frmStockWatch
 
         ' The count check runs first because CopyToDataTable throws on an empty match and this
         ' handler has no Catch.
-        If tableContracts.Select("Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "' and Expiry = " & expi).Length > 0 Then
+        If tableContracts.Select("Segment = " & eSegment.eNCM & " and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "' and Expiry = " & expi).Length > 0 Then
             For Each rw As DataRow In tableContracts.Select _
-              ("Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "' and Expiry = " & expi).CopyToDataTable.DefaultView.ToTable(True, "Strike").Rows
+              ("Segment = " & eSegment.eNCM & " and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "' and Expiry = " & expi).CopyToDataTable.DefaultView.ToTable(True, "Strike").Rows
                 comboStrike.Items.Add(rw(0))
             Next
         End If
@@ -78,9 +75,9 @@ Public Class frmStockWatch
             strik = CInt(comboStrike.Text)
         End If
 
-        Dim str As String = "Segment = 1 and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'"
+        Dim str As String = "Segment = " & eSegment.eNCM & " and Symbol = '" & comboSymbol.Text.Replace("'", "''") & "'"
         ' An expiry typed as a date is taken in seconds from 01JAN1980, as in the expiry box.
-        If Not comboExpiry.Text = "" Then str &= " and Expiry = " & If(IsDate(comboExpiry.Text), DateDiff("s", "01JAN1980", comboExpiry.Text), Val(comboExpiry.Text))
+        If Not comboExpiry.Text = "" Then str &= " and Expiry = " & If(IsDate(comboExpiry.Text), DateDiff("s", EPOCH_DATE, comboExpiry.Text), Val(comboExpiry.Text))
 
         str &= " and Strike = " & strik
         comboOpt.Items.Clear()

@@ -171,7 +171,7 @@ Public Class frmTestLiveMargin
         End Try
     End Sub
     Private Sub butTrade_Click(sender As Object, e As EventArgs) Handles butTrade.Click
-        Dim secCode As String = "2," & lblToken.Text
+        Dim secCode As String = eSegment.eNFO & "," & lblToken.Text
         Dim o As Object = secHash.Item(secCode)
         If o Is Nothing = False Then
             Dim sec1 As security
@@ -182,7 +182,7 @@ Public Class frmTestLiveMargin
         End If
     End Sub
     Private Sub butNew_Click(sender As Object, e As EventArgs) Handles butNew.Click
-        Dim secCode As String = "2," & lblToken.Text
+        Dim secCode As String = eSegment.eNFO & "," & lblToken.Text
         Dim o As Object = secHash.Item(secCode)
         If o Is Nothing = False Then
             Dim sec1 As security
@@ -193,7 +193,7 @@ Public Class frmTestLiveMargin
     End Sub
 
     Private Sub butModify_Click(sender As Object, e As EventArgs) Handles butModify.Click, butCancel.Click
-        Dim secCode As String = "2," & lblToken.Text
+        Dim secCode As String = eSegment.eNFO & "," & lblToken.Text
         Dim o As Object = secHash.Item(secCode)
         If o Is Nothing = False Then
             Dim sec1 As security
@@ -370,18 +370,18 @@ Public Class frmTestLiveMargin
         End If
     End Sub
     ''' <summary>
-    ''' Builds the secHash key as "2", then symbol, expiry, strike * 100 and option type, adding
-    ''' each part only when given.
+    ''' Builds the secHash key as the NFO segment, then symbol, expiry, strike * 100 and option
+    ''' type, adding each part only when given.
     ''' </summary>
     Private Sub GetToken()
-        Dim secCode As String = "2"
+        Dim secCode As String = CInt(eSegment.eNFO)
         If comSymbol.Text <> "" Then
             secCode = secCode & "," & comSymbol.Text
         End If
         If comExpiry.Text <> "" Then
             If IsDate(comExpiry.Text) Then
                 'Convert date into long then
-                secCode = secCode & "," & DateDiff("s", "01JAN1980", CDate(comExpiry.Text) & " 14:30:00")
+                secCode = secCode & "," & DateDiff("s", EPOCH_DATE, CDate(comExpiry.Text) & " 14:30:00")
             ElseIf IsNumeric(comExpiry.Text) Then
                 secCode = secCode & "," & comExpiry.Text
             End If
