@@ -21,21 +21,21 @@ Public Class frmDealerMapping
         For Each hash In dealerMapHash
             Dim cellvalue As Object = hash.value
             Dim row(2) As Object
-            Dim dr As Boolean = True
+            Dim matches As Boolean = True
             ' The From filter takes precedence; the To filter applies only when From is blank.
             ' Like with surrounding "*" gives a case-insensitive substring match, but ?, # and [
             ' typed in a combo act as wildcards.
             If Not Me.comboFromDealer.Text = "" Then
                 If Not UCase(hash.key) Like "*" & UCase(Me.comboFromDealer.Text) & "*" Then
-                    dr = False
+                    matches = False
                 End If
             ElseIf Not Me.comboToDealer.Text = "" Then
                 If Not UCase(hash.value) Like "*" & UCase(Me.comboToDealer.Text) & "*" Then
-                    dr = False
+                    matches = False
                 End If
             End If
 
-            If dr Then
+            If matches Then
                 row(0) = hash.value
                 row(1) = hash.key
                 ' The interest rate is always shown as 0 and its column is hidden.
@@ -102,10 +102,10 @@ Public Class frmDealerMapping
 
     Private Sub buttonAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonAdd.Click
         ' Blank and the "(ALL)" and "(HO)" entries are never stored as a mapping on either side.
-        If Not Me.comboFromDealer.Text.Trim = "" And Not Me.comboFromDealer.Text.Trim = "(ALL)" And Not Me.comboFromDealer.Text.Trim = "(HO)" Then
-            If Not Me.comboToDealer.Text.Trim = "" And Not Me.comboToDealer.Text.Trim = "(ALL)" And Not Me.comboToDealer.Text.Trim = "(HO)" Then
-                Dim ckey As Object = dealerMapHash.Item(Me.comboFromDealer.Text.Trim)
-                If ckey Is Nothing Then
+        If Not Me.comboFromDealer.Text.Trim = "" And Not Me.comboFromDealer.Text.Trim = "(ALL)" And Not Me.comboFromDealer.Text.Trim = defaultMapid Then
+            If Not Me.comboToDealer.Text.Trim = "" And Not Me.comboToDealer.Text.Trim = "(ALL)" And Not Me.comboToDealer.Text.Trim = defaultMapid Then
+                Dim mappedTo As Object = dealerMapHash.Item(Me.comboFromDealer.Text.Trim)
+                If mappedTo Is Nothing Then
                     dealerMapHash.Add(Me.comboFromDealer.Text, Me.comboToDealer.Text)
                     MsgBox("Added")
                     viewDealers()
@@ -121,8 +121,8 @@ Public Class frmDealerMapping
         Me.comboFromDealer.Text = Me.comboFromDealer.Text.Trim
         ' Add is shown only when no mapping exists for this dealer; Edit and Delete only when one
         ' does.
-        Dim thecus As Object = dealerMapHash.Item(Me.comboFromDealer.Text)
-        If thecus Is Nothing Then
+        Dim mapping As Object = dealerMapHash.Item(Me.comboFromDealer.Text)
+        If mapping Is Nothing Then
             Me.buttonAdd.Visible = True
             Me.buttonDelete.Visible = False
             Me.buttonEdit.Visible = False
@@ -136,22 +136,21 @@ Public Class frmDealerMapping
 
     Private Sub buttonEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonEdit.Click
         If Not Me.comboFromDealer.Text = "" And Not Me.comboFromDealer.Text = "(ALL)" Then
-            Dim ckey As Object = dealerMapHash.Item(Me.comboFromDealer.Text)
-            If ckey Is Nothing Then
+            Dim mappedTo As Object = dealerMapHash.Item(Me.comboFromDealer.Text)
+            If mappedTo Is Nothing Then
                 Exit Sub
             End If
 
             ' Nothing happens unless the target differs from the stored one; an unchanged target
             ' shows no message.
-            If ckey <> Me.comboToDealer.Text.Trim Then
+            If mappedTo <> Me.comboToDealer.Text.Trim Then
                 dealerMapHash(Me.comboFromDealer.Text) = Me.comboToDealer.Text.Trim
-                Dim thecus As Object = dealerHash.Item(Me.comboFromDealer.Text)
-                If thecus Is Nothing Then
-                Else
-                    CType(thecus, clsDealer).Enable = False
-                    CType(thecus, clsDealer).MapDealer = Me.comboToDealer.Text.Trim
-                    CType(thecus, clsDealer).IntRate = Me.numIntRate.Value
-                    CType(thecus, clsDealer).Enable = True
+                Dim dealer As clsDealer = dealerHash.Item(Me.comboFromDealer.Text)
+                If dealer IsNot Nothing Then
+                    dealer.Enable = False
+                    dealer.MapDealer = Me.comboToDealer.Text.Trim
+                    dealer.IntRate = Me.numIntRate.Value
+                    dealer.Enable = True
                 End If
                 MsgBox("Edited/Updated")
                 viewDealers()
@@ -161,8 +160,8 @@ Public Class frmDealerMapping
 
     Private Sub buttonDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonDelete.Click
         If Not Me.comboFromDealer.Text = "" And Not Me.comboFromDealer.Text = "(ALL)" Then
-            Dim ckey As Object = dealerMapHash.Item(Me.comboFromDealer.Text)
-            If ckey Is Nothing Then
+            Dim mappedTo As Object = dealerMapHash.Item(Me.comboFromDealer.Text)
+            If mappedTo Is Nothing Then
                 Exit Sub
             End If
             dealerMapHash.Remove(Me.comboFromDealer.Text)

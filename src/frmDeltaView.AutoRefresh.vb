@@ -26,10 +26,9 @@ Partial Public Class frmDeltaView
     End Sub
 
     ''' <summary>
-    ''' Restarts the data feed for the dealer selected in comboDealer only, despite the method's
-    ''' name.
+    ''' Restarts the data feed for the dealer selected in comboDealer only.
     ''' </summary>
-    Public Sub refreshAllDealers()
+    Public Sub refreshSelectedDealer()
         Dim c As clsDealer
         Dim objc As Object
 

@@ -175,11 +175,11 @@ Partial Public Class frmDeltaView
         dgvDealers.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         dgvPortfolio.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
         dgvPosition.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
-        Dim str = sv.GetUpDownColorsMy(Me.Text)
+        Dim colors = sv.GetUpDownColorsMy(Me.Text)
         ' If nothing is stored for this title, Upcolor and Downcolor keep their current values.
-        If Not str Is Nothing Then
-            Upcolor = str(0)
-            Me.Downcolor = str(1)
+        If Not colors Is Nothing Then
+            Upcolor = colors(0)
+            Me.Downcolor = colors(1)
         End If
         Me.dgvPortfolio.TabStop = True
         Me.dgvPosition.TabStop = True

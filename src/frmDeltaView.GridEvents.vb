@@ -1,8 +1,3 @@
-Imports System.Windows.Forms
-Imports System.Data.OleDb
-Imports System.Data
-Imports System.Data.DataTableExtensions
-
 Partial Public Class frmDeltaView
     Inherits System.Windows.Forms.Form
 

@@ -1,8 +1,3 @@
-Imports System.Net.Sockets
-Imports System.Net.IPAddress
-Imports System.Data.OleDb
-
-
 Partial Public Class frmDeltaView
     Inherits System.Windows.Forms.Form
 
@@ -65,7 +60,7 @@ Partial Public Class frmDeltaView
                 End If
 
                 ' A "(HO)" row opens the trail for all dealers.
-                frmTradeTrail.comboDealer.Text = IIf(dealerType = "(HO)", "(ALL)", dealerType)
+                frmTradeTrail.comboDealer.Text = IIf(dealerType = defaultMapid, "(ALL)", dealerType)
 
                 frmTradeTrail.View()
             End If

@@ -1,8 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.Data
-Imports Microsoft.Office.Interop
-Imports System.Windows.Forms
-Imports System.Drawing.Printing
 Partial Public Class frmDeltaView
     Inherits System.Windows.Forms.Form
 #Region " Windows Form Designer generated code "
@@ -93,7 +88,7 @@ Partial Public Class frmDeltaView
         If comboExchange.Items.Count <= 0 Then Exit Sub
 
         oLog.Log(eLogCategory.eLogCategoryDeltaViewRefresh, "In DeltaView")
-        refreshAllDealers()
+        refreshSelectedDealer()
         Console.WriteLine("DeltaView View called")
         setWhrStrDealer()
         Dim chkstr As String = Me.whrstrPosDealers
@@ -209,24 +204,24 @@ Partial Public Class frmDeltaView
                             Next
                         End If
 
-                        Dim PktMargin As Double = 0
+                        Dim groupPeakMargin As Double = 0
 
-                        Dim tg As clsGroup
-                        tg = hashGroup.Item(Me.comboGroup.Text)
+                        Dim selectedGroup As clsGroup
+                        selectedGroup = hashGroup.Item(Me.comboGroup.Text)
 
 
-                        If Not tg Is Nothing Then
+                        If Not selectedGroup Is Nothing Then
                             ' The group peak is a running maximum stored on the group object. It
                             ' only goes up across refreshes and is 0 when the group name is not in
                             ' hashGroup.
-                            If tg.PeakMargin < gpdealerMargin Then tg.PeakMargin = gpdealerMargin
-                            PktMargin = tg.PeakMargin
+                            If selectedGroup.PeakMargin < gpdealerMargin Then selectedGroup.PeakMargin = gpdealerMargin
+                            groupPeakMargin = selectedGroup.PeakMargin
                         End If
-                        Dim tnetday As Double = Math.Round(gptodayMtm, 0)
+                        Dim todayMtm As Double = Math.Round(gptodayMtm, 0)
 
                         ' Delta and DValue are shown with the sign flipped: a summed DeltaN of 150
                         ' displays as -150. The dealer rows below do the same.
-                        .Rows.Add(Me.comboGroup.Text, Math.Round(gpdealerMargin, 0), Math.Round(PktMargin, 0), gpnetQty, Math.Round(gpnetvalue, 0), Math.Round(gptotalMtm, 0), tnetday, Math.Round(gptotalMtmValue, 0), Math.Round(-1 * gpnetDelta, 0), Math.Round(-1 * gpnetDValue, 0), Math.Round(gpnetGamma, 2), Math.Round(gpnetTheta, 2), Math.Round(gpnetVega, 2), 0, 0, 0, 0)
+                        .Rows.Add(Me.comboGroup.Text, Math.Round(gpdealerMargin, 0), Math.Round(groupPeakMargin, 0), gpnetQty, Math.Round(gpnetvalue, 0), Math.Round(gptotalMtm, 0), todayMtm, Math.Round(gptotalMtmValue, 0), Math.Round(-1 * gpnetDelta, 0), Math.Round(-1 * gpnetDValue, 0), Math.Round(gpnetGamma, 2), Math.Round(gpnetTheta, 2), Math.Round(gpnetVega, 2), 0, 0, 0, 0)
                         oLog.Log(eLogCategory.eLogCategoryDeltaViewRefresh, "Group Finish")
                     End If
                     For Each tdealer In listgrp
@@ -278,23 +273,23 @@ Partial Public Class frmDeltaView
                         ' Indexes 0 to 5 exist, but only 1 to 4 are filled and shown.
                         Dim sceneVal(5) As Double
 
-                        Dim tdly As clsDealer
-                        tdly = dealerHash.Item(tdealer.grpby.dealer)
-                        If Not tdly Is Nothing Then
+                        Dim thisDealer As clsDealer
+                        thisDealer = dealerHash.Item(tdealer.grpby.dealer)
+                        If Not thisDealer Is Nothing Then
                             ' The peak is a running maximum kept on the dealer object, so it holds
                             ' across refreshes and never falls here. When the dealer is not in
                             ' dealerHash, the peak and all four scenarios show 0.
-                            If tdly.PeakMargin < dealerMarginCurr Then tdly.PeakMargin = dealerMarginCurr
-                            PeakMargin = tdly.PeakMargin
-                            sceneVal(1) = tdly.dSimScene(1)
-                            sceneVal(2) = tdly.dSimScene(2)
-                            sceneVal(3) = tdly.dSimScene(3)
-                            sceneVal(4) = tdly.dSimScene(4)
+                            If thisDealer.PeakMargin < dealerMarginCurr Then thisDealer.PeakMargin = dealerMarginCurr
+                            PeakMargin = thisDealer.PeakMargin
+                            sceneVal(1) = thisDealer.dSimScene(1)
+                            sceneVal(2) = thisDealer.dSimScene(2)
+                            sceneVal(3) = thisDealer.dSimScene(3)
+                            sceneVal(4) = thisDealer.dSimScene(4)
                         End If
 
-                        Dim tnetday As Double = Math.Round(tdealer.SumToday, 0)
+                        Dim todayMtm As Double = Math.Round(tdealer.SumToday, 0)
 
-                        .Rows.Add(tdealer.grpby.dealer, Math.Round(dealerMargin, 0), Math.Round(PeakMargin, 0), tdealer.SumNetQty, Math.Round(tdealer.SumNetValue, 0), Math.Round(tdealer.SumMtm, 0), tnetday, Math.Round(tdealer.SumMtmValue, 0), Math.Round(-1 * tdealer.SumDelta, 0), Math.Round(-1 * tdealer.SumDValue, 0), Math.Round(tdealer.SumGamma, 2), Math.Round(tdealer.SumTheta, 2), Math.Round(tdealer.SumVega, 2), sceneVal(1), sceneVal(2), sceneVal(3), sceneVal(4))
+                        .Rows.Add(tdealer.grpby.dealer, Math.Round(dealerMargin, 0), Math.Round(PeakMargin, 0), tdealer.SumNetQty, Math.Round(tdealer.SumNetValue, 0), Math.Round(tdealer.SumMtm, 0), todayMtm, Math.Round(tdealer.SumMtmValue, 0), Math.Round(-1 * tdealer.SumDelta, 0), Math.Round(-1 * tdealer.SumDValue, 0), Math.Round(tdealer.SumGamma, 2), Math.Round(tdealer.SumTheta, 2), Math.Round(tdealer.SumVega, 2), sceneVal(1), sceneVal(2), sceneVal(3), sceneVal(4))
 
 
                     Next
@@ -402,35 +397,35 @@ Partial Public Class frmDeltaView
     Private Sub copydatatotable()
         On Error Resume Next
 
-        Dim ND As DictionaryEntry
-        Dim CD As clsDealer
-        For Each ND In dealerHash
-            CD = ND.Value
+        Dim entry As DictionaryEntry
+        Dim dealer As clsDealer
+        For Each entry In dealerHash
+            dealer = entry.Value
             ' When blnSkipNumericDealers is set, dealers with numeric ids are left out, but for those
             ' that roll up to the head office.
             If blnSkipNumericDealers Then
-                If IsNumeric(CD.id) And CD.MapDealer <> "(HO)" Then Continue For
+                If IsNumeric(dealer.id) And dealer.MapDealer <> defaultMapid Then Continue For
             End If
 
             If Me.comboDealer.Text <> "" And Me.comboDealer.Text <> "(ALL)" Then
-                If CD.id <> Me.comboDealer.Text Then Continue For
-                CD.Enable = False
-                CD.Enable = True
+                If dealer.id <> Me.comboDealer.Text Then Continue For
+                dealer.Enable = False
+                dealer.Enable = True
             End If
             Dim np As DictionaryEntry
 
-            Dim PT As clsPortfolio
+            Dim portfolio As clsPortfolio
 
-            For Each np In CD.PortfolioHash(table)
-                PT = np.Value
+            For Each np In dealer.PortfolioHash(table)
+                portfolio = np.Value
                 ' Only portfolios whose TableType matches the table being viewed are copied.
-                If PT.TableType <> table Then Continue For
+                If portfolio.TableType <> table Then Continue For
                 If Me.comboSymbol.Text <> "" And Me.comboSymbol.Text <> "(ALL)" Then
-                    If PT.Symbol <> Me.comboSymbol.Text Then Continue For
+                    If portfolio.Symbol <> Me.comboSymbol.Text Then Continue For
                 End If
                 Dim np2 As DictionaryEntry
                 Dim Pos As position
-                For Each np2 In PT.positionsHash
+                For Each np2 In portfolio.positionsHash
 
                     Pos = np2.Value
 
@@ -438,12 +433,12 @@ Partial Public Class frmDeltaView
                     ' Zero-quantity rows with strike 0 are still copied.
                     If Pos.NetQty = 0 And Pos.Security.Strike > 0 Then Continue For
                     If blnSkipNumericDealers Then
-                        If (Not IsNumeric(CD.id)) Or (IsNumeric(CD.id) And CD.MapDealer = "(HO)") Then
-                            Call UpdateNetPosTable(table, CD.id, Pos)
+                        If (Not IsNumeric(dealer.id)) Or (IsNumeric(dealer.id) And dealer.MapDealer = defaultMapid) Then
+                            Call UpdateNetPosTable(table, dealer.id, Pos)
                         End If
 
                     Else
-                        Call UpdateNetPosTable(table, CD.id, Pos)
+                        Call UpdateNetPosTable(table, dealer.id, Pos)
                     End If
 
                 Next

@@ -1,10 +1,3 @@
-Imports System.Resources
-Imports Microsoft.Office.Interop
-Imports RMS.Dealing
-Imports RMS.DealingHedgeAuto
-Imports RMS.DealingHedgeManual
-Imports System.Threading
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmDeltaView
     Inherits System.Windows.Forms.Form

@@ -1,8 +1,3 @@
-Imports System.Drawing.Printing
-Imports System.Data.SqlClient
-Imports System.Math
-
-
 ''' <summary>
 ''' Partial class; the designer file holds InitializeComponent and Dispose.
 ''' </summary>
