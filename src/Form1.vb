@@ -7,7 +7,7 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         s1 = New security(eSegment.eNCM, 1, 0, 0, 0, 0, 1, 0)
-        AddHandler s1.AnyName, AddressOf MTMCheck
+        AddHandler s1.Change, AddressOf MTMCheck
         Dim myConnection As OleDbConnection
         myConnection = New OleDbConnection
         myConnection.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=c:\nortenix\delta\masters\nortenix_rms.mdb;Jet OLEDB:Database Password=<DB_PASSWORD>"

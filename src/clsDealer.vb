@@ -106,7 +106,7 @@ Public Class clsDealer
                 pos = New position(dealerid, type, sec)
                 p.AddPosition(pos)
                 ' The portfolio follows its positions' price and trade changes.
-                AddHandler pos.AnyName, Sub(s As Object, e As EventArgs) p.positionChange()
+                AddHandler pos.Change, Sub(s As Object, e As EventArgs) p.positionChange()
             End If
         End SyncLock
         pos.AddPositionByAvgPrice(qty, price)

@@ -3,21 +3,21 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 ''' <summary>
 ''' Holds one security's theoretical price and sensitivities against its underlying. It recalculates
-''' when the underlying, Mode or TheoVol is set, and raises AnyName after each calculation.
+''' when the underlying, Mode or TheoVol is set, and raises Change after each calculation.
 ''' </summary>
 Public Class clsGreek
     Inherits System.ComponentModel.Component
-    Public Custom Event AnyName As System.EventHandler
+    Public Custom Event Change As System.EventHandler
         AddHandler(ByVal value As System.EventHandler)
-            Events.AddHandler("AnyNameEvent", value)
+            Events.AddHandler("ChangeEvent", value)
         End AddHandler
         RemoveHandler(ByVal value As System.EventHandler)
-            Events.RemoveHandler("AnyNameEvent", value)
+            Events.RemoveHandler("ChangeEvent", value)
         End RemoveHandler
         RaiseEvent(ByVal sender As Object, ByVal e As System.EventArgs)
             ' RaiseEvent starts the handler asynchronously. OnGreeksChange instead calls each
             ' handler in turn on the calling thread.
-            CType(Events("AnyNameEvent"), System.EventHandler).BeginInvoke(sender, e, Nothing, Nothing)
+            CType(Events("ChangeEvent"), System.EventHandler).BeginInvoke(sender, e, Nothing, Nothing)
         End RaiseEvent
     End Event
     Private dTheoPrice As Double
@@ -61,7 +61,7 @@ Public Class clsGreek
         If Me.sec.Strike > 0 Then
             Dim expdate As Date
             ' Expiry counts seconds from 1 Jan 1980, so 86400 gives 2 Jan 1980.
-            expdate = VB.DateAdd("s", Me.sec.Expiry, "01JAN1980")
+            expdate = VB.DateAdd("s", Me.sec.Expiry, EPOCH_DATE)
             ' Whole days from today to expiry, turned into years: 73 days gives 0.2. A past expiry
             ' gives a negative value.
             Me.days = VB.DateDiff("d", VB.Today, expdate)
@@ -76,7 +76,7 @@ Public Class clsGreek
         If Me.sec.Strike > 0 Then
             If Not Me.secUnd Is Nothing Then
                 If Me.refPrice = ePrice.eLTP Then
-                    RemoveHandler Me.secUnd.AnyName, AddressOf Me.UndPriceChange
+                    RemoveHandler Me.secUnd.Change, AddressOf Me.UndPriceChange
                 Else
                     RemoveHandler Me.secUnd.CloseChange, AddressOf Me.UndPriceChange
                 End If
@@ -85,7 +85,7 @@ Public Class clsGreek
             Me.secUnd = su
             If Not Me.secUnd Is Nothing Then
                 If Me.refPrice = ePrice.eLTP Then
-                    AddHandler Me.secUnd.AnyName, AddressOf Me.UndPriceChange
+                    AddHandler Me.secUnd.Change, AddressOf Me.UndPriceChange
                 Else
                     AddHandler Me.secUnd.CloseChange, AddressOf Me.UndPriceChange
                 End If
@@ -116,7 +116,7 @@ Public Class clsGreek
         End Set
     End Property
     Protected Sub OnGreeksChange(ByVal e As EventArgs)
-        Dim handler As System.EventHandler = CType(Events("AnyNameEvent"), System.EventHandler)
+        Dim handler As System.EventHandler = CType(Events("ChangeEvent"), System.EventHandler)
         If handler IsNot Nothing Then
             ' DynamicInvoke wraps a handler's exception in TargetInvocationException. The handlers
             ' after it are then not called.

@@ -186,9 +186,6 @@ Public Class clsPortfolio
             Return dExposure
         End Get
         Set(ByVal value As Double)
-            If value > 0 Then
-                value = value
-            End If
             dExposure = value
 
             Dim drr() As DataRow
@@ -296,7 +293,7 @@ Public Class clsPortfolio
         dVega = 0.0
         dRho = 0.0
 
-        Dim h As New Hashtable
+        Dim deltaByExpiry As New Hashtable
 
         'for all securities in the hastable
         Dim lpos As position
@@ -313,15 +310,15 @@ Public Class clsPortfolio
                 ' This keeps the highest spread rate among the securities. It is later multiplied
                 ' by the composite delta.
                 spandata.SpreadCharge = Math.Max(spandata.SpreadCharge, lpos.Security.spandata.SpreadCharge)
-                ' h sums composite delta per expiry. The entry is replaced because a Hashtable
-                ' value cannot be added in place.
-                If h.ContainsKey(lpos.Security.Expiry) Then
-                    Dim a As Double = h(lpos.Security.Expiry)
+                ' deltaByExpiry sums composite delta per expiry. The entry is replaced because a
+                ' Hashtable value cannot be added in place.
+                If deltaByExpiry.ContainsKey(lpos.Security.Expiry) Then
+                    Dim a As Double = deltaByExpiry(lpos.Security.Expiry)
                     a += lpos.span.compdelta
-                    h.Remove(lpos.Security.Expiry)
-                    h.Add(lpos.Security.Expiry, a)
+                    deltaByExpiry.Remove(lpos.Security.Expiry)
+                    deltaByExpiry.Add(lpos.Security.Expiry, a)
                 Else
-                    h.Add(lpos.Security.Expiry, lpos.span.compdelta)
+                    deltaByExpiry.Add(lpos.Security.Expiry, lpos.span.compdelta)
                 End If
             End If
             dMTM += lpos.MTMGain
@@ -354,17 +351,17 @@ Public Class clsPortfolio
             ' With a single expiry, compdelta stays at its reset value of 0, so the spread charge
             ' is 0. With several expiries it is the smaller of total long and total short delta.
             ' For example, +300, -200 and +50 give min(350, 200) = 200.
-            If h.Count > 1 Then
-                Dim lng As Double = 0.0
-                Dim css As Double = 0.0
-                For Each de As Object In h
+            If deltaByExpiry.Count > 1 Then
+                Dim longDelta As Double = 0.0
+                Dim shortDelta As Double = 0.0
+                For Each de As Object In deltaByExpiry
                     If de.value > 0 Then
-                        lng += de.value
+                        longDelta += de.value
                     ElseIf de.value < 0 Then
-                        css += de.value
+                        shortDelta += de.value
                     End If
                 Next
-                spandata.compdelta = Math.Min(lng, -1 * css)
+                spandata.compdelta = Math.Min(longDelta, -1 * shortDelta)
             End If
             spandata.SpreadCharge = spandata.compdelta * spandata.SpreadCharge
             ' The setter works out the exposure margin from the new exposure.
@@ -409,14 +406,14 @@ Public Class clsPortfolio
         Dim cd As Object = dealerHash(id)
         If Not cd Is Nothing Then If Not CType(cd, clsDealer).Enable Then Exit Sub
         If RMS Is Nothing Then
-            Dim ty As Object = rmsHash(id & "," & Symbol)
-            If ty Is Nothing Then
+            Dim rule As Object = rmsHash(id & "," & Symbol)
+            If rule Is Nothing Then
                 ' The dealer-specific entry is tried first, then the symbol-wide "(ALL)" entry. If
                 ' neither exists, no limits apply.
-                ty = rmsHash("(ALL)," & Symbol)
-                If ty Is Nothing Then Exit Sub
+                rule = rmsHash("(ALL)," & Symbol)
+                If rule Is Nothing Then Exit Sub
             End If
-            RMS = ty
+            RMS = rule
         End If
         If Not RMS Is Nothing Then checkRMSGlobal(Me)
     End Sub
@@ -444,7 +441,7 @@ Public Class clsPortfolio
             Next
         End If
     End Sub
-    'simulate up/down movement in price upto x% and calculates the mtm value of positions
+    'simulate undPrice/down movement in price upto x% and calculates the mtm value of positions
     Sub CalcScenario()
         CalcScenario(dealer, Symbol, Segment, dSimScene)
     End Sub
@@ -544,29 +541,29 @@ Public Class clsPortfolio
                             If senerio(i) = 0 Then
                                 v += j.SumMtm
                             Else
-                                ' Option rows are looked up in secHash with the same
+                                ' Option rows are looked undPrice in secHash with the same
                                 ' "segment,token" key the positions use.
                                 a = secHash.Item(j.grpby.segment & "," & j.grpby.token)
                                 Dim iv As Double = a.greeks.LiveVol
                                 ' The underlying price is divided by PriceMultiplierBcast before
                                 ' the percentage shock is applied.
-                                Dim up As Double = a.greeks.Underlying.Price / a.greeks.Underlying.PriceMultiplierBcast
-                                up = up + (up * senerio(i) / 100)
+                                Dim undPrice As Double = a.greeks.Underlying.Price / a.greeks.Underlying.PriceMultiplierBcast
+                                undPrice = undPrice + (undPrice * senerio(i) / 100)
                                 ' Expiry is held as seconds from 01JAN1980. Formatting to a date
                                 ' drops the time of day.
-                                Dim ett As Date = Format(DateAdd("s", j.grpby.expiry, "01JAN1980"), "ddMMMyyyy")
+                                Dim expiryDate As Date = Format(DateAdd("s", j.grpby.expiry, EPOCH_DATE), "ddMMMyyyy")
                                 ' Time to expiry is counted in whole days and passed as days/365.
                                 ' For example, 10 days gives about 0.0274 years.
-                                Dim ttm As Double = DateDiff("d", Format(Today, "ddMMMyyyy"), ett)
+                                Dim ttm As Double = DateDiff("d", Format(Today, "ddMMMyyyy"), expiryDate)
                                 ' A non-positive shocked price is only logged; the option is still
                                 ' priced with it.
-                                If up <= 0 Then
-                                    Console.WriteLine("underlying price zero " & a.greeks.Underlying.Symbol & "," & DateAdd("s", a.greeks.Underlying.Expiry, "01JAN1980"))
+                                If undPrice <= 0 Then
+                                    Console.WriteLine("underlying price zero " & a.greeks.Underlying.Symbol & "," & DateAdd("s", a.greeks.Underlying.Expiry, EPOCH_DATE))
                                 End If
                                 ' The option is priced with zero rate and zero dividend. LiveVol
                                 ' is held in percent, hence /100.
-                                Dim cv As Double = ALL_GreeksPrice("BAS", j.grpby.opt, up, j.grpby.strike, ttm / 365, 0.0#, 0.0#, iv / 100, False)
-                                v += (j.SumNetValue + (j.SumNetQty * cv))
+                                Dim optionValue As Double = ALL_GreeksPrice("BAS", j.grpby.opt, undPrice, j.grpby.strike, ttm / 365, 0.0#, 0.0#, iv / 100, False)
+                                v += (j.SumNetValue + (j.SumNetQty * optionValue))
                             End If
                         End If
                     Next

@@ -385,7 +385,7 @@ futopt:
                                                     'Handle Bad VIX
                                                     If SettleDate.Length = 8 Then
                                                         SettleDate = SettleDate.Substring(0, 4) & "-" & SettleDate.Substring(4, 2) & "-" & SettleDate.Substring(6)
-                                                        Expiry = DateDiff("s", "01JAN1980", SettleDate & " 14:30:00")
+                                                        Expiry = DateDiff("s", EPOCH_DATE, SettleDate & " 14:30:00")
                                                     End If
                                                 End If
 
@@ -503,21 +503,21 @@ exitloop2:
         Dim pgm As String
         Dim param1 As String
         Dim res As String = ""
-        Dim spp As String = ""
+        Dim spanFile As String = ""
         Dim SpanExe As String
 
         Select Case seg
             Case eSegment.eNCM, eSegment.eNFO
-                spp = spanfilefullpath(2)
+                spanFile = spanfilefullpath(eSegment.eNFO)
             Case eSegment.eBCM, eSegment.eBFO
-                spp = spanfilefullpath(5)
+                spanFile = spanfilefullpath(eSegment.eBFO)
             Case eSegment.eNCD
-                spp = spanfilefullpath(3)
+                spanFile = spanfilefullpath(eSegment.eNCD)
             Case eSegment.eBCD
-                spp = spanfilefullpath(6)
+                spanFile = spanfilefullpath(eSegment.eBCD)
         End Select
 
-        If File.Exists(spp) = False Then
+        If File.Exists(spanFile) = False Then
             Exit Sub
         End If
 
@@ -542,7 +542,7 @@ exitloop2:
 
             Select Case seg
                 Case eSegment.eBCM, eSegment.eBFO
-                    RowFilter = "(Segment = " & 4 & " OR Segment = " & 5 & ")"
+                    RowFilter = "(Segment = " & eSegment.eBCM & " OR Segment = " & eSegment.eBFO & ")"
                 Case Else
                     RowFilter = "(Segment = " & seg & ")"
             End Select
@@ -561,19 +561,19 @@ exitloop2:
             ' Flat positions are left out of the position file.
             RowFilter = RowFilter & " AND NetQty <> 0"
 
-            Dim ex As String = "yyyyMMdd"
-            Dim pedef As String = "00000000"
+            Dim periodFormat As String = "yyyyMMdd"
+            Dim noPeriod As String = "00000000"
             OldDealer = ""
             OldSymbol = ""
             dtSource = Nothing
             Dim pos As New System.Text.StringBuilder
             ' The table is copied while the mutex is held, so the file is built without holding
             ' it.
-            mtx(3).WaitOne()
-            If tableNetPos(3).Select(RowFilter, "Dealer,Segment,Symbol,Expiry,Strike,Opt").Length > 0 Then
-                dtSource = tableNetPos(3).Select(RowFilter, "Dealer,Segment,Symbol,Expiry,Strike,Opt").CopyToDataTable()
+            mtx(ePosTable.eNet).WaitOne()
+            If tableNetPos(ePosTable.eNet).Select(RowFilter, "Dealer,Segment,Symbol,Expiry,Strike,Opt").Length > 0 Then
+                dtSource = tableNetPos(ePosTable.eNet).Select(RowFilter, "Dealer,Segment,Symbol,Expiry,Strike,Opt").CopyToDataTable()
             End If
-            mtx(3).ReleaseMutex()
+            mtx(ePosTable.eNet).ReleaseMutex()
             If dtSource Is Nothing Then
                 Exit Sub
             End If
@@ -587,13 +587,13 @@ exitloop2:
                 Exit Sub
             End If
 
-            Dim tmppath As String = ""
+            Dim posFile As String = ""
             ' The file name is fixed for the day, and later writes append, so any earlier file is
             ' removed first.
-            tmppath = globApplicationPath & "\nsccl." & Format(Now, "yyyyMMdd") & ".pos"
+            posFile = globApplicationPath & "\nsccl." & Format(Now, "yyyyMMdd") & ".pos"
 
-            If Dir(tmppath, FileAttribute.Normal) <> "" Then
-                Kill(tmppath)
+            If Dir(posFile, FileAttribute.Normal) <> "" Then
+                Kill(posFile)
             End If
 
             pos.Append("<?xml version=" & """" & "1.0" & """" & "?>" & vbCrLf)
@@ -633,7 +633,7 @@ exitloop2:
                     If foundrowsdealerxml <> "" Then
                         pos.Append("</ecPort>" & vbCrLf)
                         pos.Append("</portfolio>" & vbCrLf)
-                        File.AppendAllText(tmppath, pos.ToString)
+                        File.AppendAllText(posFile, pos.ToString)
                         pos.Clear()
                         pos.Length = 0
                     End If
@@ -684,15 +684,14 @@ exitloop2:
                 ' Example: strike 82.5 is written as 82.5000 for currency and 82.50 otherwise.
                 If IsDate(objrow.Item("SExpiry")) = False Then
                     pos.Append("<pfType>PHY</pfType>" & vbCrLf)
-                    pos.Append("<pe>" & pedef & "</pe>" & vbCrLf)
+                    pos.Append("<pe>" & noPeriod & "</pe>" & vbCrLf)
                 ElseIf objrow.Item("Strike") <= 0 Then
                     pos.Append("<pfType>FUT</pfType>" & vbCrLf)
-                    pos.Append("<pe>" & Format(CDate(objrow.Item("SExpiry")), ex) & "</pe>" & vbCrLf)
+                    pos.Append("<pe>" & Format(CDate(objrow.Item("SExpiry")), periodFormat) & "</pe>" & vbCrLf)
                 Else
-                    Dim ll As Long = pos.Length
                     pos.Append("<pfType>OOP</pfType>" & vbCrLf)
-                    pos.Append("<pe>" & Format(CDate(objrow.Item("SExpiry")), ex) & "</pe>" & vbCrLf)
-                    pos.Append("<undPe>" & pedef & "</undPe>" & vbCrLf)
+                    pos.Append("<pe>" & Format(CDate(objrow.Item("SExpiry")), periodFormat) & "</pe>" & vbCrLf)
+                    pos.Append("<undPe>" & noPeriod & "</undPe>" & vbCrLf)
                     pos.Append("<o>" & Left(objrow.Item("Opt"), 1) & "</o>" & vbCrLf)
                     If seg = eSegment.eNCD Or seg = eSegment.eBCD Then
                         pos.Append("<k>" & Format(objrow.Item("Strike"), "#0.0000") & "</k>" & vbCrLf)
@@ -715,31 +714,29 @@ exitloop2:
             pos.Append("</pointInTime>" & vbCrLf)
             pos.Append("</posFile>")
             If pos.ToString <> "" Then
-                Dim xx As String = ""
-                Dim tmppath2 As String = ""
-                tmppath2 = globApplicationPath & "\nsccl." & Format(Now, "yyyyMMdd") & ".oun"
-                Dim tmppath3 As String = ""
-                File.AppendAllText(tmppath, pos.ToString)
+                Dim outFile As String = ""
+                outFile = globApplicationPath & "\nsccl." & Format(Now, "yyyyMMdd") & ".oun"
+                Dim scriptFile As String = ""
+                File.AppendAllText(posFile, pos.ToString)
 
-                Dim i As Long = FreeFile()
-                tmppath3 = globApplicationPath & "\CalSpan.txt"
+                scriptFile = globApplicationPath & "\CalSpan.txt"
 
-                If Dir(tmppath3, FileAttribute.Normal) <> "" Then
-                    Kill(tmppath3)
+                If Dir(scriptFile, FileAttribute.Normal) <> "" Then
+                    Kill(scriptFile)
                 End If
 
                 pos.Clear()
                 ' The order matters: clear, load parameters, load positions, calculate, then save
                 ' the output.
                 pos.Append("Delete" & vbCrLf)
-                pos.Append("Load " & spp & vbCrLf)
-                pos.Append("Load " & tmppath & vbCrLf)
+                pos.Append("Load " & spanFile & vbCrLf)
+                pos.Append("Load " & posFile & vbCrLf)
                 pos.Append("calc" & vbCrLf)
-                pos.Append("save " & tmppath2 & vbCrLf)
-                File.WriteAllText(tmppath3, pos.ToString)
+                pos.Append("save " & outFile & vbCrLf)
+                File.WriteAllText(scriptFile, pos.ToString)
 
                 pgm = SpanExe
-                param1 = """" & tmppath3 & """"
+                param1 = """" & scriptFile & """"
 
                 Dim spanretv As Long
                 ' With Wait set, Shell returns zero once the program ends. A nonzero value is its
@@ -754,16 +751,16 @@ exitloop2:
                 ' The output file existing is the only sign the calculator succeeded. Because the
                 ' old margins are zeroed only after this check, a failed run leaves the previous
                 ' figures in place.
-                If Dir(tmppath2, FileAttribute.Normal) <> "" Then
-                    If Dir(tmppath3, FileAttribute.Normal) <> "" Then
-                        Kill(tmppath3)
+                If Dir(outFile, FileAttribute.Normal) <> "" Then
+                    If Dir(scriptFile, FileAttribute.Normal) <> "" Then
+                        Kill(scriptFile)
                     End If
-                    If Dir(tmppath, FileAttribute.Normal) <> "" Then
-                        Kill(tmppath)
+                    If Dir(posFile, FileAttribute.Normal) <> "" Then
+                        Kill(posFile)
                     End If
-                    res = GetSPANParametersNew(tmppath2)
-                    If Dir(tmppath2, FileAttribute.Normal) <> "" Then
-                        Kill(tmppath2)
+                    res = GetSPANParametersNew(outFile)
+                    If Dir(outFile, FileAttribute.Normal) <> "" Then
+                        Kill(outFile)
                     End If
                     ' Every row of this segment is zeroed before results are applied. A dealer and
                     ' symbol missing from the output therefore ends with zero margin, not a stale
@@ -1040,9 +1037,9 @@ exitloop2:
         rowfilter = ""
         Select Case seg
             Case eSegment.eNFO, eSegment.eNCM
-                rowfilter = "(Segment = " & 1 & " OR Segment = " & 2 & ")"
+                rowfilter = "(Segment = " & eSegment.eNCM & " OR Segment = " & eSegment.eNFO & ")"
             Case eSegment.eBFO, eSegment.eBCM
-                rowfilter = "(Segment = " & 4 & " OR Segment = " & 5 & ")"
+                rowfilter = "(Segment = " & eSegment.eBCM & " OR Segment = " & eSegment.eBFO & ")"
             Case Else
                 rowfilter = "(Segment = " & seg & ")"
         End Select
@@ -1359,15 +1356,15 @@ exitloop2:
 
         Select Case seg
             Case eSegment.eNFO, eSegment.eNCM
-                rowfilter = rowfilter & "Segment = " & 2 & ""
+                rowfilter = rowfilter & "Segment = " & eSegment.eNFO
             Case eSegment.eBFO, eSegment.eBCM
-                rowfilter = rowfilter & "Segment = " & 5 & ""
+                rowfilter = rowfilter & "Segment = " & eSegment.eBFO
             Case eSegment.eNCD
-                rowfilter = rowfilter & "Segment = " & 3 & ""
+                rowfilter = rowfilter & "Segment = " & eSegment.eNCD
             Case eSegment.eBCD
-                rowfilter = rowfilter & "Segment = " & 6 & ""
+                rowfilter = rowfilter & "Segment = " & eSegment.eBCD
             Case Else
-                rowfilter = rowfilter & "Segment = " & 2 & ""
+                rowfilter = rowfilter & "Segment = " & eSegment.eNFO
         End Select
 
         Dim thisdealer As clsDealer

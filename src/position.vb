@@ -10,15 +10,15 @@ Public Class position
     Private dBuyValue, dSellValue, dNetValue, dMTMValue As Double
     Private MTM As Double
     Private iType As ePosTable
-    Public Custom Event AnyName As System.EventHandler
+    Public Custom Event Change As System.EventHandler
         AddHandler(ByVal value As System.EventHandler)
-            Events.AddHandler("AnyNameEvent", value)
+            Events.AddHandler("ChangeEvent", value)
         End AddHandler
         RemoveHandler(ByVal value As System.EventHandler)
-            Events.RemoveHandler("AnyNameEvent", value)
+            Events.RemoveHandler("ChangeEvent", value)
         End RemoveHandler
         RaiseEvent(ByVal sender As Object, ByVal e As System.EventArgs)
-            CType(Events("AnyNameEvent"), System.EventHandler).BeginInvoke(sender, e, Nothing, Nothing)
+            CType(Events("ChangeEvent"), System.EventHandler).BeginInvoke(sender, e, Nothing, Nothing)
         End RaiseEvent
     End Event
 
@@ -46,10 +46,10 @@ Public Class position
         Select Case TableType
             Case ePosTable.ePrev
             Case ePosTable.eToday
-                AddHandler Me.sec1.AnyName, AddressOf NewPrice
+                AddHandler Me.sec1.Change, AddressOf NewPrice
             Case ePosTable.eNet
                 AddHandler Me.sec1.CloseChange, AddressOf NewClose
-                AddHandler Me.sec1.AnyName, AddressOf NewPrice
+                AddHandler Me.sec1.Change, AddressOf NewPrice
         End Select
 
     End Sub
@@ -209,7 +209,7 @@ Public Class position
 
     End Sub
     Protected Sub OnPositionChange(ByVal e As EventArgs)
-        Dim handler As System.EventHandler = CType(Events("AnyNameEvent"), System.EventHandler)
+        Dim handler As System.EventHandler = CType(Events("ChangeEvent"), System.EventHandler)
         If handler IsNot Nothing Then
             For Each target As [Delegate] In handler.GetInvocationList()
                 target.DynamicInvoke(New Object() {Me, e})

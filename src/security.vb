@@ -1,7 +1,7 @@
 Imports RMS.modFeeder
 Imports System.Linq.Enumerable
 ''' <summary>
-''' An exchange contract identified by segment and token. Prices are held as scaled Longs. AnyName
+''' An exchange contract identified by segment and token. Prices are held as scaled Longs. Change
 ''' is raised for live price, greeks and span changes, and CloseChange for closing price changes.
 ''' </summary>
 Public Class security
@@ -26,17 +26,17 @@ Public Class security
     Public greeks As clsGreek
     Public greeksClose As clsGreek
 
-    Public Custom Event AnyName As EventHandler
+    Public Custom Event Change As EventHandler
         AddHandler(ByVal value As EventHandler)
-            Events.AddHandler("AnyNameEvent", value)
+            Events.AddHandler("ChangeEvent", value)
         End AddHandler
         RemoveHandler(ByVal value As EventHandler)
-            Events.RemoveHandler("AnyNameEvent", value)
+            Events.RemoveHandler("ChangeEvent", value)
         End RemoveHandler
         RaiseEvent(ByVal sender As Object, ByVal e As System.EventArgs)
-            ' RaiseEvent AnyName runs handlers asynchronously through BeginInvoke, while
+            ' RaiseEvent Change runs handlers asynchronously through BeginInvoke, while
             ' OnLTPChange calls them synchronously.
-            CType(Events("AnyNameEvent"), EventHandler).BeginInvoke(sender, e, Nothing, Nothing)
+            CType(Events("ChangeEvent"), EventHandler).BeginInvoke(sender, e, Nothing, Nothing)
         End RaiseEvent
     End Event
     Public Custom Event CloseChange As EventHandler
@@ -77,16 +77,16 @@ Public Class security
                 dPriceMultiplier = 10000000
         End Select
 
-        If ExgExpiry > 0 Then ScrExpiry = DateAdd("s", ExgExpiry, "01JAN1980")
+        If ExgExpiry > 0 Then ScrExpiry = DateAdd("s", ExgExpiry, EPOCH_DATE)
         If Strike > 0 Then ScrStrike = ExgStrike / dPriceMultiplier
         ospandata = New clsSpanArray
 
         ' The daily greeks follow the live price and the close greeks follow the closing price.
-        ' Both forward their changes as AnyName.
+        ' Both forward their changes as Change.
         greeks = New clsGreek(ePrice.eDaily, Me)
         greeksClose = New clsGreek(ePrice.eClose, Me)
-        AddHandler greeks.AnyName, AddressOf OnclsGreeksChange
-        AddHandler greeksClose.AnyName, AddressOf OnclsGreeksChange
+        AddHandler greeks.Change, AddressOf OnclsGreeksChange
+        AddHandler greeksClose.Change, AddressOf OnclsGreeksChange
     End Sub
     ''' <summary>
     ''' Greek changes are passed on with Nothing as the event args.
@@ -134,7 +134,7 @@ Public Class security
             End If
             subscribed = True
             ' Reassigning the price runs the setter now that subscribed is True, so greeks or
-            ' AnyName refresh with the current price.
+            ' Change refresh with the current price.
             Price = Price
             Return isSubscribed
         End If
@@ -166,7 +166,7 @@ Public Class security
             Return ospandata
         End Get
         Set(ByVal value As clsSpanArray)
-            ' Replacing span data raises AnyName so listeners recompute.
+            ' Replacing span data raises Change so listeners recompute.
             ospandata = value
             Dim e As New EventArgs
             OnLTPChange(e)
@@ -249,7 +249,7 @@ Public Class security
                 End With
             End If
             ' Before subscription, a price is stored without any notification. For options, the
-            ' greeks recalculate and they raise AnyName themselves.
+            ' greeks recalculate and they raise Change themselves.
             If isSubscribed Then
                 Dim e As New EventArgs
                 If Me.Strike > 0 Then
@@ -284,7 +284,7 @@ Public Class security
     ''' after it.
     ''' </summary>
     Protected Sub OnLTPChange(ByVal e As System.EventArgs)
-        Dim handler As EventHandler = CType(Events("AnyNameEvent"), EventHandler)
+        Dim handler As EventHandler = CType(Events("ChangeEvent"), EventHandler)
         If handler IsNot Nothing Then
             For Each d As [Delegate] In handler.GetInvocationList
                 d.DynamicInvoke(New Object() {Me, e})
