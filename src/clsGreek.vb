@@ -32,7 +32,7 @@ Public Class clsGreek
     Private iMode As eGreekNum
     Private sec As security
     Private secUnd As security
-    Private days As Double
+    Private yearsToExpiry As Double
     Private lastCalcUndPrice As Long
     Private lastCalcTime As Date
     Private lastUndChangeCount As Integer
@@ -40,7 +40,7 @@ Public Class clsGreek
     Public Sub New(ByVal ep As ePrice, ByRef s As security)
         MyBase.New()
         Me.sec = s
-        Me.days = 0
+        Me.yearsToExpiry = 0
 
         Me.refPrice = ep
 
@@ -57,15 +57,16 @@ Public Class clsGreek
         Me.dRho = 0
         Me.dImpVol = 0
         Me.secUnd = Nothing
-        ' Only a positive strike gets a time to expiry and an underlying; otherwise days stays 0.
+        ' Only a positive strike gets a time to expiry and an underlying; otherwise yearsToExpiry
+        ' stays 0.
         If Me.sec.Strike > 0 Then
             Dim expdate As Date
             ' Expiry counts seconds from 1 Jan 1980, so 86400 gives 2 Jan 1980.
             expdate = VB.DateAdd("s", Me.sec.Expiry, EPOCH_DATE)
             ' Whole days from today to expiry, turned into years: 73 days gives 0.2. A past expiry
             ' gives a negative value.
-            Me.days = VB.DateDiff("d", VB.Today, expdate)
-            Me.days = Me.days / 365
+            Me.yearsToExpiry = VB.DateDiff("d", VB.Today, expdate)
+            Me.yearsToExpiry = Me.yearsToExpiry / 365
         End If
     End Sub
     ''' <summary>
@@ -146,14 +147,14 @@ Public Class clsGreek
 
         If Me.Mode = eGreekNum.eTheo Then
             'calc with theo vol
-            If modOptionPricing.ALL_Greeks("BAS", Me.sec.OptType, secUndPrice, secStrike, Me.days, 0, 0, Me.dTheoVol / 100, Me.dTheoPrice, Me.dDelta, Me.dTheta, Me.dGamma, Me.dVega, Me.dRho, sec.PerUnitMarket, False) Then
+            If modOptionPricing.ALL_Greeks("BAS", Me.sec.OptType, secUndPrice, secStrike, Me.yearsToExpiry, 0, 0, Me.dTheoVol / 100, Me.dTheoPrice, Me.dDelta, Me.dTheta, Me.dGamma, Me.dVega, Me.dRho, sec.PerUnitMarket, False) Then
             End If
         Else 'eGreekNum.eLive
             'need to calc imp vol to calc greeks
-            Me.dImpVol = modOptionPricing.IVol(Me.sec.OptType, secUndPrice, secStrike, 0, Me.days * 365, secPrice, 0, 0, (Me.dImpVol <> 0), 0.0005, False, 0.5)
+            Me.dImpVol = modOptionPricing.IVol(Me.sec.OptType, secUndPrice, secStrike, 0, Me.yearsToExpiry * 365, secPrice, 0, 0, (Me.dImpVol <> 0), 0.0005, False, 0.5)
             ' IVol takes days while ALL_Greeks takes years. The volatility comes back in percent
             ' and is divided by 100 here.
-            modOptionPricing.ALL_Greeks("BAS", Me.sec.OptType, secUndPrice, secStrike, Me.days, 0, 0, Me.dImpVol / 100, Me.dTheoPrice, Me.dDelta, Me.dTheta, Me.dGamma, Me.dVega, Me.dRho, sec.PerUnitMarket, False)
+            modOptionPricing.ALL_Greeks("BAS", Me.sec.OptType, secUndPrice, secStrike, Me.yearsToExpiry, 0, 0, Me.dImpVol / 100, Me.dTheoPrice, Me.dDelta, Me.dTheta, Me.dGamma, Me.dVega, Me.dRho, sec.PerUnitMarket, False)
         End If
         ' Gamma matched from cme, vega was identical, other's weren't checked
         If sec.PerUnitMarket = 0.01 Then dGamma *= 100

@@ -264,7 +264,7 @@ Public Module modPublic
     ''' Quantities and amounts count by their size: the amounts are values, not rates. Returns 1
     ''' when posted; otherwise errMsg says why.
     ''' </summary>
-    Public Function positionAdd(ByVal tableType As Integer, ByVal dealer As String, ByVal seg As eSegment, ByVal token As Long, ByVal symbol As String, _
+    Public Function positionAdd(ByVal tableType As ePosTable, ByVal dealer As String, ByVal seg As eSegment, ByVal token As Long, ByVal symbol As String, _
                                 ByVal expiry As Long, ByVal strike As Double, ByVal optType As String, ByVal buyQty As Double, ByVal buyValue As Double, _
                                 ByVal sellQty As Double, ByVal sellValue As Double, ByVal rate As Double, ByRef errMsg As String) As Integer
         Dim o As Object = Nothing
