@@ -147,8 +147,7 @@ Public Class clsGreek
 
         If Me.Mode = eGreekNum.eTheo Then
             'calc with theo vol
-            If modOptionPricing.ALL_Greeks("BAS", Me.sec.OptType, secUndPrice, secStrike, Me.yearsToExpiry, 0, 0, Me.dTheoVol / 100, Me.dTheoPrice, Me.dDelta, Me.dTheta, Me.dGamma, Me.dVega, Me.dRho, sec.PerUnitMarket, False) Then
-            End If
+            modOptionPricing.ALL_Greeks("BAS", Me.sec.OptType, secUndPrice, secStrike, Me.yearsToExpiry, 0, 0, Me.dTheoVol / 100, Me.dTheoPrice, Me.dDelta, Me.dTheta, Me.dGamma, Me.dVega, Me.dRho, sec.PerUnitMarket, False)
         Else 'eGreekNum.eLive
             'need to calc imp vol to calc greeks
             Me.dImpVol = modOptionPricing.IVol(Me.sec.OptType, secUndPrice, secStrike, 0, Me.yearsToExpiry * 365, secPrice, 0, 0, (Me.dImpVol <> 0), 0.0005, False, 0.5)

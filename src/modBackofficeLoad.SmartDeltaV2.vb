@@ -264,8 +264,7 @@ Partial Module modBackofficeLoad
                             ' Quotes are doubled to keep the symbol a valid DataTable.Select
                             ' literal.
                             dtrow = tableContracts.Select("Segment = " & sg & " AND Symbol = '" & Replace(symbol, "'", "''") & "' AND OptType = '" & Replace(optType, "'", "''") & "' AND Expiry <= 0 AND Strike <= 0")
-                            If dtrow.Count > 0 Then
-                            Else
+                            If dtrow.Count <= 0 Then
                                 Continue For
                             End If
                         ElseIf seg = eSegment.eBCM Then
