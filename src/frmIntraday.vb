@@ -11,30 +11,28 @@ Public Class frmIntraday
 #Region "Span and Contract Management"
     Private Sub loadselectedSpan()
         If Me.chkNFO.CheckState = CheckState.Checked Then
-            ' The index matches the segment code used in the paths file, 2 for NSE FO.
-            spanfilefullpath(2) = Me.txtSpanNFO.Text
+            spanfilefullpath(eSegment.eNFO) = Me.txtSpanNFO.Text
             readspan(eSegment.eNFO, Me.txtSpanNFO.Text)
             ' Margins for the segment are recalculated only after its span file has been read.
             CalculateMarginfor(eSegment.eNFO)
         End If
         If Me.chkNCD.CheckState = CheckState.Checked Then
-            spanfilefullpath(3) = Me.txtSpanNCD.Text
+            spanfilefullpath(eSegment.eNCD) = Me.txtSpanNCD.Text
             readspan(eSegment.eNCD, Me.txtSpanNCD.Text)
             CalculateMarginfor(eSegment.eNCD)
         End If
         If Me.chkBFO.CheckState = CheckState.Checked Then
-            spanfilefullpath(5) = Me.txtSpanBFO.Text
+            spanfilefullpath(eSegment.eBFO) = Me.txtSpanBFO.Text
             readspan(eSegment.eBFO, Me.txtSpanBFO.Text)
             CalculateMarginfor(eSegment.eBFO)
         End If
         If Me.chkBCD.CheckState = CheckState.Checked Then
-            spanfilefullpath(6) = Me.txtSpanBCD.Text
+            spanfilefullpath(eSegment.eBCD) = Me.txtSpanBCD.Text
             readspan(eSegment.eBCD, Me.txtSpanBCD.Text)
             CalculateMarginfor(eSegment.eBCD)
         End If
     End Sub
     Private Function selectSpan(ByVal seg As eSegment) As String
-        Dim dt As String
         Dim spanfilepath As String
         Dim lastfile As String
         Dim op As OpenFileDialog
@@ -63,7 +61,6 @@ Public Class frmIntraday
 
         End Select
         op.FileName = lastfile
-        dt = System.IO.Path.GetExtension(lastfile)
         op.Filter = lastfile & "|" & lastfile
 
         op.CheckFileExists = True
@@ -423,7 +420,7 @@ Public Class frmIntraday
         If System.IO.File.Exists(txtSpanBCD.Text) Then sw.WriteLine(6 & "," & 4 & "," & txtSpanBCD.Text)
         sw.Close()
     End Sub
-    Private Sub frmBOD_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmIntraday_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' NumericUpDown throws if the stored interval is outside its 30 to 120 range. Setting
         ' Value raises ValueChanged, which writes the same value back.
         numAutoSpanInterval.Value = intervalAutoLoadSpan

@@ -233,9 +233,6 @@ Module modFeeder
         End Sub
         Public Sub send(ByVal str As String)
             If sockTcp.Client.Connected Then
-                If str Like "2885" Then
-                    str = str
-                End If
                 sockTcp.Client.Send(Encoding.ASCII.GetBytes(str))
             End If
         End Sub
@@ -277,9 +274,7 @@ Module modFeeder
                         If a.Length = 1 Then
                             If IsNumeric(a(0)) Then
                                 seg = CType(CInt(a(0)), eSegment)
-                                If seg >= 1 And seg <= 6 Then
-                                    'ok
-                                Else
+                                If seg < eSegment.eNCM Or seg > eSegment.eBCD Then
                                     lastMsg = "invalid segment " & CStr(seg)
                                     RaiseEvent Change(Me, Nothing)
                                     Return 0
@@ -306,9 +301,6 @@ Module modFeeder
                                     oLog.Log(eLogCategory.eLogCategoryFeed, lastMsg)
                                     RaiseEvent Change(Me, Nothing)
                                 End If
-                                If ltoken = 1007767 Or ltoken = 2885 Then
-                                    ltoken = ltoken
-                                End If
                                 Dim o As Object = secHash(CStr(seg) & "," & CStr(ltoken))
                                 If seg = eSegment.eBCM AndAlso o Is Nothing Then
                                     seg = eSegment.eBFO
@@ -323,9 +315,6 @@ Module modFeeder
                                     If IsNumeric(a(1)) Then
                                         Dim ltlastprice As Long = CLng(a(1))
                                         If ltlastprice > 0 Then
-                                            If CLng(a(0)) = 2885 Then
-                                                ltlastprice = ltlastprice
-                                            End If
                                             If s.Price <> ltlastprice Then
                                                 s.Price = ltlastprice
                                             End If
@@ -371,9 +360,6 @@ Module modFeeder
             End Try
         End Sub
         Public Function Subscribe(ByVal seg As eSegment, ByVal token As Long) As Boolean
-            If token = 0 Then
-                token = token
-            End If
             Dim str As String = CStr(seg) & "," & CStr(token) & "|"
             If bStarted = True Then
                 If bConnected = True Then

@@ -370,8 +370,7 @@ Public Class notisNFO
 
                             ' Column 10 is kept only for dealers whose code starts with C. For all
                             ' others an empty string is recorded.
-                            If UCase(dlr) Like "C*" Then
-                            Else
+                            If Not UCase(dlr) Like "C*" Then
                                 lastmodified = ""
                             End If
 
@@ -409,18 +408,18 @@ Public Class notisNFO
 
                                     If (newmethod) Then
 
-                                        Dim postempraw As position
-                                        postempraw = posbuysell(RelationString & "," & contract.Token)
-                                        If postempraw Is Nothing Then
-                                            postempraw = New position(RelationString, ePosTable.eToday, contract)
-                                            posbuysell.Add(RelationString & "," & contract.Token, postempraw)
+                                        Dim summedPosition As position
+                                        summedPosition = posbuysell(RelationString & "," & contract.Token)
+                                        If summedPosition Is Nothing Then
+                                            summedPosition = New position(RelationString, ePosTable.eToday, contract)
+                                            posbuysell.Add(RelationString & "," & contract.Token, summedPosition)
                                         End If
-                                        postempraw.AddPositionByAvgPrice(lot, price)
+                                        summedPosition.AddPositionByAvgPrice(lot, price)
                                     Else
 
-                                        Dim ckey As Object = dealerMapHash(RelationString)
-                                        If Not ckey Is Nothing Then
-                                            RelationString = CStr(ckey)
+                                        Dim mappedDealer As Object = dealerMapHash(RelationString)
+                                        If Not mappedDealer Is Nothing Then
+                                            RelationString = CStr(mappedDealer)
                                         End If
 
                                         Dim tdealer As clsDealer = dealerHash(RelationString)
@@ -524,18 +523,18 @@ Public Class notisNFO
             hash.Add(tradekey, "")
             '1 = client
             '2 = pro
-            Dim locClientSwith As Integer = 13
+            Dim locClientSwitch As Integer = 13
             Dim locClientCode As Integer = 14
             Dim locRelationStr As Integer = 8
-            Dim locBuySellCode As Integer = 24
+            Dim locRelationCode As Integer = 24
             If (filesource = eLiveFileSource.eNotisTechExcel) Then
                 locRelationStr = 10
-                locClientSwith = 11
+                locClientSwitch = 11
                 locClientCode = 12
-                locBuySellCode = 23
+                locRelationCode = 23
             End If
 
-            client = CLng(arr(locClientSwith).Trim)
+            client = CLng(arr(locClientSwitch).Trim)
             dealer = arr(locClientCode).Trim
             ' Switch value 1 marks a client row; any other value is a pro row and is booked with
             ' an empty client code.
@@ -545,9 +544,7 @@ Public Class notisNFO
                 ' A non-empty load list admits only listed clients. The skip list is applied after
                 ' it.
                 If LoadFilterNCM.hashLoadClients.Count > 0 Then
-                    If LoadFilterNCM.hashLoadClients.Contains(dealer) Then
-
-                    Else
+                    If Not LoadFilterNCM.hashLoadClients.Contains(dealer) Then
                         Return True
                     End If
                 End If
@@ -565,7 +562,7 @@ Public Class notisNFO
             ' columns or the user ID is "1-*". If that value is not numeric it falls back to
             ' column 8 (10).
             If arr.Length >= 25 Or NorteNixUserIDMac Like "1-*" Then
-                RelationString = arr(locBuySellCode).Trim
+                RelationString = arr(locRelationCode).Trim
                 If Not IsNumeric(RelationString) Then
                     RelationString = arr(locRelationStr).Trim
                 End If
@@ -584,9 +581,7 @@ Public Class notisNFO
             ' The mapped-only filter tests the relation before it is replaced through
             ' dealerMapHash.
             If LoadFilterNCM.boolLoadOnlyMapped Then
-                If dealerMapHash.Contains(RelationString) Then
-
-                Else
+                If Not dealerMapHash.Contains(RelationString) Then
                     'this dealer is not mapped so skip it 
                     Return True
                 End If
@@ -620,10 +615,10 @@ Public Class notisNFO
                 ' turned into the same seconds count.
                 locTradetimeLTT = 17
                 timeDiff = CLng(arr(locTradetimeLTT).Trim)
-                timeStr = DateAdd("s", timeDiff, "01JAN1980")
+                timeStr = DateAdd("s", timeDiff, EPOCH_DATE)
             Else
                 timeStr = arr(locTradetimeLTT).Trim
-                timeDiff = DateDiff("s", "01JAN1980", timeStr, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                timeDiff = DateDiff("s", EPOCH_DATE, timeStr, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             End If
             ' Keeps the largest time seen, so rows out of order do not move LTT back.
             If timeDiff > timeRead Then timeRead = timeDiff
@@ -645,13 +640,13 @@ Public Class notisNFO
                 End If
                 lot = lot * lotmult
                 If newmethod Then
-                    Dim postempraw As position
-                    postempraw = posbuysell(RelationString & "," & contract.Token)
-                    If postempraw Is Nothing Then
-                        postempraw = New position(RelationString, ePosTable.eToday, contract)
-                        posbuysell.Add(RelationString & "," & contract.Token, postempraw)
+                    Dim summedPosition As position
+                    summedPosition = posbuysell(RelationString & "," & contract.Token)
+                    If summedPosition Is Nothing Then
+                        summedPosition = New position(RelationString, ePosTable.eToday, contract)
+                        posbuysell.Add(RelationString & "," & contract.Token, summedPosition)
                     End If
-                    postempraw.AddPositionByAvgPrice(lot, price)
+                    summedPosition.AddPositionByAvgPrice(lot, price)
 
                 Else
 
@@ -670,14 +665,14 @@ Public Class notisNFO
                                 tdealerPro.CalcOnlyQty = True
                             End If
                             'get the map dealer from the dealer if not possible then its the dealer who is mapping
-                            Dim tdealerProM6000 As clsDealer = Nothing
-                            tdealerProM6000 = dealerHash(tdealerPro.MapDealer)
-                            If tdealerProM6000 Is Nothing Then
-                                tdealerProM6000 = New clsDealer(tdealerPro.MapDealer)
+                            Dim proMapDealer As clsDealer = Nothing
+                            proMapDealer = dealerHash(tdealerPro.MapDealer)
+                            If proMapDealer Is Nothing Then
+                                proMapDealer = New clsDealer(tdealerPro.MapDealer)
                             End If
 
                             tdealerPro.Enable = False
-                            tdealerProM6000.Enable = False
+                            proMapDealer.Enable = False
 
                             tdealerPro.AddPositionByAvgPrice(ePosTable.eToday, contract, lot, price)
 
@@ -690,9 +685,9 @@ Public Class notisNFO
 
                     End If
 
-                    Dim ckey As Object = dealerMapHash(RelationString)
-                    If Not ckey Is Nothing Then
-                        RelationString = CStr(ckey)
+                    Dim mappedDealer As Object = dealerMapHash(RelationString)
+                    If Not mappedDealer Is Nothing Then
+                        RelationString = CStr(mappedDealer)
                     End If
 
                     Dim tdealer As clsDealer = dealerHash(RelationString)
@@ -832,9 +827,9 @@ Public Class notisNFO
         ' the last line. If the last line is older, the file is newest-first and the walk below
         ' runs backwards.
         If (totalrowcount > 1) Then
-            currentTime = DateDiff("s", "01JAN1980", arr(ColTime).Trim)
+            currentTime = DateDiff("s", EPOCH_DATE, arr(ColTime).Trim)
             Dim arrEnd As String() = Split(file_contents(prevlineend).Trim, ",")
-            Dim lastTime As Long = DateDiff("s", "01JAN1980", arrEnd(ColTime).Trim)
+            Dim lastTime As Long = DateDiff("s", EPOCH_DATE, arrEnd(ColTime).Trim)
             If lastTime < currentTime Then wanttogoforward = False
         End If
         If dontread1startline Then
@@ -1002,26 +997,24 @@ Public Class notisNFO
         hash.Add(tradekey, "")
 
         'trade key locations
-        Dim locClientSwith As Integer = 16
+        Dim locClientSwitch As Integer = 16
         Dim locClientCode As Integer = 17
-        Dim locBuySellCode As Integer = 11
+        Dim locRelationCode As Integer = 11
         Dim locExpirydate As Integer = 26
 
         If (filesource = eLiveFileSource.eNotisTechExcel) Then
-            locBuySellCode = 10
-            locClientSwith = 11
+            locRelationCode = 10
+            locClientSwitch = 11
             locClientCode = 12
             locExpirydate = 20
         End If
-        client = CLng(arr(locClientSwith).Trim)
+        client = CLng(arr(locClientSwitch).Trim)
         dealer = arr(locClientCode).Trim
         If (client = 1) Then
             'its a client
             If LoadFilterNFO.boolLoadCLIENT = False Then Return True
             If LoadFilterNFO.hashLoadClients.Count > 0 Then
-                If LoadFilterNFO.hashLoadClients.Contains(dealer) Then
-
-                Else
+                If Not LoadFilterNFO.hashLoadClients.Contains(dealer) Then
                     Return True
                 End If
             End If
@@ -1042,23 +1035,21 @@ Public Class notisNFO
         If (arr.Length = 26) Then
             RelationString = 0
         ElseIf (arr.Length = 28 Or arr.Length = 29 Or arr.Length = 25) Then
-            RelationString = arr(locBuySellCode).Trim
+            RelationString = arr(locRelationCode).Trim
         Else
             RelationString = arr(locExpirydate).Trim
             If Not IsNumeric(RelationString) Then
-                RelationString = arr(locBuySellCode).Trim
+                RelationString = arr(locRelationCode).Trim
             End If
         End If
         ' A numeric relation of zero or less falls back to column 11 (10 for tech excel).
         If IsNumeric(RelationString) Then
             If (CDbl(RelationString) <= 0) Then
-                RelationString = arr(locBuySellCode).Trim
+                RelationString = arr(locRelationCode).Trim
             End If
         End If
         If LoadFilterNFO.boolLoadOnlyMapped Then
-            If dealerMapHash.Contains(RelationString) Then
-
-            Else
+            If Not dealerMapHash.Contains(RelationString) Then
                 'this dealer is not mapped so skip it  
                 Return True
             End If
@@ -1069,10 +1060,10 @@ Public Class notisNFO
         If (filesource = eLiveFileSource.eNotisTechExcel) Then
             locTradetimeLTT = 17
             timeDiff = CLng(arr(locTradetimeLTT).Trim)
-            timeStr = DateAdd("s", timeDiff, "01JAN1980")
+            timeStr = DateAdd("s", timeDiff, EPOCH_DATE)
         Else
             timeStr = arr(locTradetimeLTT).Trim
-            timeDiff = DateDiff("s", "01JAN1980", timeStr, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+            timeDiff = DateDiff("s", EPOCH_DATE, timeStr, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         End If
         If timeDiff > timeRead Then timeRead = timeDiff
 
@@ -1093,7 +1084,7 @@ Public Class notisNFO
             locBuySell = 7
             ' Tech excel gives expiry as seconds after 01JAN1980, and strike and price in paise. A
             ' strike of 25050 becomes 250.5.
-            expiry = Format(DateAdd("s", CDbl(arr(LocExpiry).Trim), "01JAN1980"), "ddMMMyyyy")
+            expiry = Format(DateAdd("s", CDbl(arr(LocExpiry).Trim), EPOCH_DATE), "ddMMMyyyy")
             strike = CStr(CDbl(arr(LocStrike).Trim) / 100) 'sent in paisa
             price = CDbl(arr(locPrice).Trim) / 100 'sent in paisa
         Else
@@ -1125,11 +1116,11 @@ Public Class notisNFO
 
         ' The base contract key is "segment,symbol,expiry", with expiry as seconds after 01JAN1980
         ' at 14:30:00, the same form as the Expiry column searched below.
-        contractidforref = segment & "," & symbol & "," & DateDiff("s", "01JAN1980", expiry & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+        contractidforref = segment & "," & symbol & "," & DateDiff("s", EPOCH_DATE, expiry & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
         drsec = secHash(contractidforref)
         If drsec Is Nothing Then
             Dim drs() As DataRow
-            drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", "01JAN1980", expiry & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "")
+            drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", EPOCH_DATE, expiry & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "")
             If drs.Count <= 0 Then
                 Console.WriteLine("NOTIS file " & contractidforref & " contract not found")
                 Return True
@@ -1166,13 +1157,13 @@ Public Class notisNFO
             lotmult = contract.LotMultiplier
             lot = lot * lotmult
             If newmethod Then
-                Dim postempraw As position
-                postempraw = posbuysell(RelationString & "," & contract.Token)
-                If postempraw Is Nothing Then
-                    postempraw = New position(RelationString, ePosTable.eToday, contract)
-                    posbuysell.Add(RelationString & "," & contract.Token, postempraw)
+                Dim summedPosition As position
+                summedPosition = posbuysell(RelationString & "," & contract.Token)
+                If summedPosition Is Nothing Then
+                    summedPosition = New position(RelationString, ePosTable.eToday, contract)
+                    posbuysell.Add(RelationString & "," & contract.Token, summedPosition)
                 End If
-                postempraw.AddPositionByAvgPrice(lot, price)
+                summedPosition.AddPositionByAvgPrice(lot, price)
             Else
                 If NorteNixUserIDMac Like "5-*" Or NorteNixUserIDMac Like "16-*" Then
                     'add a double entry broker position for this dealer as well
@@ -1185,14 +1176,14 @@ Public Class notisNFO
                             tdealerPro.CalcOnlyQty = True
                         End If
                         'get the map dealer from the dealer if not possible then its the dealer who is mapping
-                        Dim tdealerProM6000 As clsDealer = Nothing
-                        tdealerProM6000 = dealerHash(tdealerPro.MapDealer)
-                        If tdealerProM6000 Is Nothing Then
-                            tdealerProM6000 = New clsDealer(tdealerPro.MapDealer)
+                        Dim proMapDealer As clsDealer = Nothing
+                        proMapDealer = dealerHash(tdealerPro.MapDealer)
+                        If proMapDealer Is Nothing Then
+                            proMapDealer = New clsDealer(tdealerPro.MapDealer)
                         End If
 
                         tdealerPro.Enable = False
-                        tdealerProM6000.Enable = False
+                        proMapDealer.Enable = False
 
                         tdealerPro.AddPositionByAvgPrice(ePosTable.eToday, contract, lot, price)
 
@@ -1205,9 +1196,9 @@ Public Class notisNFO
 
                 End If
 
-                Dim ckey As Object = dealerMapHash(RelationString)
-                If Not ckey Is Nothing Then
-                    RelationString = CStr(ckey)
+                Dim mappedDealer As Object = dealerMapHash(RelationString)
+                If Not mappedDealer Is Nothing Then
+                    RelationString = CStr(mappedDealer)
                 End If
 
                 Dim tdealer As clsDealer = dealerHash(RelationString)
@@ -1368,9 +1359,9 @@ Public Class notisNFO
                             ' line and the last line. An older last line means newest-first, and
                             ' the walk runs backwards.
                             If (totalrowcount > 1) Then
-                                currentTime = DateDiff("s", "01JAN1980", arr(ColTime).Trim)
+                                currentTime = DateDiff("s", EPOCH_DATE, arr(ColTime).Trim)
                                 Dim arrEnd As String() = Split(file_contents(prevlineend), ",")
-                                Dim lastTime As Long = DateDiff("s", "01JAN1980", arrEnd(ColTime).Trim)
+                                Dim lastTime As Long = DateDiff("s", EPOCH_DATE, arrEnd(ColTime).Trim)
 
                                 If lastTime < currentTime Then
                                     wanttogoforward = False
@@ -1677,8 +1668,7 @@ Public Class notisNFO
                             tradetime = arr(9).Trim
                             RelationString = arr(29).Trim
                             dealer = arr(22).Trim
-                            If (dealer <> "OWN") Then
-                            Else
+                            If dealer = "OWN" Then
                                 dealer = ""
                             End If
                             segmentstr = arr(10).Trim
@@ -1709,11 +1699,11 @@ Public Class notisNFO
                                 ' Same contract key as the NOTIS NFO reader: expiry as seconds
                                 ' after 01JAN1980 at 14:30:00, with the table search as the
                                 ' fallback.
-                                contractidforref = segment & "," & symbol & "," & DateDiff("s", "01JAN1980", expirydate & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                                contractidforref = segment & "," & symbol & "," & DateDiff("s", EPOCH_DATE, expirydate & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                                 drcontract = secHash(contractidforref)
                                 If drcontract Is Nothing Then
                                     Dim drs() As DataRow
-                                    drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", "01JAN1980", expirydate & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "")
+                                    drs = tableContracts.Select("Segment = " & segment & " AND Symbol = '" & symbol.Replace("'", "''") & "' AND Expiry = " & DateDiff("s", EPOCH_DATE, expirydate & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1), "")
                                     If drs.Count <= 0 Then
                                         Console.WriteLine("NOTIS file " & contractidforref & " contract not found")
                                         Continue Do
@@ -1750,19 +1740,19 @@ Public Class notisNFO
                                         lot = lot * lotmult
 
                                         If (newmethod) Then
-                                            Dim postempraw As position
-                                            postempraw = posbuysell(RelationString & "," & contractincache.Token)
-                                            If postempraw Is Nothing Then
-                                                postempraw = New position(RelationString, ePosTable.eToday, contractincache)
-                                                posbuysell.Add(RelationString & "," & contractincache.Token, postempraw)
+                                            Dim summedPosition As position
+                                            summedPosition = posbuysell(RelationString & "," & contractincache.Token)
+                                            If summedPosition Is Nothing Then
+                                                summedPosition = New position(RelationString, ePosTable.eToday, contractincache)
+                                                posbuysell.Add(RelationString & "," & contractincache.Token, summedPosition)
                                             End If
-                                            postempraw.AddPositionByAvgPrice(lot, price)
+                                            summedPosition.AddPositionByAvgPrice(lot, price)
 
                                         Else
 
-                                            Dim ckey As Object = dealerMapHash(RelationString)
-                                            If Not ckey Is Nothing Then
-                                                RelationString = CStr(ckey)
+                                            Dim mappedDealer As Object = dealerMapHash(RelationString)
+                                            If Not mappedDealer Is Nothing Then
+                                                RelationString = CStr(mappedDealer)
                                             End If
 
                                             Dim tdealer As clsDealer = dealerHash(RelationString)
@@ -1892,7 +1882,7 @@ Public Class notisNFO
 
                             Dim drc() As DataRow
                             'LOADTHE CONTRACT
-                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", "01JAN1980", exp & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", EPOCH_DATE, exp & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             drc = tableContracts.Select(securitysearch)
                             If drc.Count > 0 Then
 
@@ -2038,7 +2028,7 @@ Public Class notisNFO
 
                             Dim drc() As DataRow
                             'LOADTHE CONTRACT
-                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", "01JAN1980", exp & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+                            Dim securitysearch As String = "Segment = " & segment & " and Symbol = '" & symbol.Replace("'", "''") & "' and Expiry = " & DateDiff("s", EPOCH_DATE, exp & " 14:30:00", FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
                             drc = tableContracts.Select(securitysearch)
                             If drc.Count > 0 Then
 
