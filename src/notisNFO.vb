@@ -843,7 +843,6 @@ Public Class notisNFO
         ' Newest-first case: new rows come in at the top, so the walk starts at the oldest row not
         ' yet read and goes up to the first data line.
         If Not wanttogoforward Then
-            wanttogoforward = False
             prevlinestart = prevlineend - CInt(Me.linesRead) + IIf(dontread1startline, 1, 0)
             prevlineend = IIf(dontread1startline, 1, 0)
             currentLine = -1
@@ -1377,7 +1376,6 @@ Public Class notisNFO
                             End If
 
                             If Not wanttogoforward Then
-                                wanttogoforward = False
                                 prevlinestart = prevlineend - CInt(Me.linesRead) + IIf(dontread1startline, 1, 0)
                                 prevlineend = IIf(dontread1startline, 1, 0)
                                 currentLine = -1
@@ -1547,7 +1545,6 @@ Public Class notisNFO
                             End If
 
                             If Not wanttogoforward Then
-                                wanttogoforward = False
                                 prevlinestart = prevlineend - CInt(Me.linesRead)
                                 prevlineend = 0
                                 currentLine = -1
