@@ -159,7 +159,7 @@ Partial Module modBackofficeLoad
                 ' Seconds from 01JAN1980 00:00 to 14:30 on the expiry day, so an expiry of
                 ' 02JAN1980 gives 86400 + 52200 = 138600. Both strings are converted by VB date
                 ' parsing under the current culture, and text that does not parse throws.
-                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                expiry = DateDiff("s", EPOCH_DATE, (expiry_date + " 14:30:00"))
                 strike = CDbl(CStr(linevals(pos_strike)).Trim)
                 optiontype = CStr(linevals(pos_optiontype)).Trim
                 quantity = CLng(CStr(linevals(pos_quantity)).Trim)
@@ -169,7 +169,7 @@ Partial Module modBackofficeLoad
                 If (segment = eSegment.eNCM Or segment = eSegment.eBCM) Then
                     Continue Do
                 End If
-                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                expiry = DateDiff("s", EPOCH_DATE, (expiry_date + " 14:30:00"))
                 If segment = eSegment.eNCD Or segment = eSegment.eBCD Then
                     strike = strike * 10000000
                 Else
@@ -365,7 +365,7 @@ Partial Module modBackofficeLoad
                 symbol = CStr(linevals(pos_symbol)).Trim
                 expiry_date = CStr(linevals(pos_expiry)).Trim
                 ' Uses the same 14:30 expiry-second rule as the ADROIT derivatives loader.
-                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                expiry = DateDiff("s", EPOCH_DATE, (expiry_date + " 14:30:00"))
                 strike = CDbl(CStr(linevals(pos_strike)).Trim)
                 optiontype = CStr(linevals(pos_optiontype)).Trim
                 quantity = CLng(CStr(linevals(pos_quantity)).Trim)
@@ -375,7 +375,7 @@ Partial Module modBackofficeLoad
                 If (segment = eSegment.eNCM Or segment = eSegment.eBCM) Then
                     Continue Do
                 End If
-                expiry = DateDiff("s", "01JAN1980", (expiry_date + " 14:30:00"))
+                expiry = DateDiff("s", EPOCH_DATE, (expiry_date + " 14:30:00"))
                 If segment = eSegment.eNCD Or segment = eSegment.eBCD Then
                     strike = strike * 10000000
                 Else

@@ -187,7 +187,7 @@ Partial Module modBackofficeLoad
                         ' Expiry becomes seconds since 01JAN1980, fixed at 14:30 on the expiry
                         ' day. For example, 02JAN1980 gives 86400 + 52200 = 138600. Dates on or
                         ' before that base are skipped.
-                        exptime = DateDiff("s", "01JAN1980", (expiry & " 14:30:00"))
+                        exptime = DateDiff("s", EPOCH_DATE, (expiry & " 14:30:00"))
                         If exptime <= 0 Then
                             Continue For
                         End If

@@ -120,7 +120,7 @@ Partial Module modBackofficeLoad
                         If UBound(a) >= 1 Then
                             ' Expiry is stored as seconds since 01JAN1980 at 14:30:00 on the expiry
                             ' date, the same epoch security uses for ScreenExpiry.
-                            iExpSrt = DateDiff("s", "01JAN1980", a(1).Trim & " 14:30:00")
+                            iExpSrt = DateDiff("s", EPOCH_DATE, a(1).Trim & " 14:30:00")
                         End If
                         If UBound(a) >= 2 Then sOptType = a(2).Trim
                         If UBound(a) >= 3 Then

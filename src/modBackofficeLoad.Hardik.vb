@@ -186,7 +186,7 @@ Partial Module modBackofficeLoad
                     If UBound(fields1) >= 1 Then
                         ' Expiry is stored as seconds from 01JAN1980 to the expiry date at 14:30.
                         ' For example 02JAN1980 gives 86400 + 52200 = 138600.
-                        expiry = DateDiff("s", "01JAN1980", fields1(1).Trim() & " 14:30:00")
+                        expiry = DateDiff("s", EPOCH_DATE, fields1(1).Trim() & " 14:30:00")
                     End If
                     If UBound(fields1) >= 2 Then
                         optiontype = fields1(2).Trim()
@@ -206,7 +206,7 @@ Partial Module modBackofficeLoad
                     ' through unchanged.
                     currentSeg = eSegment.eNFO
                     code = "NIFTY"
-                    expiry = DateDiff("s", "01JAN1980", "01JAN1980 14:30:00")
+                    expiry = DateDiff("s", EPOCH_DATE, EPOCH_DATE & " 14:30:00")
                     strike = 0
                     optiontype = ""
                     buyQty = 1

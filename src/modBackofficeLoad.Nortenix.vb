@@ -96,7 +96,7 @@ Partial Module modBackofficeLoad
                 maturity = CStr(ArrWords(colMaturity)).Trim
                 ' Seconds from 01JAN1980 to 14:30 on the maturity date. For example, maturity
                 ' 02JAN1980 gives 86400 + 52200 = 138600.
-                expiry = DateDiff("s", "01JAN1980", maturity & " 14:30:00")
+                expiry = DateDiff("s", EPOCH_DATE, maturity & " 14:30:00")
                 strike = CDbl(CStr(ArrWords(colStrike)).Trim)
                 optType = CStr(ArrWords(colOptType)).Trim
                 buyQty = CLng(CStr(ArrWords(colBuyQty)).Trim)
@@ -110,7 +110,7 @@ Partial Module modBackofficeLoad
                 ' Cash segments NCM and BCM keep the strike as given. NCD and BCD multiply it by
                 ' 10000000, and every other segment by 100, so 2.5 becomes 250.
                 If Not (segret = eSegment.eNCM) And Not (segret = eSegment.eBCM) Then
-                    expiry = DateDiff("s", "01JAN1980", maturity & " 14:30:00")
+                    expiry = DateDiff("s", EPOCH_DATE, maturity & " 14:30:00")
                     If segret = eSegment.eNCD Or segret = eSegment.eBCD Then
                         strike = strike * 10000000
                     Else

@@ -184,13 +184,13 @@ Partial Module modBackofficeLoad
                         strResult = Split(strDescription, " ")
                         If UBound(strResult) >= 1 Then
                             If lineSeg = eSegment.eNCD Then
-                                bseExpDt = CDate("01JAN1980")
+                                bseExpDt = CDate(EPOCH_DATE)
                                 dtExpDt = CDate(CStr(strResult(1)).Trim)
                                 ' Expiry is stored as seconds from 01 Jan 1980 to 14:30 on the
                                 ' expiry day, e.g. 02JAN1980 gives 86400 + 52200 = 138600.
                                 newExpDt = DateDiff("s", bseExpDt, CStr(dtExpDt.Date) & " 14:30:00")
                             Else
-                                dtExpDt = CDate("01JAN1980")
+                                dtExpDt = CDate(EPOCH_DATE)
                                 newExpDt = DateDiff("s", (dtExpDt.Date), (CStr(strResult(1)).Trim & " 14:30:00"))
                             End If
                         End If

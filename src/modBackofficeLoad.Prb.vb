@@ -224,7 +224,7 @@ Partial Module modBackofficeLoad
                         End If
                         ' The expiry becomes seconds since 1 Jan 1980 at 14:30 local time. For
                         ' example, 02JAN1980 gives 86400 + 52200 = 138600.
-                        expiry = DateDiff("s", "01JAN1980", expiryDate & " 14:30:00")
+                        expiry = DateDiff("s", EPOCH_DATE, expiryDate & " 14:30:00")
                         If expiry <= 0 Then
                             Continue For
                         Else

@@ -222,7 +222,7 @@ Partial Module modBackofficeLoad
                             ' For example, 02/01/1980 gives 138600. The dd/MM/yyyy text is parsed
                             ' under the current culture. Rows at or before the base date are
                             ' skipped.
-                            expirySecs = DateDiff("s", "01JAN1980", Expiry & " 14:30:00")
+                            expirySecs = DateDiff("s", EPOCH_DATE, Expiry & " 14:30:00")
                             If expirySecs <= 0 Then
                                 Continue For
                             End If

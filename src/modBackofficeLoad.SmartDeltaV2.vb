@@ -244,7 +244,7 @@ Partial Module modBackofficeLoad
                         End If
                         ' Expiry is stored as seconds from 01JAN1980 to 14:30 on the expiry day.
                         ' For example, 02JAN1980 gives 86400 + 52200 = 138600.
-                        expiry = DateDiff("s", "01JAN1980", expiryText & " 14:30:00")
+                        expiry = DateDiff("s", EPOCH_DATE, expiryText & " 14:30:00")
                         If expiry <= 0 Then
                             Continue For
                         End If

@@ -183,7 +183,7 @@ Partial Module modBackofficeLoad
                         ' The expiry is counted in seconds from 01JAN1980 to 14:30 on the expiry
                         ' date. For example, 02JAN1980 gives 86400 + 52200 = 138600. Dates before
                         ' the epoch give zero or less and are skipped.
-                        expiry = DateDiff("s", "01JAN1980", expiryText & " 14:30:00")
+                        expiry = DateDiff("s", EPOCH_DATE, expiryText & " 14:30:00")
                         If (expiry <= 0) Then
                             Continue For
                         Else

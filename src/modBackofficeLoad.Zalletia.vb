@@ -141,7 +141,7 @@ Partial Module modBackofficeLoad
                             ' Expiry is seconds from 01JAN1980 to 14:30 on the expiry date;
                             ' "02JAN1980" gives 86400 + 52200 = 138600. The date text is parsed
                             ' using the current culture.
-                            expiry = DateDiff("s", "01JAN1980", (fields1(1).Trim & " 14:30:00"))
+                            expiry = DateDiff("s", EPOCH_DATE, (fields1(1).Trim & " 14:30:00"))
                         End If
                         If UBound(fields1) >= 2 Then
                             putCall = fields1(2).Trim
