@@ -1290,12 +1290,12 @@ exitloop2:
     Public Function getUndPrice(ByVal seg As eSegment, ByVal symbol As String) As Double
         'seg here will be only the accounting segments(NFO,BFO,NCM,BCM not 1,2,3,4,5,6)
         Dim s As Object
-        Dim tk As Long
+        Dim token As Long
         ' Looks first in seg itself. For the derivative segments it then tries the matching cash
         ' segment, and returns 0 if neither is found. Example: Price 250000 with
         ' PriceMultiplierBcast 100 gives 2500.
-        tk = getBestSeriesToken(seg, symbol)
-        s = secHash(seg & "," & tk)
+        token = getBestSeriesToken(seg, symbol)
+        s = secHash(seg & "," & token)
         If s IsNot Nothing Then
             getUndPrice = CType(s, security).Price / CType(s, security).PriceMultiplierBcast
             Exit Function
@@ -1378,15 +1378,12 @@ exitloop2:
                                                                                                                                               Key .SumMargin = Group.Sum(Function(x) x.Field(Of Double)("TotalMargin"))}
             If AddCol1 = True Then
                 For Each grp In grouped
-                    Dim sm As Double = 0
-                    Dim sm1 As Double = 0
-                    Dim sm2 As Double = 0
+                    Dim marginCurr As Double = 0
                     Dim grouped1 = From row In dtSource Where row("Dealer") = grp.grpby.dealer Group By dataGroup = New With {Key .dealer = row.Field(Of String)("Dealer")} Into Group Select New With {Key .grpby = _
                                   dataGroup, Key .SumMarginCurr = Group.Sum(Function(x) x.Field(Of Double)("TotalMargin")), Key .SumMarginPre = Group.Sum(Function(x) x.Field(Of Double)("PrevMargin"))}
                     If grouped1.Count > 0 Then
                         For Each grp1 In grouped1
-                            sm = grp1.SumMarginCurr
-                            sm1 = grp1.SumMarginCurr
+                            marginCurr = grp1.SumMarginCurr
                         Next
                     End If
 
@@ -1394,8 +1391,8 @@ exitloop2:
                     thisdealer = dealerHash(dealer)
                     If Not thisdealer Is Nothing Then
                         ' The dealer's PeakMargin only ever rises.
-                        If thisdealer.PeakMargin < sm1 Then
-                            thisdealer.PeakMargin = sm1
+                        If thisdealer.PeakMargin < marginCurr Then
+                            thisdealer.PeakMargin = marginCurr
                         End If
                         CurrentTotalMargin = thisdealer.PeakMargin
                         thisdealer.CalcScenerio("", "")
